@@ -1,0 +1,4 @@
+Partial Public Class Filtros
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,7 @@
+Partial Public Class Filtros
+    Inherits System.Windows.Forms.Form
+#Region " Código generado por el Diseñador de Windows Forms "
+
+#End Region
+
+End Class

@@ -1,0 +1,16 @@
+''' <summary>
+''' Process queue dialog; its controls are all set up in the designer.
+''' </summary>
+Public Class ImgProccess
+
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        'Add any initialization after the InitializeComponent() call
+
+    End Sub
+
+End Class

@@ -1,0 +1,38 @@
+using System.Drawing;
+using System.Drawing.Imaging;
+using System.Drawing.Drawing2D;
+using System.Windows.Forms;
+using FITSLib.Image;
+
+namespace CCDCatImgLib.Filters
+{
+	/// <summary>
+	/// Summary description for DummyFilter.
+	/// </summary>
+	public class DummyFilter : IFilter
+	{
+        #region Constructores
+        public DummyFilter()
+		{
+		}
+        #endregion
+        
+        #region Interfaces Filter Metodos
+        /// <summary>
+        /// Returns the same instance, not a copy, so disposing the result disposes the input.
+        /// </summary>
+        public RGBImage Apply(RGBImage srcImg)
+        {
+            return srcImg;
+        }
+
+        public RGBImage Apply(RGBImage srcImg, Rectangle rect)
+        {
+            // This overload always returns a new cropped copy.
+            RGBImage cloneImg = (RGBImage)srcImg.Clone(rect);
+
+            return cloneImg;
+        }
+        #endregion
+    }
+}
