@@ -4,7 +4,6 @@ using System.Drawing.Imaging;
 using System.Drawing.Drawing2D;
 using System.Collections;
 using System.Windows.Forms;
-using FITSLib.Image;
 
 
 namespace CCDCatImgLib.Filters

@@ -2,7 +2,6 @@ using System.Drawing;
 using System.Drawing.Imaging;
 using System.Drawing.Drawing2D;
 using System.Windows.Forms;
-using FITSLib.Image;
 
 
 namespace CCDCatImgLib.Filters

@@ -24,6 +24,27 @@ namespace CCDCatImgLib.Imaging
 		private float[] medV;
 		private float[] maxV;
 		/// <summary>
+		/// Histogram of an image: depth bins a plane, each the fraction of the pixels in it.
+		/// </summary>
+		public Histogram(RGBImage srcImg)
+		{
+			st = new RGBImageStats(srcImg);
+			depth = 256;
+			colorplanes = srcImg.ColorPlanes;
+			stats = new float[depth, colorplanes];
+			float unit = 1.0f / (srcImg.Width * srcImg.Height);
+			for (int i = 0; i < srcImg.Data.Length; i++)
+			{
+				int bin = (int)(srcImg.Data[i] * (depth - 1));
+				stats[Math.Max(0, Math.Min(depth - 1, bin)), i % colorplanes] += unit;
+			}
+			int n = Math.Max(3, colorplanes);
+			minV = new float[n];
+			medV = new float[n];
+			maxV = new float[n];
+			AutoStretch();
+		}
+		/// <summary>
 		/// Gets or sets the internal histogram.
 		/// </summary>
 		/// <value>The histogram values.</value>

@@ -129,7 +129,7 @@ namespace NetImgLib.Filters
 			}
 
 			BitmapData src = pSrc.LockBits( area ,  
-										  ImageLockMode.ReadWrite , 
+										  ImageLockMode.ReadOnly , 
 										  PixelFormat.Format24bppRgb );
 
 		UInt32 dimHalf = (UInt32)( m_Dim >> 1);

@@ -238,7 +238,7 @@ namespace NetImgLib.Imaging
 			// lock source bitmap data
 			BitmapData dataSrc = srcImg.LockBits(
 				new Rectangle( 0, 0, width, height ),
-				ImageLockMode.ReadOnly, srcImg.PixelFormat );
+				ImageLockMode.ReadOnly, greyScaleImg ? PixelFormat.Format8bppIndexed : PixelFormat.Format24bppRgb );
 
 			// Padding bytes at the end of each row, skipped after that row's pixels.
 			int srcOffset = dataSrc.Stride - (greyScaleImg ? width : width * 3 );

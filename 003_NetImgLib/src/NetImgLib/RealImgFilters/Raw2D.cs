@@ -102,7 +102,7 @@ namespace NetImgLib.RealImgFilters
 			ret.sizer(width, height);
 
 			// lock source bitmap data
-			BitmapData dataSrc = srcImg.LockBits( new Rectangle( 0, 0, width, height ), ImageLockMode.ReadOnly, srcImg.PixelFormat );
+			BitmapData dataSrc = srcImg.LockBits( new Rectangle( 0, 0, width, height ), ImageLockMode.ReadOnly, greyScaleImg ? PixelFormat.Format8bppIndexed : PixelFormat.Format24bppRgb );
 
 			// Stride includes row padding, and this is the number of padding bytes skipped at the
 			// end of each row. Example: width 10 at 24bpp uses 30 bytes, so with a stride of 32
@@ -178,7 +178,7 @@ namespace NetImgLib.RealImgFilters
 					// becomes 254 and -3 becomes 0.
 					for (int x = 0; x < this.xsize; x++)
 					{
-						*dst = (byte) Math.Max(0.0f, Math.Min( 255.0f, this.get(x, y, 0)));
+						*dst = (byte) System.Math.Max(0.0f, System.Math.Min( 255.0f, this.get(x, y, 0)));
 						++dst;
 					}
 					dst	+= dstOffset;
@@ -191,11 +191,11 @@ namespace NetImgLib.RealImgFilters
 				{
 					for (int x = 0; x < this.xsize; x++)
 					{
-						*dst = (byte) Math.Max(0.0f, Math.Min( 255.0f, this.get(x, y, 2)));
+						*dst = (byte) System.Math.Max(0.0f, System.Math.Min( 255.0f, this.get(x, y, 2)));
 						++dst;
-						*dst = (byte) Math.Max(0.0f, Math.Min( 255.0f, this.get(x, y, 1)));
+						*dst = (byte) System.Math.Max(0.0f, System.Math.Min( 255.0f, this.get(x, y, 1)));
 						++dst;
-						*dst = (byte) Math.Max(0.0f, Math.Min( 255.0f, this.get(x, y, 0)));
+						*dst = (byte) System.Math.Max(0.0f, System.Math.Min( 255.0f, this.get(x, y, 0)));
 						++dst;
 					}
 					dst	+= dstOffset;
@@ -240,8 +240,8 @@ namespace NetImgLib.RealImgFilters
 			int filterSize = (int) sigmaC;
 			// levelMax is floor(log2) of the smaller side plus one. Example: a 640x480 image gives
 			// floor(8.9) + 1 = 9 pyramid levels.
-			sizex = (int) (Math.Log10(pSrcImg.getXsize()) / Math.Log10(2));
-			sizey = (int) (Math.Log10(pSrcImg.getYsize()) / Math.Log10(2));
+			sizex = (int) (System.Math.Log10(pSrcImg.getXsize()) / System.Math.Log10(2));
+			sizey = (int) (System.Math.Log10(pSrcImg.getYsize()) / System.Math.Log10(2));
 			if (sizex < sizey) levelMax = sizex + 1;
 			else levelMax = sizey + 1;
 
@@ -342,7 +342,7 @@ namespace NetImgLib.RealImgFilters
 						{
 							if (n== 0)
 							{
-								color = (float)Math.Sqrt(pX.get(i, j, z)*pX.get(i, j, z) + pY.get(i, j, z)*pY.get(i, j, z));
+								color = (float)System.Math.Sqrt(pX.get(i, j, z)*pX.get(i, j, z) + pY.get(i, j, z)*pY.get(i, j, z));
 								if (MinValue < color) 
 									MinValue = color;
 								if (MaxValue > color) 
@@ -427,16 +427,16 @@ namespace NetImgLib.RealImgFilters
 							for(j=-filter_s2;j<=filter_s2;j++)
 							{
 								d = i*i+j*j;
-								Gauss = (float) Math.Pow(M_EXP, -d/(2.0f*sigmaC*sigmaC));
+								Gauss = (float) System.Math.Pow(M_EXP, -d/(2.0f*sigmaC*sigmaC));
 
 								if (((h + i) >=0) && ((h + i) < width) && ((w + j) >=0) && ((w + j) < height))
 								{
-									float p1 = (float) ((Math.Pow(pX.get(h+i, w+j, n), 2) + Math.Pow(pY.get(h+i, w+j, n), 2)));
-									float p2 = (float) ((Math.Pow(pX.get(h, w, n), 2) + Math.Pow(pY.get(h, w, n), 2)));
+									float p1 = (float) ((System.Math.Pow(pX.get(h+i, w+j, n), 2) + System.Math.Pow(pY.get(h+i, w+j, n), 2)));
+									float p2 = (float) ((System.Math.Pow(pX.get(h, w, n), 2) + System.Math.Pow(pY.get(h, w, n), 2)));
 
-									float pMagSquared = (float) (Math.Sqrt(p1) - Math.Sqrt(p2));
+									float pMagSquared = (float) (System.Math.Sqrt(p1) - System.Math.Sqrt(p2));
 
-									Edge = (float) Math.Pow(M_EXP, -(pMagSquared*pMagSquared)/(2.0f*sigmaR*sigmaR));
+									Edge = (float) System.Math.Pow(M_EXP, -(pMagSquared*pMagSquared)/(2.0f*sigmaR*sigmaR));
 									
 									float pXprime = pX.get(h+i, w+j, n) * Gauss * Edge;
 									px += pXprime;
@@ -523,7 +523,7 @@ namespace NetImgLib.RealImgFilters
 						filter_s2 = (int) fTheta.get(h, w, n);
 						// The int cast applies to the power before halving. Theta 3 gives 8/2 = 4,
 						// a 9x9 window; Theta 0 or -1 gives 0, which leaves only the centre.
-						filter_s2 = (int) Math.Pow(2, filter_s2)/2;
+						filter_s2 = (int) System.Math.Pow(2, filter_s2)/2;
 
 						float MySmoothX = pSmoothX.get(h, w, n);
 						float MySmoothY = pSmoothY.get(h, w, n);
@@ -534,7 +534,7 @@ namespace NetImgLib.RealImgFilters
 							for(j=-filter_s2; j<=filter_s2; j++)
 							{
 								d = i*i+j*j;
-								Gf = (float) Math.Pow(M_EXP, -d/(2.0f*sigmaCTheta*sigmaCTheta));
+								Gf = (float) System.Math.Pow(M_EXP, -d/(2.0f*sigmaCTheta*sigmaCTheta));
 							
 								if (((h + i) >=0) && ((h + i) < width) && ((w + j) >=0) && ((w + j) < height))
 								{
@@ -542,7 +542,7 @@ namespace NetImgLib.RealImgFilters
 									// tilted by the smoothed gradients, so smooth ramps are kept
 									// while detail is averaged out.
 									p = (srcImg.get(h+i, w+j, n) - MySmoothX*i - MySmoothY*j-Input);
-									Ce = (float) Math.Pow(M_EXP, -(p*p)/(2.0f*sigmaRTheta*sigmaRTheta));
+									Ce = (float) System.Math.Pow(M_EXP, -(p*p)/(2.0f*sigmaRTheta*sigmaRTheta));
 
 									SmoothedValue += p*Gf*Ce;
 
