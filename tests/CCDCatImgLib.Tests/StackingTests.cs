@@ -164,12 +164,4 @@ public class StackingTests
         for (int i = 0; i < 65536; i++) rs[i, 0] = rs[i, 1] = rs[i, 2] = vals[i];
         return rs;
     }
-
-    class Near : System.Collections.Generic.IEqualityComparer<float>
-    {
-        readonly float tol;
-        public Near(float tol) { this.tol = tol; }
-        public bool Equals(float a, float b) { return Math.Abs(a - b) <= tol; }
-        public int GetHashCode(float v) { return 0; }
-    }
 }
