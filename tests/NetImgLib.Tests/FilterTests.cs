@@ -49,7 +49,7 @@ namespace NetImgLib.Tests
             Bitmap r = new UnsharpMask(1, 1, ChannelFlag.PlaneRed, false, Rectangle.Empty).Apply(src);
             Assert.True(Img.Px(r, 5, 3) < 95);
             Assert.True(Img.Px(r, 6, 3) > 155);
-            Assert.InRange(Img.Px(r, 0, 3), 99, 100);
+            Assert.Equal(100, Img.Px(r, 0, 3));
             Assert.Equal(0, Img.Px(r, 6, 3, 1));
         }
 
