@@ -16,7 +16,7 @@ Partial Class Filtros
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents fltPreview As CCDCatImgLib.FilterPreview
+    Friend WithEvents fltPreview As Preview
     Friend WithEvents treeFilter As System.Windows.Forms.TreeView
     Friend WithEvents Panel1 As System.Windows.Forms.Panel
     Friend WithEvents pnContainer As System.Windows.Forms.Panel

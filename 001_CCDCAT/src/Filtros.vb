@@ -295,7 +295,7 @@ Public Class Filtros
             Case "Gamma"
                 Dim clsGammaCorrection As CCDCat.Filters.Gamma = CType(pnContainer.Controls.Item(0), CCDCat.Filters.Gamma)
                 ' The control member a supplies the gamma value.
-                CType(Filter.Item(IdFilters("Gamma")), CCDCatImgLib.Filters.GammaCorrection).Gamma = clsGammaCorrection.a
+                CType(Filter.Item(IdFilters("Gamma")), CCDCatImgLib.Filters.GammaCorrection).Gamma = clsGammaCorrection.Gamma
             Case "Convolución"
                 Dim clsConvolute As CCDCat.Filters.Convolute = CType(pnContainer.Controls.Item(0), CCDCat.Filters.Convolute)
                 ' The kernel is passed on only once the control has one. Until then the filter
@@ -405,7 +405,7 @@ Public Class Filtros
 
         ' The designer declares fltPreview but never creates it, so it is built here at a
         ' fixed 256x256 size.
-        fltPreview = New CCDCatImgLib.FilterPreview
+        fltPreview = New Preview
         Panel2.Controls.Add(fltPreview)
         fltPreview.Image = Nothing
         fltPreview.Location = New System.Drawing.Point(0, 0)

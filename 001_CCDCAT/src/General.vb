@@ -17,7 +17,7 @@ Module General
 
         ' With no backslash, LastIndexOf gives -1, so the whole string is returned. "C:\img\a.fit"
         ' gives "a.fit".
-        ExtractName = strPath.Substring(strPath.LastIndexOf("\") + 1)
+        ExtractName = strPath.Substring(strPath.LastIndexOfAny("\/".ToCharArray()) + 1)
 
     End Function
     Public Function ExtractPath(ByVal strPath As String) As String

@@ -505,7 +505,7 @@ Public Class ImgContainer
     Public Sub HFlip()
         If Not _RGBImage Is Nothing Then
             Dim Fl As New Filters.RotateFlip()
-            Fl.RotateFlipMethod = Filters.RotateFlip.RotateFlipType.HorizontalFlip
+            Fl.RotateFlipMethod = Filters.RotateFlip.RotateFlipType.RotateNoneFlipX
             Dim FlImg As RGBImage
             FlImg = Fl.Apply(Me._RGBImage)
             Me._RGBImage.Dispose()
@@ -520,7 +520,7 @@ Public Class ImgContainer
     Public Sub VFlip()
         If Not _RGBImage Is Nothing Then
             Dim Fl As New Filters.RotateFlip()
-            Fl.RotateFlipMethod = Filters.RotateFlip.RotateFlipType.VerticalFlip
+            Fl.RotateFlipMethod = Filters.RotateFlip.RotateFlipType.RotateNoneFlipY
             Dim FlImg As RGBImage
             FlImg = Fl.Apply(Me._RGBImage)
             Me._RGBImage.Dispose()
@@ -580,7 +580,7 @@ Public Class ImgContainer
     Public Sub Rot90Right()
         If Not Me._RGBImage Is Nothing Then
             Dim Flip As New CCDCatImgLib.Filters.RotateFlip()
-            Flip.RotateFlipMethod = Filters.RotateFlip.RotateFlipType.RotateNoneFlipY
+            Flip.RotateFlipMethod = Filters.RotateFlip.RotateFlipType.Rotate90FlipNone
             Dim FlipImg As RGBImage = Flip.Apply(Me._RGBImage)
             Me._RGBImage.Dispose()
             Me.RGBImage = FlipImg
@@ -594,7 +594,7 @@ Public Class ImgContainer
     Public Sub Rot90Left()
         If Not Me._RGBImage Is Nothing Then
             Dim Flip As New CCDCatImgLib.Filters.RotateFlip()
-            Flip.RotateFlipMethod = Filters.RotateFlip.RotateFlipType.RotateNoneFlipX
+            Flip.RotateFlipMethod = Filters.RotateFlip.RotateFlipType.Rotate270FlipNone
             Dim FlipImg As RGBImage = Flip.Apply(Me._RGBImage)
             Me._RGBImage.Dispose()
             Me.RGBImage = FlipImg
@@ -608,7 +608,7 @@ Public Class ImgContainer
     Public Sub Rot180()
         If Not Me._RGBImage Is Nothing Then
             Dim Flip As New CCDCatImgLib.Filters.RotateFlip()
-            Flip.RotateFlipMethod = Filters.RotateFlip.RotateFlipType.RotateNoneFlipXY
+            Flip.RotateFlipMethod = Filters.RotateFlip.RotateFlipType.Rotate180FlipNone
             Dim FlipImg As RGBImage
             FlipImg = Flip.Apply(Me._RGBImage)
             Me._RGBImage.Dispose()

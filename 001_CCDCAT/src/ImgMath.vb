@@ -5,7 +5,7 @@ Public Class ImgMath
     ''' Because frm is ByRef, a handler can pass back the container it creates.
     ''' </summary>
     Public Event NewImage(ByRef NewImg As RGBImage, ByVal title As String, ByRef frm As ImgContainer)
-    Friend WithEvents fltPreview As FilterPreview
+    Friend WithEvents fltPreview As Preview
 
     Public Sub New()
         MyBase.New()
@@ -49,7 +49,7 @@ Public Class ImgMath
         ' Binding the combos in InitData raises SelectedIndexChanged. This flag keeps previews
         ' from running until loading has finished.
         bLoaded = False
-        fltPreview = New FilterPreview
+        fltPreview = New Preview
         Me.Panel2.Controls.Add(fltPreview)
         fltPreview.Image = Nothing
         fltPreview.Location = New System.Drawing.Point(0, 0)

@@ -81,7 +81,7 @@ Partial Class MainForm
         '
         Me.mnSave.Enabled = False
         Me.mnSave.Index = 1
-        Me.mnSave.MergeType = System.Windows.Forms.MenuMerge.MergeItems
+        Me.mnSave.MergeType = System.Windows.Forms.MenuMerge.Remove
         Me.mnSave.Text = "Guardar"
         '
         'mnClose
@@ -89,7 +89,7 @@ Partial Class MainForm
         Me.mnClose.Enabled = False
         Me.mnClose.Index = 2
         Me.mnClose.MergeOrder = 1
-        Me.mnClose.MergeType = System.Windows.Forms.MenuMerge.MergeItems
+        Me.mnClose.MergeType = System.Windows.Forms.MenuMerge.Remove
         Me.mnClose.Text = "Cerrar"
         '
         'MenuItem5
@@ -120,7 +120,7 @@ Partial Class MainForm
         Me.mnImagen.Enabled = False
         Me.mnImagen.Index = 1
         Me.mnImagen.MergeOrder = 1
-        Me.mnImagen.MergeType = System.Windows.Forms.MenuMerge.MergeItems
+        Me.mnImagen.MergeType = System.Windows.Forms.MenuMerge.Remove
         Me.mnImagen.Text = "Imagen"
         '
         'mnWindow

@@ -196,7 +196,7 @@ Public Class MainForm
         End If
         frmImg.Title = title
 
-        frmImg.Text = frmImg.Text & " (" & frmImg.Zoom.ToString & "%)"
+        frmImg.Text = title & " (" & frmImg.Zoom.ToString & "%)"
         ' The mosaic commands count and place only windows tagged "IMAGE". The registration window
         ' ("REG") and other children are left where they are.
         frmImg.Tag = "IMAGE"

@@ -1,5 +1,5 @@
 Imports System.ComponentModel
-Imports NetImgLib.RealImgFilters
+Imports CCDCatImgLib
 
 Public Class Preview
 
@@ -11,22 +11,25 @@ Public Class Preview
 
 #Region "Properties"
 
-    Private _Image As Bitmap
-    ' Source image
-    Public Property Image() As Bitmap
+    Private _Image As RGBImage
+    ' Source image, and its bitmap drawn while panning
+    Private _Bitmap As Bitmap
+    Public Property Image() As RGBImage
         Get
         End Get
-        Set(ByVal Value As Bitmap)
+        Set(ByVal Value As RGBImage)
             ' The setter disposes the previous bitmap, so the control owns any bitmap assigned to
             ' it and the caller must not use it afterwards.
             If (Not (_Image) Is Nothing) Then
                 _Image.Dispose()
                 _Image = Nothing
+                _Bitmap.Dispose()
             End If
 
             _Image = Value
 
             If (Not (Value) Is Nothing) Then
+                _Bitmap = _Image.ToBitmap()
                 ' Two pixels are reserved for the one-pixel border on each side. For example, a
                 ' 202x152 client with a 100x300 image gives a 100x150 area.
                 areaWidth = Math.Min(ClientRectangle.Width - 2, _Image.Width)
@@ -42,34 +45,10 @@ Public Class Preview
     End Property
 
     ' Processing filter to preview
-    Private _FilterType As FilterTypes = FilterTypes.NotSet
-    Enum FilterTypes
-        NotSet
-        RealRGB
-        BitmapRGB
-    End Enum
-
-    Public WriteOnly Property FilterType() As FilterTypes
-        Set(ByVal Value As FilterTypes)
-            _FilterType = Value
-        End Set
-    End Property
-
-    Private _BitmapRGBFilter As AForge.Imaging.Filters.IFilter
-    Public WriteOnly Property BitmapRGBFilter() As AForge.Imaging.Filters.IFilter
-        Set(ByVal Value As AForge.Imaging.Filters.IFilter)
-            _BitmapRGBFilter = Value
-            ' Setting either filter also switches the filter type, so the filter assigned last
-            ' decides what is previewed.
-            _FilterType = FilterTypes.BitmapRGB
-            RefreshFilter()
-        End Set
-    End Property
-    Private _RealRGBFilter As IRealImgFilter
-    Public WriteOnly Property RealRGBFilter() As IRealImgFilter
-        Set(ByVal Value As IRealImgFilter)
-            _RealRGBFilter = Value
-            _FilterType = FilterTypes.RealRGB
+    Private _RGBFilter As CCDCatImgLib.Filters.IFilter
+    Public WriteOnly Property RGBFilter() As CCDCatImgLib.Filters.IFilter
+        Set(ByVal Value As CCDCatImgLib.Filters.IFilter)
+            _RGBFilter = Value
             RefreshFilter()
         End Set
     End Property
@@ -99,24 +78,17 @@ Public Class Preview
         '
         '  Preview filtering
         '
-        If ((Not (_Image) Is Nothing) And ((Not (_BitmapRGBFilter) Is Nothing) Or ((_BitmapRGBFilter) Is Nothing))) Then
+        If ((Not (_Image) Is Nothing) And ((Not (_RGBFilter) Is Nothing) Or ((_RGBFilter) Is Nothing))) Then
             ' Only the visible part is cloned and filtered, so previewImage always matches the
             ' area at imageX, imageY.
-            Dim imageArea As Bitmap = _Image.Clone(New Rectangle(imageX, imageY, areaWidth, areaHeight), _Image.PixelFormat)
+            Dim imageArea As New Rectangle(imageX, imageY, areaWidth, areaHeight)
 
             ' If the filter throws, previewImage stays Nothing and Paint shows the unfiltered
             ' pixels.
             Try
-                Select Case _FilterType
-                    Case FilterTypes.BitmapRGB
-                        previewImage = _BitmapRGBFilter.Apply(imageArea)
-                    Case FilterTypes.RealRGB
-                        previewImage = _RealRGBFilter.Apply(imageArea).ToBitmap()
-                End Select
+                previewImage = _RGBFilter.Apply(_Image, imageArea).ToBitmap()
             Catch ex As Exception
             End Try
-
-            imageArea.Dispose()
         End If
 
         Me.Invalidate()
@@ -144,7 +116,7 @@ Public Class Preview
             If (previewImage Is Nothing) Then
                 ' With no filtered result, for example while dragging, the source is drawn
                 ' straight from the current pan offset.
-                g.DrawImage(_Image, New Rectangle(x, y, areaWidth, areaHeight), imageX, imageY, areaWidth, areaHeight, GraphicsUnit.Pixel)
+                g.DrawImage(_Bitmap, New Rectangle(x, y, areaWidth, areaHeight), imageX, imageY, areaWidth, areaHeight, GraphicsUnit.Pixel)
             Else
                 g.DrawImage(previewImage, x, y, areaWidth, areaHeight)
             End If

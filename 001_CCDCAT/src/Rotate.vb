@@ -57,9 +57,9 @@ Public Class Rotate
     Private Sub cResampleMethod_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cResampleMethod.SelectedIndexChanged
         ' Case indexes must follow the item order added in Rotate_Load.
         Select Case cResampleMethod.SelectedIndex
-            Case 2 : Me.Method = CCDCatImgLib.Filters.InterpolationMethod.Bicubico
-            Case 1 : Me.Method = CCDCatImgLib.Filters.InterpolationMethod.Bilineal
-            Case 0 : Me.Method = CCDCatImgLib.Filters.InterpolationMethod.VecinoMasCercano
+            Case 2 : Me.Method = CCDCatImgLib.Filters.InterpolationMethod.Bicubic
+            Case 1 : Me.Method = CCDCatImgLib.Filters.InterpolationMethod.Bilinear
+            Case 0 : Me.Method = CCDCatImgLib.Filters.InterpolationMethod.NearestNeighbor
         End Select
     End Sub
 

@@ -99,7 +99,7 @@ Public Class Toolbar
     ''' here. A new button needs a matching enum member and a case in the main window's handler.
     ''' With no handler attached, RaiseEvent does nothing and the press is ignored.
     ''' </summary>
-    Public Event Action(ByVal btn As CCDCat.MainForm.ToolBarEvents)
+    Public Event Action(ByVal btn As MainForm.ToolBarEvents)
 
 #End Region
 

@@ -50,7 +50,7 @@ Public Class Enhance
             _method = Value
             ' Changing Checked raises CheckedChanged, which sets _method again and raises Apply,
             ' so setting this property can re-apply the filter.
-            chkAttenuate.Checked = (Value = CCDCatImgLib.Filters.Enhance.EnhanceAttenuate.Alternative)
+            chkAttenuate.Checked = (Value = CCDCatImgLib.Filters.Enhance.EnhanceAttenuate.Attenuate)
         End Set
     End Property
 #End Region
@@ -105,9 +105,9 @@ Public Class Enhance
 
     Private Sub chkAttenuate_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkAttenuate.CheckedChanged
         If chkAttenuate.Checked Then
-            _method = CCDCatImgLib.Filters.Enhance.EnhanceAttenuate.Alternative
+            _method = CCDCatImgLib.Filters.Enhance.EnhanceAttenuate.Attenuate
         Else
-            _method = CCDCatImgLib.Filters.Enhance.EnhanceAttenuate.Standard
+            _method = CCDCatImgLib.Filters.Enhance.EnhanceAttenuate.Enhance
         End If
         RaiseEvent Apply()
     End Sub

@@ -15,7 +15,7 @@ Public Class Shift
 
     End Sub
 
-    Public Event Apply As IFilterControl.ApplyEventHandler Implements CCDCat.CCDCat.FilterControl.IFilterControl.Apply
+    Public Event Apply As IFilterControl.ApplyEventHandler Implements CCDCat.FilterControl.IFilterControl.Apply
     ''' <summary>
     ''' Apply carries no data, so its handler reads these offsets through the properties.
     ''' </summary>
