@@ -36,8 +36,8 @@ namespace NetImgLib.Tests
         {
             RealRGBImage a = Real(Flat(51));
             a.AddRealRGBImage(Real(Flat(102)));     // 0.6
-            a.Multiply(2, 4, 2);                     // 1.2, 2.4, 1.2
-            a.Divide(4, 4, 4);                       // 0.3, 0.6, 0.3
+            a.Multiply(2, 2, 2);                     // 1.2
+            a.Divide(4, 2, 4);                       // 0.3, 0.6, 0.3
             a.Substract(0.1f, 0.2f, 0.3f);           // 0.2, 0.4, 0
             a.Substract(Real(Flat(51)));             // 0, 0.2, -0.2
             a.DivideRealRGBImage(Real(Flat(102)));   // 0, 0.5, -0.5
@@ -72,6 +72,7 @@ namespace NetImgLib.Tests
             Assert.Equal(60, Img.Px(mean, 3, 2, 2));
             RealRGBImage shifted = new Add(Real(Flat(51))).Apply(0.1f, 0.2f, 0.3f);
             Assert.Equal(0.4f, shifted.DataG[0, 0], 5);
+            Assert.Equal(0.05f, new Divide(Real(Flat(51))).Apply(1f, 2f, 4f).DataB[0, 0], 5);
         }
 
         [Fact]
