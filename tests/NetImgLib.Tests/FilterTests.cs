@@ -39,6 +39,7 @@ namespace NetImgLib.Tests
                 Bitmap r = c.Apply(Img.Make(10, 10, (x, y) => 128, grey));
                 Assert.Equal(121, Img.Px(r, 5, 5));
                 Assert.Equal(grey, r.PixelFormat == System.Drawing.Imaging.PixelFormat.Format8bppIndexed);
+                Assert.Equal(Color.FromArgb(121, 121, 121), r.GetPixel(5, 5));
             }
         }
 

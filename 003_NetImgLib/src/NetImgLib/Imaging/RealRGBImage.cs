@@ -349,9 +349,9 @@ namespace NetImgLib.Imaging
 		public unsafe Bitmap ToBitmap( )
 		{
 			// create new image
-			Bitmap dstImg = new Bitmap(width, height, greyImage ?
-				PixelFormat.Format8bppIndexed :
-				PixelFormat.Format24bppRgb );
+			Bitmap dstImg = greyImage ?
+				AForge.Imaging.Image.CreateGrayscaleImage(width, height) :
+				new Bitmap(width, height, PixelFormat.Format24bppRgb );
 
 			// lock destination bitmap data
 			BitmapData dstData = dstImg.LockBits(

@@ -153,10 +153,9 @@ namespace NetImgLib.RealImgFilters
 		{
 
 			// create new image
-			Bitmap dstImg = new Bitmap(this.xsize, this.ysize,
-				greyImage ?
-				PixelFormat.Format8bppIndexed :
-				PixelFormat.Format24bppRgb );
+			Bitmap dstImg = greyImage ?
+				AForge.Imaging.Image.CreateGrayscaleImage(this.xsize, this.ysize) :
+				new Bitmap(this.xsize, this.ysize, PixelFormat.Format24bppRgb );
 
 			// lock destination bitmap data
 			BitmapData dstData = dstImg.LockBits( new Rectangle( 0, 0, this.xsize, this.ysize ), ImageLockMode.ReadWrite,
