@@ -2,11 +2,11 @@ Imports CCDCAT
 Imports CCDCatImgLib
 Imports System.Linq
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Starts the main form as the program does (without a message loop) and makes test images.
 ''' </summary>
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 Public Module Program
     Public Function StartMain() As MainForm
         Dim frm As New MainForm
