@@ -130,6 +130,7 @@ Public Class ImgContainer
         If Not Me._RGBImage Is Nothing Then
             aData = New AstrometryData()
             Me.m_AstroMetryStatus = False
+            SetZoom()
             inWidth = img.Width
             inHeight = img.Height + 35
             Me.Size = New Size(inWidth, inHeight)
@@ -309,7 +310,7 @@ Public Class ImgContainer
     End Sub
 
     Private Sub mnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnClose.Click
-        CloseImg()
+        Me.Close()
     End Sub
 
     Private Sub ImgContainer_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
