@@ -224,7 +224,7 @@ Public Class ImgContainerTests
     <Fact>
     Public Sub CustomRotateUsesAngleDirectionFillAndSize()
         Dim main = StartMain()
-        Dim src = Pattern(5, 3)
+        Dim src = Pattern(9, 3)
         Dim frm = Win(main, CType(src.Clone(), RGBImage))
         Dim rotate = Sub(angle As Integer, right As Boolean, keep As Boolean)
                          OnDialog(Of Global.CCDCAT.Rotate)(Sub(d)
@@ -238,12 +238,12 @@ Public Class ImgContainerTests
                          ClickMenu(frm.Menu, "Imagen", "Geometría", "Rotar", "Personalizado")
                      End Sub
         rotate(90, True, False)
-        Assert.Equal({3, 5}, {frm.RGBImage.Width, frm.RGBImage.Height})
+        Assert.Equal({3, 9}, {frm.RGBImage.Width, frm.RGBImage.Height})
         Assert.Equal(Px(src, 0, 0, 2), Px(frm.RGBImage, 2, 0, 2))
         rotate(90, False, False)
         Assert.Equal(src.Data, frm.RGBImage.Data)
         rotate(45, True, True)
-        Assert.Equal({5, 3}, {frm.RGBImage.Width, frm.RGBImage.Height})
+        Assert.Equal({9, 3}, {frm.RGBImage.Width, frm.RGBImage.Height})
         Assert.Equal({0, 128 / 255.0F, 1}, {Px(frm.RGBImage, 0, 0, 0), Px(frm.RGBImage, 0, 0, 1), Px(frm.RGBImage, 0, 0, 2)})
         main.Close()
     End Sub

@@ -150,10 +150,10 @@ using System;
 					int ix, iy, index;
 					// Offsets start at minus half the new size, so the centres of both images line
 					// up.
-					ofy = -mh;
+					ofy = -mh + 0.5;
 					for (int y = 0; y < newh ; y++)
 					{
-						ofx = -mw;
+						ofx = -mw + 0.5;
 						for (int x = 0; x < neww; x++)
 						{							
 							// Inverse rotation into source coordinates.
@@ -203,14 +203,14 @@ using System;
 					int index1 = 0;
 					int index2 = 0;
 
-					ofy = -mh;
+					ofy = -mh + 0.5;
 					for (int y = 0; y < newh; y++)
 					{
-						ofx = -mw;
+						ofx = -mw + 0.5;
 						for (int x = 0; x < neww; x++)
 						{							
-							tx = (float)(cosA * ofx + sinA * ofy + centerW);
-							ty = (float)(-sinA * ofx + cosA * ofy + centerH);
+							tx = (float)(cosA * ofx + sinA * ofy + centerW - 0.5);
+							ty = (float)(-sinA * ofx + cosA * ofy + centerH - 0.5);
 
 							// do not process points outsize the image
 							ix = (int)tx;
@@ -276,14 +276,14 @@ using System;
 					// cubic coordinates
 					int Cx, Cy;
 
-					ofy = -mh;
+					ofy = -mh + 0.5;
 					for (int y = 0; y < newh; y++)
 					{
-						ofx = -mw;
+						ofx = -mw + 0.5;
 						for (int x = 0; x < neww; x++)
 						{
-							tx = (float)(cosA * ofx + sinA * ofy + centerW);
-							ty = (float)(-sinA * ofx + cosA * ofy + centerH);
+							tx = (float)(cosA * ofx + sinA * ofy + centerW - 0.5);
+							ty = (float)(-sinA * ofx + cosA * ofy + centerH - 0.5);
 
 							ix = (int)tx;
 							iy = (int)ty;
