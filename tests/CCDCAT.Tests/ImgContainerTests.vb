@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Linq
+Imports System.Drawing.Imaging
 Imports System.Reflection
 Imports CCDCAT
 Imports CCDCatImgLib
@@ -8,11 +9,11 @@ Imports TB = CCDCAT.MainForm.ToolBarEvents
 ''' <summary>The image window's jobs, started as the user starts them: toolbar, menus, dialogs.</summary>
 Public Class ImgContainerTests
 
-    ''' <summary>Runs act on the first visible form of type T once a modal loop shows it.</summary>
-    Private Shared Sub OnDialog(Of T As Form)(act As Action(Of T))
+    ''' <summary>Runs act on the first shown modal form that pick accepts, from inside its modal loop.</summary>
+    Private Shared Sub OnForm(pick As Func(Of Form, Boolean), act As Action(Of Form))
         Dim tm As New Timer With {.Interval = 50}
         AddHandler tm.Tick, Sub()
-                                Dim f = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(x) x.Visible)
+                                Dim f = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso pick(x))
                                 If f Is Nothing Then Return
                                 tm.Stop()
                                 act(f)
@@ -20,6 +21,9 @@ Public Class ImgContainerTests
         tm.Start()
     End Sub
 
+    Private Shared Sub OnDialog(Of T As Form)(act As Action(Of T))
+        OnForm(Function(f) TypeOf f Is T, Sub(f) act(CType(f, T)))
+    End Sub
     Private Shared Function Ctl(Of T As Control)(f As Control, name As String) As T
         Return CType(f.Controls.Find(name, True)(0), T)
     End Function
@@ -49,11 +53,72 @@ Public Class ImgContainerTests
         Return Path.Combine(Path.GetTempPath(), name)
     End Function
 
-    ''' <summary>Fills the file dialog's name box and presses its Open/Save button.</summary>
+    ''' <summary>Types names into the file dialog's name box and presses its Open/Save button.</summary>
     Private Shared Sub PickFile(text As String)
-        OnDialog(Of Form)(Sub(f)
-                              Ctl(Of ComboBox)(f, "").Text = text
-                          End Sub)
+        Dim box = Function(f As Control) AllControls(f).OfType(Of ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+        OnForm(Function(f) box(f) IsNot Nothing, Sub(f)
+                                                     box(f).Text = text
+                                                     CType(f.AcceptButton, Button).PerformClick()
+                                                 End Sub)
+    End Sub
+
+    Private Shared Function AllControls(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
+
+    ''' <summary>An 8-bit grey FITS file, rows stored bottom up.</summary>
+    Private Shared Sub WriteFits(path As String, w As Integer, h As Integer, data As Byte())
+        Dim head = String.Concat({"SIMPLE", "BITPIX", "NAXIS", "NAXIS1", "NAXIS2"}.Zip({"T", "8", "2", w.ToString(), h.ToString()}, Function(k, v) String.Format("{0,-8}= {1,20}", k, v).PadRight(80))) & "END".PadRight(80)
+        File.WriteAllBytes(path, Text.Encoding.ASCII.GetBytes(head.PadRight(2880)).Concat(data).Concat(New Byte(2880 - data.Length - 1) {}).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub OpenReadsEachKindAtOnceAndReportsTheUnreadableFile()
+        Dim main = StartMain()
+        Dim names = {"o1.jpg", "o2.bmp", "o6.fit", "o3.gif", "o4.tif", "o5.fit"}
+        Using bmp As New Bitmap(3, 2)
+            bmp.SetPixel(1, 0, Color.FromArgb(255, 128, 0))
+            Dim fmts = {ImageFormat.Jpeg, ImageFormat.Bmp, ImageFormat.Gif, ImageFormat.Tiff}
+            For i = 0 To 3
+                bmp.Save(Tmp(names(If(i < 2, i, i + 1))), fmts(i))
+            Next
+        End Using
+        WriteFits(Tmp("o5.fit"), 3, 2, {10, 20, 30, 40, 50, 60})
+        File.WriteAllText(Tmp("o6.fit"), "not a fits file")
+        Dim message As String = Nothing
+        PickFile(String.Join(" ", names.Select(Function(n) """" & Tmp(n) & """")))
+        OnForm(Function(f) f.GetType().Name = "MessageBoxForm", Sub(f)
+                                                                  message = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+                                                                  f.Close()
+                                                              End Sub)
+        main.ToolBarAction(TB.evOpen)
+        Dim wins = main.MdiChildren.Cast(Of ImgContainer)().ToArray()
+        Assert.Equal({"o1 (100%)", "o2 (100%)", "o3 (100%)", "o4 (100%)", "o5 (100%)"}, wins.Select(Function(w) w.Text))
+        Assert.All(wins, Sub(w) Assert.Equal({3, 2}, {w.RGBImage.Width, w.RGBImage.Height}))
+        Assert.Equal({0, 128 / 255.0F, 1}, {Px(wins(1).RGBImage, 1, 0, 0), Px(wins(1).RGBImage, 1, 0, 1), Px(wins(1).RGBImage, 1, 0, 2)})
+        Assert.Equal(Px(wins(1).RGBImage, 1, 0, 1), Px(wins(3).RGBImage, 1, 0, 1))
+        Assert.Equal({40 / 255.0F, 20 / 255.0F}, {Px(wins(4).RGBImage, 0, 0), Px(wins(4).RGBImage, 1, 1)})
+        Assert.StartsWith("No se puede leer la imagen " & Tmp("o6.fit"), message)
+        main.Close()
+    End Sub
+    <Fact>
+    Public Sub SaveWritesThePickedFileFromToolbarAndMenu()
+        Dim main = StartMain()
+        Dim frm = Win(main, Pattern(5, 4))
+        Dim check = Sub(name As String)
+                        Dim back = New RGBImage().FromFile(Tmp(name))
+                        Assert.Equal(frm.RGBImage.Data, back.Data, New Near(1 / 255.0F))
+                        Assert.Equal(name, frm.Text)
+                    End Sub
+        File.Delete(Tmp("s1.tif"))
+        PickFile(Tmp("s1.tif"))
+        main.ToolBarAction(TB.evSave)
+        check("s1.tif")
+        File.Delete(Tmp("s2.tif"))
+        PickFile(Tmp("s2.tif"))
+        ClickMenu(frm.Menu, "Archivo", "Guardar")
+        check("s2.tif")
+        main.Close()
     End Sub
 
     <Fact>
@@ -122,8 +187,12 @@ Public Class ImgContainerTests
 
     Private Class Near
         Implements IEqualityComparer(Of Single)
+        Private ReadOnly tol As Single
+        Public Sub New(Optional tolerance As Single = 0.0001)
+            tol = tolerance
+        End Sub
         Public Overloads Function Equals(a As Single, b As Single) As Boolean Implements IEqualityComparer(Of Single).Equals
-            Return Math.Abs(a - b) < 0.0001
+            Return Math.Abs(a - b) <= tol
         End Function
         Public Overloads Function GetHashCode(v As Single) As Integer Implements IEqualityComparer(Of Single).GetHashCode
             Return 0
@@ -259,6 +328,44 @@ Public Class ImgContainerTests
                              End Sub)
         main.ToolBarAction(TB.evDDP)
         Assert.IsType(Of Global.CCDCAT.CCDCat.Filters.DDP)(shown)
+        main.Close()
+    End Sub
+    <Fact>
+    Public Sub ImgMathAppliesEachOperationWithTheSecondImage()
+        Dim main = StartMain()
+        Dim a = Win(main, Pattern(6, 4), "a.fit")
+        Dim bImg = Pattern(6, 4)
+        For i = 0 To bImg.Data.Length - 1
+            bImg.Data(i) = 0.25F + bImg.Data((i * 7) Mod bImg.Data.Length) / 2
+        Next
+        Dim b = Win(main, bImg, "b.fit")
+        Dim med = New RGBImageStats(bImg).Median
+        Dim ops As New Dictionary(Of String, Func(Of Single, Single, Integer, Single)) From {
+            {"Add", Function(x, y, p) x + y}, {"Sub", Function(x, y, p) x + y - 1}, {"Dif", Function(x, y, p) x - y},
+            {"AbsDif", Function(x, y, p) Math.Abs(x - y)}, {"Div", Function(x, y, p) x / y},
+            {"NormDiv", Function(x, y, p) x / (y / med(p))}, {"Mul", Function(x, y, p) x * y}}
+        Dim newImage = False
+        For Each op In ops
+            Dim src = CType(a.RGBImage.Clone(), RGBImage)
+            Dim preview As Bitmap = Nothing
+            OnDialog(Of ImgMath)(Sub(d)
+                                     Ctl(Of ComboBox)(d, "cOperator").SelectedValue = op.Key
+                                     Ctl(Of ComboBox)(d, "cImage").SelectedIndex = 1
+                                     Ctl(Of Button)(d, "cmdAddMath").PerformClick()
+                                     Dim pv = d.Controls.Find("fltPreview", True)(0)
+                                     preview = CType(pv.GetType().GetField("previewImage", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(pv), Bitmap).Clone()
+                                     Ctl(Of CheckBox)(d, "chkNewImage").Checked = newImage
+                                     Ctl(Of Button)(d, "cmdApply").PerformClick()
+                                 End Sub)
+            a.Activate()
+            ClickMenu(a.Menu, "Imagen", "Operaciones")
+            Dim r = If(newImage, Last(main).RGBImage, a.RGBImage)
+            Assert.Equal(Enumerable.Range(0, src.Data.Length).Select(Function(i) op.Value(src.Data(i), bImg.Data(i), i Mod 3)), r.Data, New Near())
+            Dim want = Math.Max(0, Math.Min(1, r.Data(r.IndexOf(1, 1, 2))))
+            Assert.InRange(preview.GetPixel(1, 1).R, CInt(want * 255) - 1, CInt(want * 255) + 1)
+            If newImage Then Assert.Equal(src.Data, a.RGBImage.Data)
+            newImage = Not newImage
+        Next
         main.Close()
     End Sub
 End Class
