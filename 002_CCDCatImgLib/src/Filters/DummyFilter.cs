@@ -18,11 +18,11 @@ namespace CCDCatImgLib.Filters
         
         #region Interfaces Filter Metodos
         /// <summary>
-        /// Returns the same instance, not a copy, so disposing the result disposes the input.
+        /// Returns a copy, so disposing the result (as FiltersSequence and Filtros do) leaves the input.
         /// </summary>
         public RGBImage Apply(RGBImage srcImg)
         {
-            return srcImg;
+            return (RGBImage)srcImg.Clone();
         }
 
         public RGBImage Apply(RGBImage srcImg, Rectangle rect)

@@ -148,8 +148,8 @@ namespace CCDCatImgLib.Filters
             // and Bytes are the steps between successive lines.
             if (bHorizontal)
             {
-                ydim = (uint)dstImg.Height;
-                xdim = (uint)dstImg.Width; ;
+                ydim = (uint)dstImg.Width;
+                xdim = (uint)dstImg.Height;
 
                 rowBytes = (uint)colorplanes; // BytesPerPixel
                 Bytes = (uint)colorplanes;
@@ -159,8 +159,8 @@ namespace CCDCatImgLib.Filters
             }
             else
             {
-                ydim = (uint)dstImg.Width;
-                xdim = (uint)dstImg.Height;
+                ydim = (uint)dstImg.Height;
+                xdim = (uint)dstImg.Width; ;
 
                 rowBytes = (uint)(tempImg.Width * tempImg.ColorPlanes);
                 Bytes = (uint)(dstImg.Width * tempImg.ColorPlanes);

@@ -36,7 +36,6 @@ Partial Class Gamma
         Me.TGamma.Name = "TGamma"
         Me.TGamma.Size = New System.Drawing.Size(42, 20)
         Me.TGamma.TabIndex = 37
-        Me.TGamma.Text = "1"
         '
         'BarGamma
         '
@@ -51,6 +50,7 @@ Partial Class Gamma
         Me.BarGamma.TickFrequency = 50
         Me.BarGamma.TickStyle = System.Windows.Forms.TickStyle.Both
         Me.BarGamma.Value = 100
+        Me.TGamma.Text = "1"
         '
         'Label3
         '

@@ -289,7 +289,7 @@ Public Class Histogram
                 HistControl.Min = hist.MinV(0) * 256 / 65536
                 HistControl.Mid = hist.MedV(0) * 256 / 65536
                 HistControl.Max = hist.MaxV(0) * 256 / 65536
-            Case opMode.R
+            Case opMode.B
                 HistControl.Min = hist.MinV(0) * 256 / 65536
                 HistControl.Mid = hist.MedV(0) * 256 / 65536
                 HistControl.Max = hist.MaxV(0) * 256 / 65536
@@ -297,7 +297,7 @@ Public Class Histogram
                 HistControl.Min = hist.MinV(1) * 256 / 65536
                 HistControl.Mid = hist.MedV(1) * 256 / 65536
                 HistControl.Max = hist.MaxV(1) * 256 / 65536
-            Case opMode.B
+            Case opMode.R
                 HistControl.Min = hist.MinV(2) * 256 / 65536
                 HistControl.Mid = hist.MedV(2) * 256 / 65536
                 HistControl.Max = hist.MaxV(2) * 256 / 65536
