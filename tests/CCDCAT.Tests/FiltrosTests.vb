@@ -42,8 +42,8 @@ Public Class FiltrosTests
         Dim err As Exception = Nothing, shown = False
         Dim t As New Timer With {.Interval = 20}
         AddHandler t.Tick, Sub()
-                               Dim dlg = Application.OpenForms.OfType(Of Filtros)().FirstOrDefault()
-                               If dlg Is Nothing OrElse Not dlg.Visible Then Return
+                               Dim dlg = Application.OpenForms.OfType(Of Filtros)().FirstOrDefault(Function(d) d.Visible)
+                               If dlg Is Nothing Then Return
                                t.Stop() : shown = True
                                Try
                                    setup(dlg)
@@ -82,7 +82,7 @@ Public Class FiltrosTests
         Dim frm As ImgContainer = Nothing
         main.CreateImage(Pattern(20, 14), "a.fit", frm)
         Drive(Sub()
-                  If menu Is Nothing Then main.ToolBarAction(MainForm.ToolBarEvents.evDDP) Else ClickMenu(frm.Menu, menu)
+                  If menu Is Nothing Then CType(Find(Application.OpenForms.OfType(Of Toolbar)().Last(), "cmdDDP"), Button).PerformClick() Else ClickMenu(frm.Menu, menu)
               End Sub,
               Sub(dlg)
                   If node IsNot Nothing Then Pick(dlg, node)
