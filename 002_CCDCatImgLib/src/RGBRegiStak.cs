@@ -75,9 +75,9 @@ namespace CCDCatImgLib
 		{
 			Filters.Rotate rotate = new Filters.Rotate((float)-angle, Filters.InterpolationMethod.Bilinear, true);
 			RGBImage rot = rotate.Apply(src);
-			// Rotate(-angle) maps a point s to c + R(angle)(s - c), c being the centre; y points down, so
+			// Rotate(-angle) maps a point s to c + R(angle)(s - c), c being the centre of the pixel grid; y points down, so
 			// R(angle) turns the frame's star line (slope angle a) to a + angle, as FRRegistration.vb wants.
-			double a = angle * Math.PI / 180, cx = src.Width / 2.0, cy = src.Height / 2.0;
+			double a = angle * Math.PI / 180, cx = (src.Width - 1) / 2.0, cy = (src.Height - 1) / 2.0;
 			double sx = (srcStars[0].X + srcStars[1].X) / 2 - cx, sy = (srcStars[0].Y + srcStars[1].Y) / 2 - cy;
 			double rx = cx + Math.Cos(a) * sx - Math.Sin(a) * sy, ry = cy + Math.Sin(a) * sx + Math.Cos(a) * sy;
 			double dx = (dstStars[0].X + dstStars[1].X) / 2 - rx, dy = (dstStars[0].Y + dstStars[1].Y) / 2 - ry;
