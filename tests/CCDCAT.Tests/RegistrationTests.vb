@@ -1,0 +1,132 @@
+Imports System.IO
+Imports System.Linq
+Imports System.Reflection
+Imports CCDCAT
+Imports CCDCatImgLib
+
+''' <summary>
+''' Archivo > Calibrar (FRRegistration) on small synthetic star fields. The form's file dialog is
+''' Mono's managed OpenFileDialog: a timer types the quoted paths into its file name box and clicks
+''' its Open button; the same timer answers the form's message boxes.
+''' </summary>
+Public Class RegistrationTests
+    Implements IDisposable
+
+    Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "ccdreg" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly OldDir As String = Environment.CurrentDirectory
+    Private ReadOnly Tmr As New Timer With {.Interval = 30}
+    Private Main As MainForm, Reg As FRRegistration, Pending As String()
+    Shared ReadOnly Stars As PointF() = {New PointF(40, 44), New PointF(86, 38), New PointF(60, 84), New PointF(92, 90)}
+
+    Public Sub New()
+        Directory.CreateDirectory(Dir)
+        ' FRRegistration saves OUT{n}.TIF under ExtractPath(frame) & "out\", which is "out\" in the
+        ' working folder when the path has no backslash.
+        Environment.CurrentDirectory = Dir
+        AddHandler Tmr.Tick, AddressOf Answer
+        Tmr.Start()
+        Main = StartMain()
+        ClickMenu(Main.Menu, "Archivo", "Calibrar")
+        Reg = Application.OpenForms.OfType(Of FRRegistration)().Single()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Tmr.Stop()
+        Reg.Close()
+        Main.Close()
+        Environment.CurrentDirectory = OldDir
+        Directory.Delete(Dir, True)
+    End Sub
+
+    Private Sub Answer(sender As Object, e As EventArgs)
+        For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
+            f.Close()
+        Next
+        If Pending Is Nothing Then Return
+        Dim dlg = M(Of OpenFileDialog)(Reg, "OpenFileDialog1")
+        Dim box = M(Of ComboBox)(dlg, "fileNameComboBox")
+        If box Is Nothing OrElse Not box.Visible Then Return
+        box.Text = String.Join(" ", Pending.Select(Function(p) """" & p & """"))
+        Pending = Nothing
+        M(Of Button)(dlg, "openSaveButton").PerformClick()
+    End Sub
+
+    ''' <summary>A member of a form or component by name (the designer's controls are Friend).</summary>
+    Private Shared Function M(Of T)(o As Object, name As String) As T
+        Dim ty = o.GetType()
+        Const B = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly
+        While ty IsNot Nothing
+            Dim p = ty.GetProperty(name, B)
+            If p IsNot Nothing Then Return CType(p.GetValue(o), T)
+            Dim f = ty.GetField(name, B)
+            If f IsNot Nothing Then Return CType(f.GetValue(o), T)
+            ty = ty.BaseType
+        End While
+        Return Nothing
+    End Function
+
+    ''' <summary>Picks files through the list's add button, as the user does.</summary>
+    Private Sub AddFiles(button As String, ParamArray files() As String)
+        Pending = files
+        M(Of Button)(Reg, button).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    Private ReadOnly Property Viewer As ImgContainer
+        Get
+            Return M(Of ImgContainer)(Reg, "m_ImageFrm")
+        End Get
+    End Property
+
+    ''' <summary>A left click on the viewer's picture at image pixel (x, y), zoom 100%.</summary>
+    Private Sub ClickViewer(x As Single, y As Single)
+        Dim pic = M(Of PictureBox)(Viewer, "img")
+        GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).
+            Invoke(pic, {New MouseEventArgs(MouseButtons.Left, 1, CInt(x), CInt(y), 0)})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
+    ''' Saves a 128x128 grey frame: background 0.1 with noise, Gaussian stars of peak 0.8 at Stars
+    ''' turned by deg about the centre and moved by (dx, dy); hot pixels as given.
+    ''' </summary>
+    Private Function Frame(name As String, dx As Single, dy As Single, Optional deg As Double = 0, Optional seed As Integer = 1, Optional hot As Point() = Nothing) As String
+        Dim img As New RGBImage(128, 128, 3), rnd As New Random(seed)
+        Dim a = deg * Math.PI / 180
+        Dim pos = Stars.Select(Function(s) New PointF(CSng(64 + Math.Cos(a) * (s.X - 64) - Math.Sin(a) * (s.Y - 64) + dx),
+                                                      CSng(64 + Math.Sin(a) * (s.X - 64) + Math.Cos(a) * (s.Y - 64) + dy))).ToArray()
+        For y = 0 To 127
+            For x = 0 To 127
+                Dim v = 0.1 + (rnd.NextDouble() - 0.5) * 0.02
+                For Each s In pos
+                    v += 0.8 * Math.Exp(-((x - s.X) ^ 2 + (y - s.Y) ^ 2) / 8.0)
+                Next
+                If hot IsNot Nothing AndAlso hot.Contains(New Point(x, y)) Then v = 1
+                For p = 0 To 2
+                    img.Data(img.IndexOf(x, y, p)) = CSng(v)
+                Next
+            Next
+        Next
+        Dim file = Path.Combine(Dir, name)
+        img.Save(file, FreeImageAPI.FIF.FIF_TIFF, 0)
+        Return file
+    End Function
+
+    ''' <summary>Correlation (the default) of shifted frames, sigma clipping on (the default).</summary>
+    <Fact>
+    Public Sub CorrelationStackPutsEveryFramesStarsOnTheReference()
+        AddFiles("cmdAddImages", Frame("a.tif", 0, 0), Frame("b.tif", 5, -3, seed:=2), Frame("c.tif", -4, 6, seed:=3))
+        Assert.Equal(3, M(Of ListView)(Reg, "lstImage").Items.Count)
+        Assert.Equal("a.tif", Viewer.Text)
+        M(Of Button)(Reg, "cmdCalibrate").PerformClick()
+        Application.DoEvents()
+        ClickViewer(64, 64)
+        Dim st = Viewer.RGBImage
+        Assert.Equal("Imagen promedio", Viewer.Text)
+        For Each s In Stars
+            Assert.InRange(Px(st, CInt(s.X), CInt(s.Y)), 0.85F, 0.95F)
+        Next
+        ' No ghost where the shifted frames had their stars.
+        Assert.InRange(Px(st, 45, 41), 0.0F, 0.2F)
+    End Sub
+End Class
