@@ -80,10 +80,18 @@ Public Class RegistrationTests
 
     ''' <summary>A left click on the viewer's picture at image pixel (x, y), zoom 100%.</summary>
     Private Sub ClickViewer(x As Single, y As Single)
-        Dim pic = M(Of PictureBox)(Viewer, "img")
-        GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).
-            Invoke(pic, {New MouseEventArgs(MouseButtons.Left, 1, CInt(x), CInt(y), 0)})
+        Raise(M(Of PictureBox)(Viewer, "img"), "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, CInt(x), CInt(y), 0))
+    End Sub
+
+    Private Shared Sub Raise(c As Control, method As String, e As EventArgs)
+        c.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {e.GetType()}, Nothing).Invoke(c, {e})
         Application.DoEvents()
+    End Sub
+
+    Private Sub Calibrate(x As Single, y As Single)
+        M(Of Button)(Reg, "cmdCalibrate").PerformClick()
+        Application.DoEvents()
+        ClickViewer(x, y)
     End Sub
 
     ''' <summary>
@@ -118,9 +126,7 @@ Public Class RegistrationTests
         AddFiles("cmdAddImages", Frame("a.tif", 0, 0), Frame("b.tif", 5, -3, seed:=2), Frame("c.tif", -4, 6, seed:=3))
         Assert.Equal(3, M(Of ListView)(Reg, "lstImage").Items.Count)
         Assert.Equal("a.tif", Viewer.Text)
-        M(Of Button)(Reg, "cmdCalibrate").PerformClick()
-        Application.DoEvents()
-        ClickViewer(64, 64)
+        Calibrate(64, 64)
         Dim st = Viewer.RGBImage
         Assert.Equal("Imagen promedio", Viewer.Text)
         For Each s In Stars
@@ -128,5 +134,27 @@ Public Class RegistrationTests
         Next
         ' No ghost where the shifted frames had their stars.
         Assert.InRange(Px(st, 45, 41), 0.0F, 0.2F)
+    End Sub
+
+    ''' <summary>
+    ''' A hot pixel in one of 4 frames: 2.5 sigma keeps it (its deviation is sqrt(3) sigma); TSigmaCutOff
+    ''' 1.5 clips it again from the saved OUT{n}.TIF frames, to the mean; the frames bar gives the plain mean.
+    ''' </summary>
+    <Fact>
+    Public Sub SigmaClippingRemovesAHotPixelOfOneFrame()
+        AddFiles("cmdAddImages", Frame("a.tif", 0, 0, hot:={New Point(20, 100)}), Frame("b.tif", 3, 2, seed:=2),
+                 Frame("c.tif", -2, 4, seed:=3), Frame("d.tif", 1, -5, seed:=4))
+        Calibrate(64, 64)
+        Dim mean = 0.1F + 0.9F / 4
+        Assert.InRange(Px(Viewer.RGBImage, 20, 100), mean - 0.01F, mean + 0.01F)
+        Assert.True(File.Exists(Path.Combine(Dir, "out\OUT3.TIF")))
+        M(Of NumericUpDown)(Reg, "TSigmaCutOff").Value = 1.5D
+        Application.DoEvents()
+        Assert.Equal("Imagen promedio", Viewer.Text)
+        Assert.InRange(Px(Viewer.RGBImage, 20, 100), 0.1F + 0.9F / 16 - 0.01F, 0.1F + 0.9F / 16 + 0.01F)
+        Assert.InRange(Px(Viewer.RGBImage, 86, 38), 0.85F, 0.95F)
+        Raise(M(Of TrackBar)(Reg, "BarStack"), "OnScroll", EventArgs.Empty)
+        Assert.InRange(Px(Viewer.RGBImage, 20, 100), mean - 0.01F, mean + 0.01F)
+        Assert.False(M(Of CheckBox)(Reg, "chkSigmaReject").Checked)
     End Sub
 End Class
