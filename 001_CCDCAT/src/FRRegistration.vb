@@ -479,7 +479,7 @@ Public Class FRRegistration
             PendBASE = h.Pendiente
             ' The rotation is the difference between the star-line angles of this frame and the
             ' base frame, converted to degrees below for DrawImage.
-            Ang = Math.Atan(PendBASE) - Math.Atan(ROrig.Pendiente)
+            Ang = Math.Atan(ROrig.Pendiente) - Math.Atan(PendBASE)
             While Ang > Pi2
                 Ang = Ang - Pi2
             End While
@@ -1212,7 +1212,6 @@ Public Class FRRegistration
                     f = CType(RotateInfo(b), frameInfo)
                     ARef = (f.Star2.Y - f.Star1.Y) / (f.Star2.X - f.Star1.X)
                     If f.Star1.X > f.Star2.X Then
-                        ARef = -ARef
                         Temp = New CCDCatImgLib.FloatPoint(f.Star2.X, f.Star2.Y)
                         CType(RotateInfo(b), frameInfo).Star2 = f.Star1
                         CType(RotateInfo(b), frameInfo).Star1 = Temp

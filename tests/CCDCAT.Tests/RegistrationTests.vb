@@ -100,9 +100,7 @@ Public Class RegistrationTests
     ''' </summary>
     Private Function Frame(name As String, dx As Single, dy As Single, Optional deg As Double = 0, Optional seed As Integer = 1, Optional hot As Point() = Nothing) As String
         Dim img As New RGBImage(128, 128, 3), rnd As New Random(seed)
-        Dim a = deg * Math.PI / 180
-        Dim pos = Stars.Select(Function(s) New PointF(CSng(64 + Math.Cos(a) * (s.X - 64) - Math.Sin(a) * (s.Y - 64) + dx),
-                                                      CSng(64 + Math.Sin(a) * (s.X - 64) + Math.Cos(a) * (s.Y - 64) + dy))).ToArray()
+        Dim pos = Stars.Select(Function(s) Moved(s, dx, dy, deg)).ToArray()
         For y = 0 To 127
             For x = 0 To 127
                 Dim v = 0.1 + (rnd.NextDouble() - 0.5) * 0.02
@@ -118,6 +116,12 @@ Public Class RegistrationTests
         Dim file = Path.Combine(Dir, name)
         img.Save(file, FreeImageAPI.FIF.FIF_TIFF, 0)
         Return file
+    End Function
+
+    Private Shared Function Moved(s As PointF, dx As Single, dy As Single, deg As Double) As PointF
+        Dim a = deg * Math.PI / 180
+        Return New PointF(CSng(64 + Math.Cos(a) * (s.X - 64) - Math.Sin(a) * (s.Y - 64) + dx),
+                          CSng(64 + Math.Sin(a) * (s.X - 64) + Math.Cos(a) * (s.Y - 64) + dy))
     End Function
 
     ''' <summary>Correlation (the default) of shifted frames, sigma clipping on (the default).</summary>
@@ -156,5 +160,44 @@ Public Class RegistrationTests
         Raise(M(Of TrackBar)(Reg, "BarStack"), "OnScroll", EventArgs.Empty)
         Assert.InRange(Px(Viewer.RGBImage, 20, 100), mean - 0.01F, mean + 0.01F)
         Assert.False(M(Of CheckBox)(Reg, "chkSigmaReject").Checked)
+    End Sub
+
+    ''' <summary>
+    ''' Manual two stars: the first star of each frame, then the second one, clicked in turn on a
+    ''' reference and a frame turned by 8 degrees and moved; the first star is right of the second.
+    ''' </summary>
+    <Fact>
+    Public Sub ManualTwoStarAlignmentPutsARotatedFrameOnTheReference()
+        AddFiles("cmdAddImages", Frame("a.tif", 0, 0), Frame("b.tif", 3, -2, 8, seed:=2))
+        M(Of ComboBox)(Reg, "slcMethod").SelectedIndex = 1
+        Calibrate(Stars(1).X, Stars(1).Y)
+        Assert.Equal("b.tif", Viewer.Text)
+        Dim p = Moved(Stars(1), 3, -2, 8)
+        ClickViewer(p.X, p.Y)
+        Assert.Equal("a.tif", Viewer.Text)
+        ClickViewer(Stars(2).X, Stars(2).Y)
+        p = Moved(Stars(2), 3, -2, 8)
+        ClickViewer(p.X, p.Y)
+        Assert.Equal("Imagen promedio", Viewer.Text)
+        For Each s In Stars
+            Assert.InRange(Px(Viewer.RGBImage, CInt(s.X), CInt(s.Y)), 0.75F, 0.95F)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Automatic two stars: one click on each reference star of the base frame; the other frame's
+    ''' stars are found through the correlation shift and ordered left to right.
+    ''' </summary>
+    <Fact>
+    Public Sub AutomaticTwoStarAlignmentPutsARotatedFrameOnTheReference()
+        AddFiles("cmdAddImages", Frame("a.tif", 0, 0), Frame("b.tif", -2, 3, -6, seed:=2))
+        M(Of ComboBox)(Reg, "slcMethod").SelectedIndex = 0
+        Calibrate(Stars(3).X, Stars(3).Y)
+        Assert.Equal("a.tif", Viewer.Text)
+        ClickViewer(Stars(0).X, Stars(0).Y)
+        Assert.Equal("Imagen promedio", Viewer.Text)
+        For Each s In Stars
+            Assert.InRange(Px(Viewer.RGBImage, CInt(s.X), CInt(s.Y)), 0.75F, 0.95F)
+        Next
     End Sub
 End Class
