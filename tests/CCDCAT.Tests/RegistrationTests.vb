@@ -96,9 +96,10 @@ Public Class RegistrationTests
 
     ''' <summary>
     ''' Saves a 128x128 grey frame: background 0.1 with noise, Gaussian stars of peak 0.8 at Stars
-    ''' turned by deg about the centre and moved by (dx, dy); hot pixels as given.
+    ''' turned by deg about the centre and moved by (dx, dy); hot pixels as given; cal(x, y, v) makes
+    ''' the value written.
     ''' </summary>
-    Private Function Frame(name As String, dx As Single, dy As Single, Optional deg As Double = 0, Optional seed As Integer = 1, Optional hot As Point() = Nothing) As String
+    Private Function Frame(name As String, dx As Single, dy As Single, Optional deg As Double = 0, Optional seed As Integer = 1, Optional hot As Point() = Nothing, Optional cal As Func(Of Integer, Integer, Double, Double) = Nothing) As String
         Dim img As New RGBImage(128, 128, 3), rnd As New Random(seed)
         Dim pos = Stars.Select(Function(s) Moved(s, dx, dy, deg)).ToArray()
         For y = 0 To 127
@@ -108,6 +109,7 @@ Public Class RegistrationTests
                     v += 0.8 * Math.Exp(-((x - s.X) ^ 2 + (y - s.Y) ^ 2) / 8.0)
                 Next
                 If hot IsNot Nothing AndAlso hot.Contains(New Point(x, y)) Then v = 1
+                If cal IsNot Nothing Then v = cal(x, y, v)
                 For p = 0 To 2
                     img.Data(img.IndexOf(x, y, p)) = CSng(v)
                 Next
@@ -198,6 +200,31 @@ Public Class RegistrationTests
         Assert.Equal("Imagen promedio", Viewer.Text)
         For Each s In Stars
             Assert.InRange(Px(Viewer.RGBImage, CInt(s.X), CInt(s.Y)), 0.75F, 0.95F)
+        Next
+    End Sub
+    ''' <summary>
+    ''' Lights = scene * F + D with a dark D (no exposure times) and a flat 0.8 F: the stack of the
+    ''' calibrated lights is the scene times the mean of F.
+    ''' </summary>
+    <Fact>
+    Public Sub DarkIsSubtractedAndNormalisedFlatDivided()
+        Dim F = Function(y As Double) 1 - 0.005 * y, D = Function(x As Integer) 0.02 + 0.001 * x
+        Dim light = Function(x As Integer, y As Integer, v As Double) v * F(y) + D(x)
+        AddFiles("cmdAddImages", Frame("a.tif", 0, 0, cal:=light), Frame("b.tif", 0, 0, seed:=2, cal:=light))
+        Dim tabs = M(Of TabControl)(Reg, "Pestañas")
+        tabs.SelectedTab = M(Of TabPage)(Reg, "tabDark")
+        AddFiles("cmdDark", Frame("dark.tif", 0, 0, cal:=Function(x, y, v) D(x)))
+        tabs.SelectedTab = M(Of TabPage)(Reg, "tabFlat")
+        AddFiles("cmdFlat", Frame("flat.tif", 0, 0, cal:=Function(x, y, v) 0.8 * F(y)))
+        Assert.Equal("Master Flat", Viewer.Text)
+        tabs.SelectedTab = M(Of TabPage)(Reg, "tabImages")
+        Calibrate(64, 64)
+        Dim meanF = CSng(F(63.5))
+        For Each s In Stars
+            Assert.InRange(Px(Viewer.RGBImage, CInt(s.X), CInt(s.Y)), 0.9F * meanF - 0.02F, 0.9F * meanF + 0.02F)
+        Next
+        For Each p In {New Point(120, 10), New Point(10, 120)}
+            Assert.InRange(Px(Viewer.RGBImage, p.X, p.Y), 0.1F * meanF - 0.02F, 0.1F * meanF + 0.02F)
         Next
     End Sub
 End Class
