@@ -68,6 +68,9 @@ Public Class RegistrationTests
     ''' <summary>Picks files through the list's add button, as the user does.</summary>
     Private Sub AddFiles(button As String, ParamArray files() As String)
         Pending = files
+        ' The dialog opens on the folder of its FileName, here an empty one: Mono's file view makes
+        ' thumbnails of the images of the folder it shows on a thread that can deadlock with Open.
+        M(Of OpenFileDialog)(Reg, "OpenFileDialog1").FileName = Path.Combine(Directory.CreateDirectory(Path.Combine(Dir, "pick")).FullName, "x")
         M(Of Button)(Reg, button).PerformClick()
         Application.DoEvents()
     End Sub
