@@ -9,6 +9,10 @@ Imports System.Linq
 ''' </summary>
 Public Module Program
     Public Function StartMain() As MainForm
+        ' Mono's file dialogs open in the folder they used last (kept in ~/.mono/mwf_config), which
+        ' may be gone or full of images: start them in an empty one.
+        Dim cfg = GetType(Form).Assembly.GetType("System.Windows.Forms.MWFConfig")
+        cfg.GetMethod("SetValue").Invoke(Nothing, {"FileDialog", "LastFolder", IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "ccdcat_dialogs")).FullName})
         Dim frm As New MainForm
         frm.Show()
         Application.DoEvents()

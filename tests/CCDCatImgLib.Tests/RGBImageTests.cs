@@ -13,12 +13,17 @@ public class RGBImageTests
     [Fact]
     public void TiffSavedForStackingReadsBackEqual()
     {
-        var img = new RGBImage(4, 3, 3);
-        for (int i = 0; i < img.Data.Length; i++) img.Data[i] = (i * 7 % 256) / 255f;
-        string path = Path.Combine(Path.GetTempPath(), "ccdcat_out0.tif");
-        img.Save(path, FreeImageAPI.FIF.FIF_TIFF, 0);
-        var back = new RGBImage().FromFile(path);
-        Assert.Equal(img.Data, back.Data);
+        // Calibrated frames hold values outside 0..1, and grey frames one plane.
+        foreach (int planes in new[] { 3, 1 })
+        {
+            var img = new RGBImage(4, 3, planes);
+            for (int i = 0; i < img.Data.Length; i++) img.Data[i] = i * 0.137f - 0.5f;
+            string path = Path.Combine(Path.GetTempPath(), "ccdcat_out0.tif");
+            img.Save(path, FreeImageAPI.FIF.FIF_TIFF, 0);
+            var back = new RGBImage().FromFile(path);
+            Assert.Equal(planes, back.ColorPlanes);
+            Assert.Equal(img.Data, back.Data);
+        }
     }
 
     [Fact]
