@@ -3,6 +3,7 @@ using System.Drawing;
 using System.Drawing.Imaging;
 using System.IO;
 using System.Windows.Forms;
+using BitMiracle.LibTiff.Classic;
 
 namespace CCDCatImgLib
 {
@@ -97,6 +98,11 @@ namespace CCDCatImgLib
 			{
 				string ext = Path.GetExtension(path).ToLower();
 				if (ext == ".fit" || ext == ".fits" || ext == ".fts") return FromFits(path);
+				if (ext == ".tif" || ext == ".tiff")
+				{
+					RGBImage img = FromFloatTiff(path);
+					if (img != null) return img;
+				}
 				using (Bitmap src = new Bitmap(path))
 					return FromBitmap(src);
 			}
@@ -203,10 +209,54 @@ namespace CCDCatImgLib
 			}
 		}
 
+		/// <summary>
+		/// Writes the image as TIFF with 32-bit float samples (red first), so that the values and
+		/// the number of planes read back as they were.
+		/// </summary>
 		public void Save(string path, FreeImageAPI.FIF format, int flags)
 		{
-			using (Bitmap bmp = ToBitmap())
-				bmp.Save(path, format == FreeImageAPI.FIF.FIF_TIFF ? ImageFormat.Tiff : ImageFormat.Bmp);
+			using (Tiff tif = Tiff.Open(path, "w"))
+			{
+				if (tif == null) throw new IOException("No se puede escribir " + path);
+				tif.SetField(TiffTag.IMAGEWIDTH, width);
+				tif.SetField(TiffTag.IMAGELENGTH, height);
+				tif.SetField(TiffTag.SAMPLESPERPIXEL, colorplanes);
+				tif.SetField(TiffTag.BITSPERSAMPLE, 32);
+				tif.SetField(TiffTag.SAMPLEFORMAT, SampleFormat.IEEEFP);
+				tif.SetField(TiffTag.PHOTOMETRIC, colorplanes == 1 ? Photometric.MINISBLACK : Photometric.RGB);
+				tif.SetField(TiffTag.PLANARCONFIG, PlanarConfig.CONTIG);
+				tif.SetField(TiffTag.ROWSPERSTRIP, height);
+				byte[] row = new byte[Stride * 4];
+				for (int y = 0; y < height; y++)
+				{
+					for (int x = 0; x < width; x++)
+						for (int c = 0; c < colorplanes; c++)
+							Buffer.BlockCopy(data, IndexOf(x, y, colorplanes - 1 - c) * 4, row, (x * colorplanes + c) * 4, 4);
+					tif.WriteScanline(row, y);
+				}
+			}
+		}
+
+		/// <summary>A TIFF of 32-bit float samples as Save writes it, or null for any other file.</summary>
+		private static RGBImage FromFloatTiff(string path)
+		{
+			using (Tiff tif = Tiff.Open(path, "r"))
+			{
+				if (tif == null || tif.GetField(TiffTag.SAMPLEFORMAT) == null ||
+					tif.GetField(TiffTag.SAMPLEFORMAT)[0].ToInt() != (int)SampleFormat.IEEEFP) return null;
+				int planes = tif.GetField(TiffTag.SAMPLESPERPIXEL)[0].ToInt();
+				RGBImage img = new RGBImage(tif.GetField(TiffTag.IMAGEWIDTH)[0].ToInt(), tif.GetField(TiffTag.IMAGELENGTH)[0].ToInt(), planes);
+				img.depth = 32;
+				byte[] row = new byte[img.Stride * 4];
+				for (int y = 0; y < img.height; y++)
+				{
+					tif.ReadScanline(row, y);
+					for (int x = 0; x < img.width; x++)
+						for (int c = 0; c < planes; c++)
+							Buffer.BlockCopy(row, (x * planes + c) * 4, img.data, img.IndexOf(x, y, planes - 1 - c) * 4, 4);
+				}
+				return img;
+			}
 		}
 
 		/// <summary>Stretches each plane from its min..max to 0..1.</summary>
