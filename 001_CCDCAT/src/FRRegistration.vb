@@ -479,7 +479,7 @@ Public Class FRRegistration
             PendBASE = h.Pendiente
             ' The rotation is the difference between the star-line angles of this frame and the
             ' base frame, converted to degrees below for DrawImage.
-            Ang = Math.Atan(ROrig.Pendiente) - Math.Atan(PendBASE)
+            Ang = Math.Atan(PendBASE) - Math.Atan(ROrig.Pendiente)
             While Ang > Pi2
                 Ang = Ang - Pi2
             End While

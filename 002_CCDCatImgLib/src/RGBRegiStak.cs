@@ -73,11 +73,12 @@ namespace CCDCatImgLib
 		/// </summary>
 		public void DrawImage(RGBImage src, double angle, FloatPoint[] srcStars, FloatPoint[] dstStars)
 		{
-			Filters.Rotate rotate = new Filters.Rotate((float)-angle, Filters.InterpolationMethod.Bilinear, true);
+			Filters.Rotate rotate = new Filters.Rotate((float)angle, Filters.InterpolationMethod.Bilinear, true);
 			RGBImage rot = rotate.Apply(src);
-			// Rotate(-angle) maps a point s to c + R(angle)(s - c), c being the centre of the pixel grid; y points down, so
-			// R(angle) turns the frame's star line (slope angle a) to a + angle, as FRRegistration.vb wants.
-			double a = angle * Math.PI / 180, cx = (src.Width - 1) / 2.0, cy = (src.Height - 1) / 2.0;
+			// Rotate(angle) maps a point s to c + R(-angle)(s - c), c being the centre of the pixel grid; y
+			// points down, so the frame's star line (slope angle a) turns to a - angle: FRRegistration.vb
+			// passes the frame's angle less the reference's.
+			double a = -angle * Math.PI / 180, cx = (src.Width - 1) / 2.0, cy = (src.Height - 1) / 2.0;
 			double sx = (srcStars[0].X + srcStars[1].X) / 2 - cx, sy = (srcStars[0].Y + srcStars[1].Y) / 2 - cy;
 			double rx = cx + Math.Cos(a) * sx - Math.Sin(a) * sy, ry = cy + Math.Sin(a) * sx + Math.Cos(a) * sy;
 			double dx = (dstStars[0].X + dstStars[1].X) / 2 - rx, dy = (dstStars[0].Y + dstStars[1].Y) / 2 - ry;

@@ -96,7 +96,7 @@ public class StackingTests
         var srcStars = new[] { new FloatPoint((float)s[0], (float)s[1]), new FloatPoint((float)s[2], (float)s[3]) };
         var refStars = new[] { new FloatPoint((float)r[0], (float)r[1]), new FloatPoint((float)r[2], (float)r[3]) };
         // Angle as FRRegistration.vb computes it from the star-line slopes.
-        double ang = (Math.Atan((r[3] - r[1]) / (r[2] - r[0])) - Math.Atan((s[3] - s[1]) / (s[2] - s[0]))) * 180 / Math.PI;
+        double ang = (Math.Atan((s[3] - s[1]) / (s[2] - s[0])) - Math.Atan((r[3] - r[1]) / (r[2] - r[0]))) * 180 / Math.PI;
         var dst = new RGBRegiStak(64, 64, 1);
         dst.DrawImage(src, ang, srcStars, refStars);
         for (int i = 0; i < 4; i += 2)
