@@ -25,37 +25,15 @@ namespace NetImgLib.Filters
             {
                 return crop;
             }
-            RealRGBImage res = new RealRGBImage().FromBitmap(crop);
-            RealRGBImage rf = new RealRGBImage().FromBitmap(blur);
-            float[][,] dst = { res.DataB, res.DataG, res.DataR };
-            float[][,] refs = { rf.DataB, rf.DataG, rf.DataR };
-            for (int p = 0; p < 3; p++)
+            RealRGBImage res = BlurCombine.Apply(crop, blur, channel, bCopy, (fImgSrc, fref) =>
             {
-                bool apply = (((int)channel >> p) & 1) != 0;
-                for (int y = 0; y < res.Height; y++)
+                float fimg = (fImgSrc + Math.Abs(fImgSrc - fref) - 1) * porcentClean + fImgSrc * porcentIClean;
+                if (inv)
                 {
-                    for (int x = 0; x < res.Width; x++)
-                    {
-                        float fImgSrc = dst[p][y, x];
-                        float fref = refs[p][y, x];
-                        if (!apply)
-                        {
-                            dst[p][y, x] = bCopy ? fImgSrc : 0f;
-                            continue;
-                        }
-                        float fimg = (fImgSrc + Math.Abs(fImgSrc - fref) - 1) * porcentClean + fImgSrc * porcentIClean;
-                        if (inv)
-                        {
-                            fimg = Math.Min(1, fimg + fref) * porcentRestore + fImgSrc * porcentIRestore;
-                        }
-                        else
-                        {
-                            fimg = Math.Min(1, fimg + fref) * porcentRestore + fimg * porcentIRestore;
-                        }
-                        dst[p][y, x] = fimg;
-                    }
+                    return Math.Min(1, fimg + fref) * porcentRestore + fImgSrc * porcentIRestore;
                 }
-            }
+                return Math.Min(1, fimg + fref) * porcentRestore + fimg * porcentIRestore;
+            });
             return res.ToBitmap();
         }
     }

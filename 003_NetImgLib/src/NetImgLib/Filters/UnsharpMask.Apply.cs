@@ -20,29 +20,8 @@ namespace NetImgLib.Filters
             {
                 return null;
             }
-            RealRGBImage res = new RealRGBImage().FromBitmap(crop);
-            RealRGBImage rf = new RealRGBImage().FromBitmap(blur);
-            float[][,] dst = { res.DataB, res.DataG, res.DataR };
-            float[][,] refs = { rf.DataB, rf.DataG, rf.DataR };
-            for (int p = 0; p < 3; p++)
-            {
-                bool apply = (((int)channel >> p) & 1) != 0;
-                for (int y = 0; y < res.Height; y++)
-                {
-                    for (int x = 0; x < res.Width; x++)
-                    {
-                        float val = dst[p][y, x];
-                        if (apply)
-                        {
-                            dst[p][y, x] = Math.Max(0, Math.Min(1, (depth + 1f) * val - depth * refs[p][y, x]));
-                        }
-                        else if (!bCopy)
-                        {
-                            dst[p][y, x] = 0f;
-                        }
-                    }
-                }
-            }
+            RealRGBImage res = BlurCombine.Apply(crop, blur, channel, bCopy,
+                (val, fref) => Math.Max(0, Math.Min(1, (depth + 1f) * val - depth * fref)));
             return res.ToBitmap();
         }
 	}

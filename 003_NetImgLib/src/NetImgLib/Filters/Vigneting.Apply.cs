@@ -32,30 +32,8 @@ namespace NetImgLib.Filters
             {
                 return Divide(crop, blur);
             }
-            RealRGBImage res = new RealRGBImage().FromBitmap(crop);
-            RealRGBImage rf = new RealRGBImage().FromBitmap(blur);
-            float[][,] dst = { res.DataB, res.DataG, res.DataR };
-            float[][,] refs = { rf.DataB, rf.DataG, rf.DataR };
-            for (int p = 0; p < 3; p++)
-            {
-                bool apply = (((int)channel >> p) & 1) != 0;
-                for (int y = 0; y < res.Height; y++)
-                {
-                    for (int x = 0; x < res.Width; x++)
-                    {
-                        float valor = dst[p][y, x];
-                        if (apply)
-                        {
-                            valor = (valor - refs[p][y, x]) * porcentDiff + valor * porcentIDiff;
-                            dst[p][y, x] = Math.Max(0, Math.Min(valor, 1));
-                        }
-                        else if (!bCopy)
-                        {
-                            dst[p][y, x] = 0f;
-                        }
-                    }
-                }
-            }
+            RealRGBImage res = BlurCombine.Apply(crop, blur, channel, bCopy,
+                (valor, fref) => Math.Max(0, Math.Min((valor - fref) * porcentDiff + valor * porcentIDiff, 1)));
             Bitmap fin = res.ToBitmap();
             if (applygamma && gammafactor != 1.0f)
             {
