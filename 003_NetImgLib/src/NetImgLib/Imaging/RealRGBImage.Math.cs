@@ -47,61 +47,53 @@ namespace NetImgLib.Imaging
 
 		public void Divide(float r, float g, float b)
 		{
-			for (int y = 0; y < height; y++)
-				for (int x = 0; x < width; x++)
-				{
-					dataR[y, x] /= r;
-					if (!greyImage) { dataG[y, x] /= g; dataB[y, x] /= b; }
-				}
+			Each(r, g, b, (v, k) => v / k);
 		}
 
 		public void Substract(float r, float g, float b)
 		{
-			for (int y = 0; y < height; y++)
-				for (int x = 0; x < width; x++)
-				{
-					dataR[y, x] -= r;
-					if (!greyImage) { dataG[y, x] -= g; dataB[y, x] -= b; }
-				}
+			Each(r, g, b, (v, k) => v - k);
 		}
 
 		public void Multiply(float r, float g, float b)
 		{
-			for (int y = 0; y < height; y++)
-				for (int x = 0; x < width; x++)
-				{
-					dataR[y, x] *= r;
-					if (!greyImage) { dataG[y, x] *= g; dataB[y, x] *= b; }
-				}
+			Each(r, g, b, (v, k) => v * k);
 		}
 
 		public void Substract(RealRGBImage im)
 		{
-			for (int y = 0; y < height; y++)
-				for (int x = 0; x < width; x++)
-				{
-					dataR[y, x] -= im.dataR[y, x];
-					if (!greyImage) { dataG[y, x] -= im.dataG[y, x]; dataB[y, x] -= im.dataB[y, x]; }
-				}
+			Each(im, (v, w) => v - w);
 		}
 
 		public void AddRealRGBImage(RealRGBImage im)
 		{
-			for (int y = 0; y < height; y++)
-				for (int x = 0; x < width; x++)
-				{
-					dataR[y, x] += im.dataR[y, x];
-					if (!greyImage) { dataG[y, x] += im.dataG[y, x]; dataB[y, x] += im.dataB[y, x]; }
-				}
+			Each(im, (v, w) => v + w);
 		}
 
 		public void DivideRealRGBImage(RealRGBImage im)
 		{
+			Each(im, (v, w) => v / w);
+		}
+
+		// op(value, k) on each pixel, with k = r, g, b for the three channels (R only for grey images).
+		private void Each(float r, float g, float b, Func<float, float, float> op)
+		{
 			for (int y = 0; y < height; y++)
 				for (int x = 0; x < width; x++)
 				{
-					dataR[y, x] /= im.dataR[y, x];
-					if (!greyImage) { dataG[y, x] /= im.dataG[y, x]; dataB[y, x] /= im.dataB[y, x]; }
+					dataR[y, x] = op(dataR[y, x], r);
+					if (!greyImage) { dataG[y, x] = op(dataG[y, x], g); dataB[y, x] = op(dataB[y, x], b); }
+				}
+		}
+
+		// op(value, other) with the same pixel of im (R only for grey images).
+		private void Each(RealRGBImage im, Func<float, float, float> op)
+		{
+			for (int y = 0; y < height; y++)
+				for (int x = 0; x < width; x++)
+				{
+					dataR[y, x] = op(dataR[y, x], im.dataR[y, x]);
+					if (!greyImage) { dataG[y, x] = op(dataG[y, x], im.dataG[y, x]); dataB[y, x] = op(dataB[y, x], im.dataB[y, x]); }
 				}
 		}
 	}
