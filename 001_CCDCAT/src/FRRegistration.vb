@@ -203,7 +203,7 @@ Public Class FRRegistration
             ' The saved frames go in an out folder derived from the base frame's path.
             ' tmpLocalPath is kept in a field because SigmaClipping and later cut-off changes read
             ' from it.
-            tmpLocalPath = ExtractPath(lstImage.Items(idxSel).SubItems(1).Text) & "out\"
+            tmpLocalPath = ExtractPath(lstImage.Items(idxSel).SubItems(1).Text) & "out" & System.IO.Path.DirectorySeparatorChar
             If Not System.IO.Directory.Exists(tmpLocalPath) Then
                 System.IO.Directory.CreateDirectory(tmpLocalPath)
             End If
@@ -389,7 +389,7 @@ Public Class FRRegistration
 
         bAdd = chkSaveCalImages.Checked
         If bAdd = True Or chkSigmaReject.Checked = True Then
-            tmpLocalPath = ExtractPath(lstImage.Items(iDFrame).SubItems(1).Text) & "out\"
+            tmpLocalPath = ExtractPath(lstImage.Items(iDFrame).SubItems(1).Text) & "out" & System.IO.Path.DirectorySeparatorChar
             If Not System.IO.Directory.Exists(tmpLocalPath) Then
                 System.IO.Directory.CreateDirectory(tmpLocalPath)
             End If

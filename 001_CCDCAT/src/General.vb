@@ -21,9 +21,9 @@ Module General
 
     End Function
     Public Function ExtractPath(ByVal strPath As String) As String
-        ' The trailing backslash is kept, so "C:\img\a.fit" gives "C:\img\". With no backslash the
-        ' result is empty.
-        ExtractPath = strPath.Substring(0, strPath.LastIndexOf("\") + 1)
+        ' The trailing separator is kept, so "C:\img\a.fit" gives "C:\img\" and "/img/a.fit" gives
+        ' "/img/". With no separator the result is empty.
+        ExtractPath = strPath.Substring(0, strPath.LastIndexOfAny("\/".ToCharArray()) + 1)
     End Function
 
 #Region "FORMATEO DE CORDENADAS"

@@ -13,16 +13,12 @@ Public Class RegistrationTests
     Implements IDisposable
 
     Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "ccdreg" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly OldDir As String = Environment.CurrentDirectory
     Private ReadOnly Tmr As New Timer With {.Interval = 30}
     Private Main As MainForm, Reg As FRRegistration, Pending As String()
     Shared ReadOnly Stars As PointF() = {New PointF(40, 44), New PointF(86, 38), New PointF(60, 84), New PointF(92, 90)}
 
     Public Sub New()
         Directory.CreateDirectory(Dir)
-        ' FRRegistration saves OUT{n}.TIF under ExtractPath(frame) & "out\", which is "out\" in the
-        ' working folder when the path has no backslash.
-        Environment.CurrentDirectory = Dir
         AddHandler Tmr.Tick, AddressOf Answer
         Tmr.Start()
         Main = StartMain()
@@ -34,7 +30,6 @@ Public Class RegistrationTests
         Tmr.Stop()
         Reg.Close()
         Main.Close()
-        Environment.CurrentDirectory = OldDir
         Directory.Delete(Dir, True)
     End Sub
 
@@ -156,7 +151,7 @@ Public Class RegistrationTests
         Calibrate(64, 64)
         Dim mean = 0.1F + 0.9F / 4
         Assert.InRange(Px(Viewer.RGBImage, 20, 100), mean - 0.01F, mean + 0.01F)
-        Assert.True(File.Exists(Path.Combine(Dir, "out\OUT3.TIF")))
+        Assert.True(File.Exists(Path.Combine(Dir, "out", "OUT3.TIF")))
         M(Of NumericUpDown)(Reg, "TSigmaCutOff").Value = 1.5D
         Application.DoEvents()
         Assert.Equal("Imagen promedio", Viewer.Text)
