@@ -1415,6 +1415,7 @@ Public Class FRRegistration
 
 
             BuildDark()
+            CalibChanges = True
         End If
 
     End Sub

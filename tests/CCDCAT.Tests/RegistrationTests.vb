@@ -225,4 +225,18 @@ Public Class RegistrationTests
             Assert.InRange(Px(Viewer.RGBImage, p.X, p.Y), 0.1F * meanF - 0.02F, 0.1F * meanF + 0.02F)
         Next
     End Sub
+
+    ''' <summary>A dark taken off the list is no longer subtracted from the next stack.</summary>
+    <Fact>
+    Public Sub RemovedDarkIsNoLongerSubtracted()
+        AddFiles("cmdAddImages", Frame("a.tif", 0, 0, cal:=Function(x, y, v) v + 0.15), Frame("b.tif", 0, 0, seed:=2, cal:=Function(x, y, v) v + 0.15))
+        M(Of TabControl)(Reg, "Pestañas").SelectedTab = M(Of TabPage)(Reg, "tabDark")
+        AddFiles("cmdDark", Frame("dark.tif", 0, 0, cal:=Function(x, y, v) 0.15))
+        Calibrate(64, 64)
+        Assert.InRange(Px(Viewer.RGBImage, 120, 10), 0.09F, 0.11F)
+        M(Of ListView)(Reg, "lstDark").Items(0).Selected = True
+        M(Of Button)(Reg, "cmdDelDark").PerformClick()
+        Calibrate(64, 64)
+        Assert.InRange(Px(Viewer.RGBImage, 120, 10), 0.24F, 0.26F)
+    End Sub
 End Class
