@@ -400,11 +400,6 @@ Public Class FRRegistration
 
         ComposeImage(ImgBase, True)
         bSaved = False
-        If bAdd = True Or chkSigmaReject.Checked = True Then
-
-            ImgBase.Save(tmpLocalPath & "OUT0.TIF", FreeImageAPI.FIF.FIF_TIFF, 0)
-            bSaved = True
-        End If
 
         Dim w, h1 As Integer
 
@@ -446,6 +441,12 @@ Public Class FRRegistration
         ImgStk = New CCDCatImgLib.RGBRegiStak(w, h1, ImgBase.ColorPlanes)
 
         ImgStk.DrawImage(ImgBase, New Point(despX, despY))
+        ' OUT0 is the base frame on the canvas, the size of the frames that follow.
+        If bAdd = True Or chkSigmaReject.Checked = True Then
+
+            ImgStk.Save(tmpLocalPath & "OUT0.TIF", FreeImageAPI.FIF.FIF_TIFF, 0)
+            bSaved = True
+        End If
         If Not m_ImageFrm.img.Image Is Nothing Then m_ImageFrm.img.Image.Dispose()
         m_ImageFrm.img.Image = ImgStk.ToBitmap
         m_ImageFrm.img.Refresh()

@@ -186,18 +186,21 @@ Public Class RegistrationTests
 
     ''' <summary>
     ''' Automatic two stars: one click on each reference star of the base frame; the other frame's
-    ''' stars are found through the correlation shift and ordered left to right.
+    ''' stars are found through the correlation shift and ordered left to right. Double size puts
+    ''' the frames in the middle of a canvas twice as wide and high.
     ''' </summary>
     <Fact>
-    Public Sub AutomaticTwoStarAlignmentPutsARotatedFrameOnTheReference()
+    Public Sub AutomaticTwoStarAlignmentPutsARotatedFrameOnTheReferenceOfADoubleSizeCanvas()
         AddFiles("cmdAddImages", Frame("a.tif", 0, 0), Frame("b.tif", -2, 3, -6, seed:=2))
         M(Of ComboBox)(Reg, "slcMethod").SelectedIndex = 0
+        M(Of CheckBox)(Reg, "optDoubleSize").Checked = True
         Calibrate(Stars(3).X, Stars(3).Y)
         Assert.Equal("a.tif", Viewer.Text)
         ClickViewer(Stars(0).X, Stars(0).Y)
         Assert.Equal("Imagen promedio", Viewer.Text)
+        Assert.Equal(256, Viewer.RGBImage.Width)
         For Each s In Stars
-            Assert.InRange(Px(Viewer.RGBImage, CInt(s.X), CInt(s.Y)), 0.75F, 0.95F)
+            Assert.InRange(Px(Viewer.RGBImage, CInt(s.X) + 64, CInt(s.Y) + 64), 0.75F, 0.95F)
         Next
     End Sub
     ''' <summary>
