@@ -799,6 +799,7 @@ Public Class FRRegistration
                 Else
                     auxFlatMas = New CCDCatImgLib.RGBRegiStak
                     auxFlatMas.FROMRGBImage(CType(Me.imgMasterFlat.Clone, CCDCatImgLib.RGBImage))
+                    If Not Me.imgMasterDarkFlat Is Nothing Then auxFlatMas.Sub(Me.imgMasterDarkFlat)
                     auxFlatMas.Normalize()
                     Me.imgDivisor = auxFlatMas
                 End If

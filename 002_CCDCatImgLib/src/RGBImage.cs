@@ -162,7 +162,6 @@ namespace CCDCatImgLib
 				int bytes = Math.Abs(bitpix) / 8;
 				RGBImage img = new RGBImage(w, h, planes);
 				double[] v = new double[w * h * planes];
-				double max = 0;
 				for (int i = 0; i < v.Length; i++)
 				{
 					byte[] b = r.ReadBytes(bytes);
@@ -179,10 +178,10 @@ namespace CCDCatImgLib
 						default: throw new InvalidDataException("BITPIX " + bitpix + " no soportado");
 					}
 					v[i] = bzero + bscale * raw;
-					max = Math.Max(max, v[i]);
 				}
-				// Integers are scaled by the range of their type, floats by their maximum when above 1.
-				double scale = bitpix > 0 ? Math.Pow(2, bitpix) - 1 : Math.Max(max, 1);
+				// Integers are scaled by the range of their type; floats keep their values, so that every
+				// frame of a night has the same scale.
+				double scale = bitpix > 0 ? Math.Pow(2, bitpix) - 1 : 1;
 				if (bitpix > 8 && bzero == 0) scale = Math.Pow(2, bitpix - 1) - 1;
 				img.depth = Math.Abs(bitpix);
 				// FITS planes are red, green, blue and rows run from the bottom up.

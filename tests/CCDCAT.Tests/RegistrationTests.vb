@@ -95,7 +95,7 @@ Public Class RegistrationTests
     ''' <summary>
     ''' Saves a 128x128 grey frame: background 0.1 with noise, Gaussian stars of peak 0.8 at Stars
     ''' turned by deg about the centre and moved by (dx, dy); hot pixels as given; cal(x, y, v) makes
-    ''' the value written.
+    ''' the value written. A .fit name gives a float FITS (BITPIX -32, rows bottom up).
     ''' </summary>
     Private Function Frame(name As String, dx As Single, dy As Single, Optional deg As Double = 0, Optional seed As Integer = 1, Optional hot As Point() = Nothing, Optional cal As Func(Of Integer, Integer, Double, Double) = Nothing) As String
         Dim img As New RGBImage(128, 128, 3), rnd As New Random(seed)
@@ -114,7 +114,13 @@ Public Class RegistrationTests
             Next
         Next
         Dim file = Path.Combine(Dir, name)
-        img.Save(file, FreeImageAPI.FIF.FIF_TIFF, 0)
+        If name.EndsWith(".fit") Then
+            Dim head = String.Concat({"SIMPLE", "BITPIX", "NAXIS", "NAXIS1", "NAXIS2"}.Zip({"T", "-32", "2", "128", "128"}, Function(k, v) String.Format("{0,-8}= {1,20}", k, v).PadRight(80))) & "END".PadRight(80)
+            Dim data = Enumerable.Range(0, 128 * 128).SelectMany(Function(i) BitConverter.GetBytes(Px(img, i Mod 128, 127 - i \ 128)).Reverse())
+            IO.File.WriteAllBytes(file, Text.Encoding.ASCII.GetBytes(head.PadRight(2880)).Concat(data).ToArray())
+        Else
+            img.Save(file, FreeImageAPI.FIF.FIF_TIFF, 0)
+        End If
         Return file
     End Function
 
@@ -204,28 +210,32 @@ Public Class RegistrationTests
         Next
     End Sub
     ''' <summary>
-    ''' Lights = scene * F + D with a dark D (no exposure times) and a flat 0.8 F: the stack of the
-    ''' calibrated lights is the scene times the mean of F.
+    ''' Float FITS frames in K counts a unit: lights = (scene * F + D) K with a dark D K (no exposure
+    ''' times), a flat (0.8 F + 0.5) K and its dark-flat 0.5 K: the stack of the calibrated lights is
+    ''' the scene times the mean of F, in counts.
     ''' </summary>
     <Fact>
-    Public Sub DarkIsSubtractedAndNormalisedFlatDivided()
+    Public Sub DarkIsSubtractedAndNormalisedFlatLessDarkFlatDivided()
+        Const K = 1000.0F
         Dim F = Function(y As Double) 1 - 0.005 * y, D = Function(x As Integer) 0.02 + 0.001 * x
-        Dim light = Function(x As Integer, y As Integer, v As Double) v * F(y) + D(x)
-        AddFiles("cmdAddImages", Frame("a.tif", 0, 0, cal:=light), Frame("b.tif", 0, 0, seed:=2, cal:=light))
+        Dim light = Function(x As Integer, y As Integer, v As Double) (v * F(y) + D(x)) * K
+        AddFiles("cmdAddImages", Frame("a.fit", 0, 0, cal:=light), Frame("b.fit", 0, 0, seed:=2, cal:=light))
         Dim tabs = M(Of TabControl)(Reg, "Pestañas")
         tabs.SelectedTab = M(Of TabPage)(Reg, "tabDark")
-        AddFiles("cmdDark", Frame("dark.tif", 0, 0, cal:=Function(x, y, v) D(x)))
+        AddFiles("cmdDark", Frame("dark.fit", 0, 0, cal:=Function(x, y, v) D(x) * K))
+        tabs.SelectedTab = M(Of TabPage)(Reg, "tabDarkFlat")
+        AddFiles("cmdAddDarkFlat", Frame("darkflat.fit", 0, 0, cal:=Function(x, y, v) 0.5 * K))
         tabs.SelectedTab = M(Of TabPage)(Reg, "tabFlat")
-        AddFiles("cmdFlat", Frame("flat.tif", 0, 0, cal:=Function(x, y, v) 0.8 * F(y)))
+        AddFiles("cmdFlat", Frame("flat.fit", 0, 0, cal:=Function(x, y, v) (0.8 * F(y) + 0.5) * K))
         Assert.Equal("Master Flat", Viewer.Text)
         tabs.SelectedTab = M(Of TabPage)(Reg, "tabImages")
         Calibrate(64, 64)
         Dim meanF = CSng(F(63.5))
         For Each s In Stars
-            Assert.InRange(Px(Viewer.RGBImage, CInt(s.X), CInt(s.Y)), 0.9F * meanF - 0.02F, 0.9F * meanF + 0.02F)
+            Assert.InRange(Px(Viewer.RGBImage, CInt(s.X), CInt(s.Y)), (0.9F * meanF - 0.02F) * K, (0.9F * meanF + 0.02F) * K)
         Next
         For Each p In {New Point(120, 10), New Point(10, 120)}
-            Assert.InRange(Px(Viewer.RGBImage, p.X, p.Y), 0.1F * meanF - 0.02F, 0.1F * meanF + 0.02F)
+            Assert.InRange(Px(Viewer.RGBImage, p.X, p.Y), (0.1F * meanF - 0.01F) * K, (0.1F * meanF + 0.01F) * K)
         Next
     End Sub
 
