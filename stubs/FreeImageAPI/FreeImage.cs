@@ -1,6 +1,6 @@
 // Stand-in for the FreeImage library's .NET wrapper (FreeImageAPI), which no registry here serves.
 // Only the members the program calls: FreeImage.Initialise/DeInitialise and the FIF format enum.
-// The saving itself is done by CCDCatImgLib.RGBImage.Save with System.Drawing.
+// The saving itself is done by CCDCatImgLib.RGBImage.Save with LibTiff.NET.
 namespace FreeImageAPI
 {
     /// <summary>Image file formats; the program only asks for TIFF.</summary>

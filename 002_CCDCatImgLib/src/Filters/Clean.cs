@@ -84,8 +84,8 @@ namespace CCDCatImgLib.Filters
         public Clean()
 		{
 			PixRadious=1;
-			porcentClean = 10;
-			porcentRestore=15;
+			PorcentClean = 10;
+			PorcentRestore = 15;
 			inv=false;
 			minimumsize=19;
 		}

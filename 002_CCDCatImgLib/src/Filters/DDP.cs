@@ -169,16 +169,18 @@ namespace CCDCatImgLib.Filters
 							if (colorenhance) // use Color enhance Gamma Correction
 							{
 								// Red sits at offset 2 and blue at offset 0, matching the RGB
-								// index constants.
-								double value= b+k*(tempImg.Data[pos+2]/(finalImage.Data[pos+crm]+a));
+								// index constants. The three blurred values are read before any is
+								// overwritten.
+								float mr = finalImage.Data[pos+crm], mg = finalImage.Data[pos+cgm], mb = finalImage.Data[pos+cbm];
+								double value= b+k*(tempImg.Data[pos+2]/(mr+a));
 								// For example, with a = 1, b = 0, k = 1, I = 0.6 and M = 0.2, the
 								// result is 0.6 / 1.2 = 0.5.
 								finalImage.Data[pos+2]	=  (float) Math.Max( 0, Math.Min( 1, value ) );
 								
-								value= b+k*(tempImg.Data[pos+1]/(finalImage.Data[pos+cgm]+a));
+								value= b+k*(tempImg.Data[pos+1]/(mg+a));
 								finalImage.Data[pos+1]	=  (float) Math.Max( 0, Math.Min( 1, value ) );
 
-								value= b+k*(tempImg.Data[pos]/(finalImage.Data[pos+cbm]+a));
+								value= b+k*(tempImg.Data[pos]/(mb+a));
 								finalImage.Data[pos]	=  (float) Math.Max( 0, Math.Min( 1, value ) );
 								// pos advances by three only after all three planes of the pixel
 								// are written.

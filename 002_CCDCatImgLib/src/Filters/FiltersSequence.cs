@@ -67,9 +67,9 @@ namespace CCDCatImgLib.Filters
             for (i = 1; i < n; i++)
             {
                 ImgAux = ImgSal;
-                // Every filter gets the same rectangle, but only the first receives the full-size
-                // source. Later filters get images already cut to the rectangle's size.
-                ImgSal = ((IFilter)InnerList[i]).Apply(ImgAux, rect);
+                // Only the first filter gets the rectangle; later filters get the image already
+                // cut to it and take it whole.
+                ImgSal = ((IFilter)InnerList[i]).Apply(ImgAux);
                 ImgAux.Dispose();
             }
             return ImgSal;

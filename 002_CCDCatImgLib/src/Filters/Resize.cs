@@ -162,10 +162,9 @@ using System;
 					{
 						// Y coordinates
 						ty = y * yFactor - 0.5f;
-						// dx holds the vertical fraction here and dy the horizontal one. For ty in
-						// (-1,0) the cast truncates toward zero, giving iy 0 and a negative
-						// fraction.
-						iy = (int)ty;
+						// dx holds the vertical fraction here and dy the horizontal one. Floor keeps
+						// both fractions in [0,1) also for ty in (-1,0), where iy is -1.
+						iy = (int)Math.Floor(ty);
 						dx = (float)(ty - iy);
 
 						// for each pixel
@@ -173,7 +172,7 @@ using System;
 						{
 							// X coordinates
 							tx = x * xFactor - 0.5f;
-							ix = (int)tx;
+							ix = (int)Math.Floor(tx);
 							dy = (float)(tx - ix);
 
 							for(int k=0;k<colorplanes;k++)

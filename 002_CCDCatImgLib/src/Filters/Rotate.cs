@@ -160,10 +160,9 @@ using System;
 							tx = cosA * ofx + sinA * ofy + centerW;
 							ty = -sinA * ofx + cosA * ofy + centerH;
 
-							// The cast truncates toward zero, so tx in (-1,0) gives ix 0 and is
-							// treated as inside.
-							ix = (int)tx;
-							iy = (int)ty;
+							// Floor, so tx in (-1,0) gives ix -1 and takes the fill colour.
+							ix = (int)Math.Floor(tx);
+							iy = (int)Math.Floor(ty);
 							index = iy * stride + ix * colorplanes;
 
 							for(int k=0;k<colorplanes;k++)
@@ -297,8 +296,10 @@ using System;
 							}
 							else // process the point
 							{
-								// No clamp here, so for coordinates in (-1,0) the fractions can be
-								// negative.
+								// Floor keeps the fractions in [0,1) also for coordinates in (-1,0),
+								// whose neighbourhood starts at -1 and repeats the edge pixel.
+								ix = (int)Math.Floor(tx);
+								iy = (int)Math.Floor(ty);
 								dx = (float)(tx - ix);
 								dy = (float)(ty - iy);
 

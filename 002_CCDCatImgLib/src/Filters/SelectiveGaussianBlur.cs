@@ -17,7 +17,7 @@ using System;
 		int bordertype;
 		float borderthreeshold;
 		float borderamount;
-		float porcent,porcentI;
+		float porcent,porcentI = 1;
 		public bool SigmaHi { set { sigmahi = value; } }
 		public bool SigmaLow { set { sigmalow = value; } }
 		public bool CircularWindow { set { circularwindow = value; } }
@@ -29,7 +29,7 @@ using System;
 		public int BorderType { set { bordertype = value; } }
 		/// <summary>
 		/// Amount is a percentage: 25 gives porcent 0.25 and porcentI 0.75. Neither constructor
-		/// sets it, so output equals input until Amount is assigned.
+		/// sets it; porcentI starts at 1, so output equals input until Amount is assigned.
 		/// </summary>
 		public float Amount { set { porcent = value/100f; porcentI = 1.0f-porcent; } }
 bool showmodel;
@@ -166,9 +166,9 @@ public bool Lagrange { set { lagrange = value; } }
 						if ((!borderprotection) || (borderprotection && System.Math.Abs(tmpborder.Data[m]) < borderthreeshold))
 						{
 							float s = sum;
-							// Subtracts the centre's share from the mean. Example: mean 0.5, value
-							// 0.8, 29 samples gives 0.5 - 0.8/29 ≈ 0.472.
-							if (circularwindow) s -= tempvalue / (float)counter;
+							// The mean of the window without the centre. Example: 28 samples of 0.5
+							// and a centre of 0.8 give 0.5.
+							if (circularwindow) s = (sum * counter - tempvalue) / (float)(counter - 1);
 							if (!circularwindow) s = tmpgaussian.Data[m];
 
 							// Low-only replaces dark outliers, high-only replaces bright ones, and

@@ -55,16 +55,16 @@ using System;
 						int row = x - shiftup; int col = y;
 						// Samples outside the image count as 1, which only affects the minimum
 						// when real values exceed 1.
-						if ((row > 0) && (row < wy)) c = img.Data[row * tmpstride + col*tmp.ColorPlanes + p];
+						if ((row >= 0) && (row < wy)) c = img.Data[row * tmpstride + col*tmp.ColorPlanes + p];
 						else c = 1;
 						row = x - shiftdown; col = y;
-						if ((row > 0) && (row < wy)) d = img.Data[row * tmpstride + col*tmp.ColorPlanes + p];
+						if ((row >= 0) && (row < wy)) d = img.Data[row * tmpstride + col*tmp.ColorPlanes + p];
 						else d =1;
 						row = x; col = y-shiftleft;
-						if ((col > 0) && (col < wx)) a = img.Data[row * tmpstride + col*tmp.ColorPlanes + p];
+						if ((col >= 0) && (col < wx)) a = img.Data[row * tmpstride + col*tmp.ColorPlanes + p];
 						else a = 1;
 						row = x; col = y-shiftright;
-						if ((col > 0) && (col < wx)) b = img.Data[row * tmpstride + col*tmp.ColorPlanes + p];
+						if ((col >= 0) && (col < wx)) b = img.Data[row * tmpstride + col*tmp.ColorPlanes + p];
 						else b = 1;
 
 						tmp.Data[index] = Math.Min(a,Math.Min(b,Math.Min(c,d)));

@@ -89,7 +89,7 @@ namespace CCDCatImgLib.Filters
 		{
 			PixRadious=1;
 			channel=ChannelFlag.PlaneAll;
-			porcentDiff=100;
+			Porcent = 100;
 			op=ImgMathOp.Difference;
 			applyminimum=true;
 			minimumsize=19;
@@ -103,7 +103,7 @@ namespace CCDCatImgLib.Filters
         {
             PixRadious = radious;
             this.channel = chann;
-            porcentDiff = porcent;
+            Porcent = porcent;
             this.op = operation;
             applyminimum = true;
             applygamma = true;

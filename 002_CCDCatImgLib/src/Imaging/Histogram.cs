@@ -225,12 +225,12 @@ namespace CCDCatImgLib.Imaging
 			}
 			int hV = 0;
 			int[] oldx = new int[3];
-			// Each channel's polyline starts from the top-left corner (0,0).
+			// Each channel's polyline starts at its own first point.
 			int[] oldy = new int[3];
 			for (int l=0; l< colorplanes; l++)
 			{
 				oldx[l] = 0;
-				oldy[l] = 0;
+				oldy[l] = height - (int)(histSamples[0,l]*height/maxV[l]);
 			}
 			for (int x=0; x< width; x++)
 			{

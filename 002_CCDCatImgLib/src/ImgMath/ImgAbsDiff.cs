@@ -50,12 +50,11 @@ namespace CCDCatImgLib.ImgMath
 		public RGBImage Apply(RGBImage srcImg,Rectangle rect)
 		{
 			int colorplanes = srcImg.ColorPlanes;
-			// Only a source wider than rect is cropped. Otherwise the whole source is read from
-			// its first sample, so rect must then start at the origin.
+			// A source wider or taller than rect is cropped to it; one of rect's size is read whole.
 			RGBImage dstImg;
 			dstImg = new RGBImage(rect.Width,rect.Height,colorplanes);
 			RGBImage cImg;
-			if (srcImg.Width > rect.Width )
+			if (srcImg.Width > rect.Width || srcImg.Height > rect.Height)
 				cImg = (RGBImage)srcImg.Clone(rect);
 			else
 				cImg = (RGBImage)srcImg.Clone();

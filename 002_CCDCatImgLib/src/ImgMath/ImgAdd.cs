@@ -56,9 +56,8 @@ namespace CCDCatImgLib.ImgMath
 			RGBImage dstImg;
 			dstImg = new RGBImage(rect.Width,rect.Height,colorplanes);
 			RGBImage cImg;
-			// Only a source wider than rect is cropped. A narrower or equal one is read whole from
-			// its first sample.
-			if (srcImg.Width > rect.Width )
+			// A source wider or taller than rect is cropped to it; one of rect's size is read whole.
+			if (srcImg.Width > rect.Width || srcImg.Height > rect.Height)
 				cImg = (RGBImage)srcImg.Clone(rect);
 			else
 				cImg = (RGBImage)srcImg.Clone();

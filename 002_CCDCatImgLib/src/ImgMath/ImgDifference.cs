@@ -57,7 +57,7 @@ namespace CCDCatImgLib.ImgMath
 			dstImg = new RGBImage(rect.Width,rect.Height,colorplanes);
 			RGBImage cImg;
 			// por si la imagen tienen distrinto tamaño
-			if (srcImg.Width > rect.Width )
+			if (srcImg.Width > rect.Width || srcImg.Height > rect.Height)
 				cImg = (RGBImage)srcImg.Clone(rect);
 			else
 				cImg = (RGBImage)srcImg.Clone();

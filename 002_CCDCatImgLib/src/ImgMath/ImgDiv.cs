@@ -56,7 +56,7 @@ namespace CCDCatImgLib.ImgMath
 			RGBImage dstImg;
 			dstImg = new RGBImage(rect.Width,rect.Height,colorplanes);
 			RGBImage cImg;
-			if (srcImg.Width > rect.Width )
+			if (srcImg.Width > rect.Width || srcImg.Height > rect.Height)
 				cImg = (RGBImage)srcImg.Clone(rect);
 			else
 				cImg = (RGBImage)srcImg.Clone();
