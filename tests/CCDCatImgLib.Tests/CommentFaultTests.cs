@@ -1,6 +1,8 @@
 using System;
 using System.Drawing;
 using CCDCatImgLib;
+using CCDCatImgLib.Astro;
+using CCDCatImgLib.Astrometry;
 using CCDCatImgLib.Filters;
 using CCDCatImgLib.ImgMath;
 using CCDCatImgLib.Imaging;
@@ -80,5 +82,44 @@ public class CommentFaultTests
         RGBImage bump = Flat(9, 9, 1, 0.5f);
         bump.Data[40] = 0.51f;
         Assert.Equal(0.01f, new Vigneting().Apply(bump).Data[40], 4);
+    }
+
+    [Fact]
+    public void AnglesAndTimesFoldIntoOneTurnAndTwoStarPolarFormsRoundTrip()
+    {
+        // Right ascensions and sidereal times fold into 0..360 and 0..24 (were -90, -10.82, -2.75).
+        double ra = 0, dc = 0, r = 0;
+        new Coordinates().Rect2Esferic(0, -1, 0, ref ra, ref dc, ref r);
+        Assert.Equal(270, ra, 9);
+        var t = new Time();
+        Assert.Equal(13.18, t.SideralTime(10, 4, 1987), 0.01);
+        Assert.Equal(13.18, t.SideralTime(10, 4, 1987, 0), 0.01);
+        Assert.Equal(21.25, t.SideralLocalTime(10, 4, 1987, 19 + 21 / 60.0, -170), 0.01);
+
+        // 1582-10-15 is the first Gregorian day (was 2299170.5).
+        Assert.Equal(2299160.5, t.JulianDay(15, 10, 1582, 0), 6);
+
+        // The two-star drift is star 2's less star 1's, and its inverse gives back the polar
+        // errors (were 0.008727, 0.005236).
+        var pa = new PolarAlign();
+        var t1 = new DateTime(2020, 3, 1, 22, 0, 0);
+        var t2 = new DateTime(2020, 3, 1, 23, 30, 0);
+        double a1 = 0, d1 = 0, a2 = 0, d2 = 0, dra = 0, ddc = 0, alt = 0, az = 0;
+        pa.DeltaARDCFromDeltaAzmAlt(40, -3, 5.5, 10, t1, 0.5, 0.3, ref a1, ref d1);
+        pa.DeltaARDCFromDeltaAzmAlt(40, -3, 9, 30, t2, 0.5, 0.3, ref a2, ref d2);
+        pa.DeltaARDCFromDeltaAzmAlt(40, -3, 5.5, 10, 9, 30, t1, t2, 0.5, 0.3, ref dra, ref ddc);
+        Assert.Equal(a2 - a1, dra, 9);
+        Assert.Equal(d2 - d1, ddc, 9);
+        pa.DeltaAzmAltFromDeltaARDC(40, -3, 5.5, 10, 9, 30, t1, t2, dra, ddc, ref alt, ref az);
+        Assert.Equal(0.5, alt, 9);
+        Assert.Equal(0.3, az, 9);
+
+        // A plate solution west of AR 0 gives 23.95 (was -0.05).
+        var data = new AstrometryData();
+        foreach (var s in new[] { new[] { 0.0, 0 }, new[] { 100.0, 0 }, new[] { 0.0, 200 } })
+            data.KnownStarsData.Rows.Add("s", "c", "k", 0.1 + s[0] / 1000, 20 - s[1] / 100, s[0], s[1]);
+        string msg = null;
+        Assert.True(data.CalcMat(-150, 0, ref ra, ref dc, ref msg));
+        Assert.Equal(23.95, ra, 9);
     }
 }

@@ -257,11 +257,11 @@ namespace CCDCatImgLib.Astro
 			return(gr);
 		}
 		/// <summary>
-		/// Truncation leaves negative inputs negative, e.g. -30 stays -30 and 725 becomes 5.
+		/// Folds into 0 up to 360, e.g. -30 becomes 330 and 725 becomes 5.
 		/// </summary>
 		public double Range360(double n)
 		{
-			return n - ((int) (n/360))*360;
+			return n - Math.Floor(n/360)*360;
 		}
 	}
 
@@ -290,8 +290,8 @@ namespace CCDCatImgLib.Astro
 			if (time < 0) time = time + 24;
 			if (time > 24) time = time - 24;
 
-			// A time of exactly 24 survives the single wrap above and is folded to 0 here.
-			return time - ((int) (time/24))*24;
+			// Folds any time left outside 0 up to 24 after the single wrap above, 24 itself to 0.
+			return time - Math.Floor(time/24)*24;
 
 
 		}
@@ -317,7 +317,7 @@ namespace CCDCatImgLib.Astro
 
 			GMST0h = GMST0h + deltapsi;
 			
-			temp = GMST0h - ((int) (GMST0h/360))*360;
+			temp = GMST0h - Math.Floor(GMST0h/360)*360;
 			
 			return temp/15;
 
@@ -343,7 +343,7 @@ namespace CCDCatImgLib.Astro
 			deltapsi = lambda * Math.Cos(epsilon * C_rads);
 			GMST0h = GMST0h + deltapsi;
 			
-			double temp = GMST0h - ((int) (GMST0h/360))*360;
+			double temp = GMST0h - Math.Floor(GMST0h/360)*360;
 			
 			return temp/15;
 
@@ -381,8 +381,8 @@ namespace CCDCatImgLib.Astro
 	
 		}
 		/// <summary>
-		/// Julian day for a calendar date. Dates through 15 October 1582 use the Julian calendar
-		/// (ga = 0); later dates use the Gregorian correction.
+		/// Julian day for a calendar date. Dates before 15 October 1582 use the Julian calendar
+		/// (ga = 0); from that day on the Gregorian correction applies.
 		/// </summary>
 		public double JulianDay(int day,int month,int year,double hour)
 		{
@@ -403,7 +403,7 @@ namespace CCDCatImgLib.Astro
 				m=m+12;
 			}
 			if (year < 1582 || (year == 1582 && month < 10) || 
-				(year == 1582 && month == 10 && day <= 15))
+				(year == 1582 && month == 10 && day < 15))
 				ga = 0;
 			else
 				ga = 2 - (y)/100 + (y/100)/4;
@@ -601,8 +601,8 @@ namespace CCDCatImgLib.Astro
 
 		}
 		/// <summary>
-		/// Two-star form. The star RAs are converted to radians before LocalHourAngle, which
-		/// expects hours.
+		/// Two-star form: the drift of star 2 less that of star 1. The star RAs stay in hours for
+		/// LocalHourAngle.
 		/// </summary>
 		public void DeltaARDCFromDeltaAzmAlt(
 			double locallat, double locallong,
@@ -616,9 +616,7 @@ namespace CCDCatImgLib.Astro
 
 			double h_s;
 			double h_s1;
-			Star1RA = Star1RA * C_hour2rad;
 			Star1DC = Star1DC * C_rads;
-			Star2RA = Star2RA * C_hour2rad;
 			Star2DC = Star2DC * C_rads;
 			DeltaRA = DeltaRA * C_rads;
 			DeltaDC = DeltaDC * C_rads;
@@ -659,12 +657,8 @@ namespace CCDCatImgLib.Astro
 
 			double h_s;
 			double h_s1;
-			Star1RA = Star1RA * C_hour2rad;
 			Star1DC = Star1DC * C_rads;
-			Star2RA = Star2RA * C_hour2rad;
 			Star2DC = Star2DC * C_rads;
-			DeltaRA = DeltaRA * C_rads;
-			DeltaDC = DeltaDC * C_rads;
 
 			locallat = locallat * C_rads;
 

@@ -110,9 +110,8 @@ namespace CCDCatImgLib.Astrometry
 
 			AR = Results.X * x + Results.Y * y + Results.Z;
 			DC = ResultsY.X * x + ResultsY.Y * y + ResultsY.Z;
-			// Folds AR into one 24 hour turn by truncation; a negative AR stays negative, e.g.
-			// -1.5 remains -1.5 while 25.5 becomes 1.5.
-			AR = AR - ((int)(AR / 24)) * 24;
+			// Folds AR into 0 up to 24 hours, e.g. -1.5 becomes 22.5 and 25.5 becomes 1.5.
+			AR = AR - Math.Floor(AR / 24) * 24;
 			Message = "";
 			return true;
 		}
