@@ -533,19 +533,15 @@ Public Class ImgContainer
         Rezise()
     End Sub
 
-    ''' <summary>
-    ''' The new size is based on the displayed picture box, not the image. For example, a 1000-pixel
-    ''' image shown at 50% is 500 wide, so a scale of 2 yields 1000.
-    ''' </summary>
     Public Sub Rezise()
         If Not _RGBImage Is Nothing Then
             Dim NewSize As Resize
             NewSize = New Resize()
-            NewSize.ImgHeight = img.Height
-            NewSize.ImgWidth = img.Width
+            NewSize.ImgHeight = _RGBImage.Height
+            NewSize.ImgWidth = _RGBImage.Width
             If NewSize.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-                Dim newHeight As Integer = img.Height * NewSize.ScaleHeight
-                Dim newWidth As Integer = img.Width * NewSize.ScaleWidth
+                Dim newHeight As Integer = _RGBImage.Height * NewSize.ScaleHeight
+                Dim newWidth As Integer = _RGBImage.Width * NewSize.ScaleWidth
                 Dim resizer As CCDCatImgLib.Filters.Resize = New CCDCatImgLib.Filters.Resize(newWidth, newHeight)
                 ' The combo index is passed straight through, so its item order must follow the
                 ' filter's method numbering.

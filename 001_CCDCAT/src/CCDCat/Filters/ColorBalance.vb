@@ -74,7 +74,7 @@ Public Class ColorBalance
     Private Sub TRedBalance_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TRedBalance.TextChanged
         Dim value As Double
         If lScrolling = False Then
-            If IsNumeric(TRedBalance.Text) = True AndAlso CDbl(TRedBalance.Text) >= -100 And CDbl(TRedBalance.Text) <= 100 Then
+            If IsNumeric(TRedBalance.Text) = True AndAlso CDbl(TRedBalance.Text) >= -100 AndAlso CDbl(TRedBalance.Text) <= 100 Then
                 value = CDbl(TRedBalance.Text)
                 If value = 0 Then
                     _redBalance = 1
@@ -127,7 +127,7 @@ Public Class ColorBalance
     Private Sub TGreenBalance_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TGreenBalance.TextChanged
         Dim value As Double
         If lScrolling = False Then
-            If IsNumeric(TGreenBalance.Text) = True AndAlso CDbl(TGreenBalance.Text) >= -100 And CDbl(TGreenBalance.Text) <= 100 Then
+            If IsNumeric(TGreenBalance.Text) = True AndAlso CDbl(TGreenBalance.Text) >= -100 AndAlso CDbl(TGreenBalance.Text) <= 100 Then
                 value = CDbl(TGreenBalance.Text)
                 If value = 0 Then
                     _greenBalance = 1
@@ -172,7 +172,7 @@ Public Class ColorBalance
     Private Sub TBlueBalance_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TBlueBalance.TextChanged
         Dim value As Double
         If lScrolling = False Then
-            If IsNumeric(TBlueBalance.Text) = True AndAlso CDbl(TBlueBalance.Text) >= -100 And CDbl(TBlueBalance.Text) <= 100 Then
+            If IsNumeric(TBlueBalance.Text) = True AndAlso CDbl(TBlueBalance.Text) >= -100 AndAlso CDbl(TBlueBalance.Text) <= 100 Then
                 value = CDbl(TBlueBalance.Text)
                 If value = 0 Then
                     _blueBalance = 1
