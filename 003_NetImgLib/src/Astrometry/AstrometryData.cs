@@ -60,8 +60,33 @@ public class AstrometryData
         _FoundStars.Columns.Add( new System.Data.DataColumn("Radious", System.Type.GetType("System.Double")));
     }
     
+    /// <summary>
+    /// Fits a plane through the first three known stars, one for AR and one for DC, and evaluates
+    /// both at (x, y). Rows beyond the third are ignored.
+    /// </summary>
     public void CalcMat(double x, double y, ref double AR, ref double DC)
     {
+        double[] X = new double[3];
+        double[] Y = new double[3];
+        for (int i = 0; i < 3; i++)
+        {
+            X[i] = (double)_KnownStarsData.Rows[i]["LocalX"];
+            Y[i] = (double)_KnownStarsData.Rows[i]["LocalY"];
+        }
+        // Twice the area of the stars' triangle; each star weighs the share of it that (x, y)
+        // cuts off opposite that star, so the weights sum to 1 and give each star its own value.
+        double Det1 = (X[1] - X[0]) * (Y[2] - Y[0]) - (X[2] - X[0]) * (Y[1] - Y[0]);
+        AR = 0;
+        DC = 0;
+        for (int i = 0; i < 3; i++)
+        {
+            int j = (i + 1) % 3, k = (i + 2) % 3;
+            double wgt = ((X[j] - x) * (Y[k] - y) - (X[k] - x) * (Y[j] - y)) / Det1;
+            AR += wgt * (double)_KnownStarsData.Rows[i]["AR"];
+            DC += wgt * (double)_KnownStarsData.Rows[i]["DC"];
+        }
+        // Folds AR into 0 up to 24 hours, e.g. -1.5 becomes 22.5 and 25.5 becomes 1.5.
+        AR = AR - Math.Floor(AR / 24) * 24;
     }
     
     /// <summary>

@@ -201,9 +201,7 @@ public class AstrometryProcces
             pY = pUL.Y + ((pBR.Y - pUL.Y) / 2);
             p.X = (int)pX;
             p.Y = (int)pY;
-            // The ID joins X and Y without a separator, so (12,345) and (123,45) both give
-            // "12345".
-            StarID = p.X.ToString() + p.Y.ToString();
+            StarID = p.X.ToString() + "," + p.Y.ToString();
             if (FoundStars.Select("xyID='" + StarID + "'").Length == 0)
             {
                 //Find the mass center
@@ -229,7 +227,7 @@ public class AstrometryProcces
                     // Half the larger box side: a 9x5 box gives 4.
                     int estRadious = Math.Max(PixDim.X, PixDim.Y) / 2;
                     //Fill the datatable
-                    dR["xyID"] = p.X.ToString() + p.Y.ToString();
+                    dR["xyID"] = StarID;
                     dR["LocalX"] = pX;
                     dR["LocalY"] = pY;
                     dR["pULX"] = pUL.X;

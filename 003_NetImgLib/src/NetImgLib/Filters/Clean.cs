@@ -10,8 +10,7 @@ namespace NetImgLib.Filters
         private float PixRadious;
         private float porcentIClean;
         /// <summary>
-        /// Once set through PorcentClean, these fields hold a fraction and its complement rather
-        /// than a percentage.
+        /// These fields hold a fraction and its complement rather than a percentage.
         /// </summary>
         private float porcentClean;
         private float porcentRestore;
@@ -84,8 +83,8 @@ namespace NetImgLib.Filters
         {
             PixRadious = 1.0f;
             channel = ChannelFlag.PlaneAll;
-            porcentClean = 10.0f;
-            porcentRestore = 15.0f;
+            PorcentClean = 10.0f;
+            PorcentRestore = 15.0f;
             bCopy = true;
             inv = false;
             // ApplyMinimum has no constructor parameter, so it stays false until it is set.
@@ -96,8 +95,8 @@ namespace NetImgLib.Filters
         {
             PixRadious = radious;
             channel = chann;
-            porcentClean = porcentclean;
-            porcentRestore = porcentrestore;
+            PorcentClean = porcentclean;
+            PorcentRestore = porcentrestore;
             bCopy = copy;
             inv = inverse;
             pRect = area;

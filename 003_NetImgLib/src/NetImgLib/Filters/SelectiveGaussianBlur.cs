@@ -136,11 +136,11 @@ namespace NetImgLib.Filters
                                 {
                                     yw = (float)(yy - j) * (float)(yy - j);
                                 }
-                                // The mean sums the full square even when the round window is on;
-                                // the round test is applied only in the deviation pass.
+                                // yw is 0 without the round window, so the test below then
+                                // keeps the whole square.
                                 for (xx = i - w; xx <= i + w; xx++)
                                 {
-                                    if (xx >= 0 && xx < width)
+                                    if (xx >= 0 && xx < width && yw + (float)(xx - i) * (float)(xx - i) <= wsize)
                                     {
                                         NewLevel += (float)src[yy * srcStride + xx];
                                         ss++;
@@ -164,9 +164,7 @@ namespace NetImgLib.Filters
                                 {
                                     yw = (float)(yy - j) * (float)(yy - j);
                                 }
-                                // This loop stops at i + w - 1, so the rightmost column of the
-                                // window is left out of the deviation while ss still counts it.
-                                for (xx = i - w; xx < i + w; xx++)
+                                for (xx = i - w; xx <= i + w; xx++)
                                 {
                                     if (xx >= 0)
                                     {
@@ -184,8 +182,6 @@ namespace NetImgLib.Filters
                                     }
                                 }
                             }
-                        // Dividing by ss, the mean pass count, not by the number of pixels summed
-                        // here.
                         stdev = stdev / ss;
                         // The threshold is the local standard deviation scaled by sigmafactor;
                         // with deviation 4 and the default factor 10 a pixel must differ by more

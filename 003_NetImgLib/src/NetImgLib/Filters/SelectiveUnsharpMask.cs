@@ -147,7 +147,7 @@ namespace NetImgLib.Filters
                                 }
                                 for ( xx = i - w; xx <= i + w; xx++ )
                                 {
-                                    if (xx >= 0 && xx < width)
+                                    if (xx >= 0 && xx < width && yw + (float)(xx - i) * (float)(xx - i) <= wsize)
                                     {
                                         NewLevel += (float)src[yy * srcStride + xx];
                                         ss++;
@@ -169,9 +169,7 @@ namespace NetImgLib.Filters
                                 {
                                     yw = (float)(yy - j) * (float)(yy - j);
                                 }
-                                // As in the mean pass of the colour branch, the right column is
-                                // left out of the deviation loop here.
-                                for (xx = i - w; xx < i + w; xx++)
+                                for (xx = i - w; xx <= i + w; xx++)
                                 {
                                     if (xx >= 0)
                                     {

@@ -142,7 +142,7 @@ namespace NetImgLib.Filters
                                 }
                                 for ( xx = i - w; xx <= i + w; xx++ )
                                 {
-                                    if (xx >= 0 && xx < width)
+                                    if (xx >= 0 && xx < width && yw + (float)(xx - i) * (float)(xx - i) <= wsize)
                                     {
                                         NewLevel += (float)src[yy * srcStride + xx];
                                         ss++;
@@ -164,9 +164,7 @@ namespace NetImgLib.Filters
                                 {
                                     yw = (float)(yy - j) * (float)(yy - j);
                                 }
-                                // Same as in the other filters: the rightmost window column is
-                                // left out of the deviation sum.
-                                for (xx = i - w; xx < i + w; xx++)
+                                for (xx = i - w; xx <= i + w; xx++)
                                 {
                                     if (xx >= 0)
                                     {

@@ -120,9 +120,7 @@ namespace NetImgLib.Filters
         {
             PixRadious = 1.0f;
             channel = ChannelFlag.PlaneAll;
-            // Assigned directly, this stays at 100 rather than 1.0 and porcentIDiff stays 0; only
-            // the Porcent setter converts to fractions. The constructor below does the same.
-            porcentDiff = 100.0f;
+            Porcent = 100.0f;
             op = ImgMathOp.Difference;
             bCopy = true;
             applyminimum = true;
@@ -135,7 +133,7 @@ namespace NetImgLib.Filters
         {
             PixRadious = radious;
             channel = chann;
-            porcentDiff = porcent;
+            Porcent = porcent;
             op = operation;
             bCopy = copy;
             pRect = area;
