@@ -160,7 +160,7 @@ using System.Data;
                     mcY = pUL.Y + (pBR.Y - pUL.Y) / 2;
                     p.X = (int)(mcX);
                     p.Y = (int)(mcY);
-                    sID = p.X.ToString() + p.Y.ToString();
+                    sID = p.X.ToString() + "," + p.Y.ToString();
                     // Añadimos la tabla si no está añadida
                     if (FoundStars.Select("xyID='" + sID + "'").Length == 0)
                     {
@@ -185,7 +185,7 @@ using System.Data;
                             System.Drawing.Point diamP = new System.Drawing.Point(pBR.X - pUL.X, pBR.Y - pUL.Y);
                             // Radius is half the larger side of the bounding box.
                             int rM = Math.Max(diamP.X, diamP.Y) / 2;
-                            row["xyID"] = p.X.ToString() + p.Y.ToString();     // identificador único de objeto
+                            row["xyID"] = sID;     // identificador único de objeto
                             row["LocalX"] = mcX;
                             row["LocalY"] = mcY;
                             row["pULX"] = (int)pUL.X;

@@ -1,4 +1,5 @@
 using System;
+using System.Data;
 using System.Drawing;
 using CCDCatImgLib;
 using CCDCatImgLib.Astro;
@@ -121,5 +122,15 @@ public class CommentFaultTests
         string msg = null;
         Assert.True(data.CalcMat(-150, 0, ref ra, ref dc, ref msg));
         Assert.Equal(23.95, ra, 9);
+
+        // Stars clicked at (12,345) and (123,45) are two stars (their IDs were both "12345").
+        var field = Flat(160, 400, 1, 0.1f);
+        foreach (var s in new[] { new Point(12, 345), new Point(123, 45) })
+        {
+            field.Data[field.IndexOf(s.X, s.Y, 0)] = 1;
+            DataTable found = data.FoundStars;
+            new AstrometryProcces().FindStarInZone(s, 5, ref field, ref found, 10);
+        }
+        Assert.Equal(2, data.FoundStars.Rows.Count);
     }
 }
