@@ -141,8 +141,7 @@ Partial Class ImgContainer
         'mnClose
         '
         Me.mnClose.Index = 1
-        Me.mnClose.MergeOrder = 1
-        Me.mnClose.MergeType = System.Windows.Forms.MenuMerge.MergeItems
+        Me.mnClose.MergeType = System.Windows.Forms.MenuMerge.Replace
         Me.mnClose.Text = "Cerrar"
         '
         'mnImagen

@@ -81,7 +81,6 @@ Partial Class MainForm
         '
         Me.mnSave.Enabled = False
         Me.mnSave.Index = 1
-        Me.mnSave.MergeType = System.Windows.Forms.MenuMerge.Remove
         Me.mnSave.Text = "Guardar"
         '
         'mnClose

@@ -134,6 +134,30 @@ Public Class ImgContainerTests
     End Sub
 
     <Fact>
+    Public Sub MergedArchivoMenuOpensSavesAndClosesTheActiveImage()
+        Dim main = StartMain()
+        Dim a = Win(main, Pattern(5, 4), "a.fit")
+        ' Under Mono the bar shown over an image window is the active child's merged menu.
+        Dim bar = Function() main.ActiveMdiChild.MergedMenu
+        Using bmp As New Bitmap(3, 2)
+            bmp.Save(Tmp("m1.bmp"), ImageFormat.Bmp)
+        End Using
+        PickFile(Tmp("m1.bmp"))
+        ClickMenu(bar(), "Archivo", "Abrir")
+        Dim b = Last(main)
+        Assert.Equal("m1 (100%)", b.Text)
+        File.Delete(Tmp("m2.tif"))
+        PickFile(Tmp("m2.tif"))
+        ClickMenu(bar(), "Archivo", "Guardar")
+        Assert.Equal(b.RGBImage.Data, New RGBImage().FromFile(Tmp("m2.tif")).Data)
+        Assert.Equal("m2.tif", b.Text)
+        ClickMenu(bar(), "Archivo", "Cerrar")
+        Assert.True(b.IsDisposed)
+        Assert.Same(a, main.MdiChildren.Single())
+        main.Close()
+    End Sub
+
+    <Fact>
     Public Sub FlipsAndRotationsFromToolbarAndMenuMoveKnownPixels()
         Dim main = StartMain()
         Dim frm = Win(main, Pattern(5, 3))

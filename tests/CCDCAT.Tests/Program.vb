@@ -38,12 +38,12 @@ Public Module Program
 End Module
 
 Public Module Menus
-    ''' <summary>Clicks the menu item reached through the given captions, as the user does.</summary>
+    ''' <summary>Clicks the enabled menu item reached through the given captions, as the user does.</summary>
     Public Sub ClickMenu(menu As Menu, ParamArray path() As String)
         Dim items = menu.MenuItems
         Dim item As MenuItem = Nothing
         For Each caption In path
-            item = items.Cast(Of MenuItem)().First(Function(m) m.Text = caption)
+            item = items.Cast(Of MenuItem)().First(Function(m) m.Text = caption AndAlso m.Enabled)
             items = item.MenuItems
         Next
         item.PerformClick()
