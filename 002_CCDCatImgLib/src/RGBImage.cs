@@ -75,12 +75,13 @@ namespace CCDCatImgLib
 
 		public unsafe Bitmap ToBitmap()
 		{
-			Bitmap bmp = new Bitmap(width, height, PixelFormat.Format24bppRgb);
-			BitmapData bd = bmp.LockBits(new Rectangle(0, 0, width, height), ImageLockMode.WriteOnly, PixelFormat.Format24bppRgb);
+			// 32bpp, the fourth byte 255: libgdiplus draws a 24bpp bitmap shown at 1:1 on screen as nothing.
+			Bitmap bmp = new Bitmap(width, height, PixelFormat.Format32bppRgb);
+			BitmapData bd = bmp.LockBits(new Rectangle(0, 0, width, height), ImageLockMode.WriteOnly, PixelFormat.Format32bppRgb);
 			for (int y = 0; y < height; y++)
 			{
 				byte* p = (byte*)bd.Scan0 + y * bd.Stride;
-				for (int x = 0; x < width; x++)
+				for (int x = 0; x < width; x++, *p++ = 255)
 					for (int c = 0; c < 3; c++)
 					{
 						float v = data[IndexOf(x, y, colorplanes == 1 ? 0 : c)] * 255f;
@@ -203,8 +204,14 @@ namespace CCDCatImgLib
 				dlg.FileName = title;
 				if (dlg.ShowDialog() != DialogResult.OK) return title;
 				ImageFormat[] formats = { ImageFormat.Tiff, ImageFormat.Bmp, ImageFormat.Jpeg, ImageFormat.Gif };
+				// Files are written 24bpp.
 				using (Bitmap bmp = ToBitmap())
-					bmp.Save(dlg.FileName, formats[dlg.FilterIndex - 1]);
+				using (Bitmap rgb = new Bitmap(width, height, PixelFormat.Format24bppRgb))
+				{
+					using (Graphics g = Graphics.FromImage(rgb))
+						g.DrawImageUnscaled(bmp, 0, 0);
+					rgb.Save(dlg.FileName, formats[dlg.FilterIndex - 1]);
+				}
 				return Path.GetFileName(dlg.FileName);
 			}
 		}

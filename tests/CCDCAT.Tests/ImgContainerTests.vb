@@ -158,6 +158,22 @@ Public Class ImgContainerTests
     End Sub
 
     <Fact>
+    Public Sub OpenedPictureIsOnTheScreenAtOneToOne()
+        Dim main = StartMain()
+        Dim img As New RGBImage(40, 30, 3)
+        For i = 0 To img.Data.Length - 1
+            img.Data(i) = {0, 0.5F, 1}(i Mod 3)
+        Next
+        Dim pic = Ctl(Of PictureBox)(Win(main, img), "img")
+        pic.Refresh()
+        Using shot As New Bitmap(1, 1), g = Graphics.FromImage(shot)
+            g.CopyFromScreen(pic.PointToScreen(New Point(20, 15)), Point.Empty, shot.Size)
+            Assert.Equal(Color.FromArgb(255, 128, 0), shot.GetPixel(0, 0))
+        End Using
+        main.Close()
+    End Sub
+
+    <Fact>
     Public Sub FlipsAndRotationsFromToolbarAndMenuMoveKnownPixels()
         Dim main = StartMain()
         Dim frm = Win(main, Pattern(5, 3))
