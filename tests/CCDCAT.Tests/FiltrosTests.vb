@@ -38,7 +38,7 @@ Public Class FiltrosTests
     End Function
 
     ''' <summary>Runs open (which shows Filtros modally); when it is up, runs setup and clicks Aplicar.</summary>
-    Private Shared Sub Drive(open As Action, setup As Action(Of Form), Optional newImage As Boolean = False)
+    Friend Shared Sub Drive(open As Action, setup As Action(Of Form), Optional newImage As Boolean = False)
         Dim err As Exception = Nothing, shown = False
         Dim t As New Timer With {.Interval = 20}
         AddHandler t.Tick, Sub()

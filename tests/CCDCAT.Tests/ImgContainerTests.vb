@@ -22,15 +22,15 @@ Public Class ImgContainerTests
         tm.Start()
     End Sub
 
-    Private Shared Sub OnDialog(Of T As Form)(act As Action(Of T))
+    Friend Shared Sub OnDialog(Of T As Form)(act As Action(Of T))
         OnForm(Function(f) TypeOf f Is T, Sub(f) act(CType(f, T)))
     End Sub
 
-    Private Shared Sub Press(f As Control, name As String)
+    Friend Shared Sub Press(f As Control, name As String)
         Ctl(Of Button)(f, name).PerformClick()
     End Sub
 
-    Private Shared Function Ctl(Of T As Control)(f As Control, name As String) As T
+    Friend Shared Function Ctl(Of T As Control)(f As Control, name As String) As T
         Return CType(f.Controls.Find(name, True)(0), T)
     End Function
 
@@ -44,7 +44,7 @@ Public Class ImgContainerTests
         Return New MouseEventArgs(b, 1, x, y, delta)
     End Function
 
-    Private Shared Function Win(main As MainForm, img As RGBImage, Optional title As String = "t.fit") As ImgContainer
+    Friend Shared Function Win(main As MainForm, img As RGBImage, Optional title As String = "t.fit") As ImgContainer
         Dim frm As ImgContainer = Nothing
         main.CreateImage(img, title, frm)
         Application.DoEvents()
