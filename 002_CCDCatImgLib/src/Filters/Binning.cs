@@ -16,6 +16,7 @@ using System;
 		public Binning()
 		{
 			size = 2;
+			divisor = 1;
 		}
 		public Binning(int pixsize, float div)
 		{
