@@ -22,8 +22,8 @@ namespace CCDCatImgLib.Filters
         private EnhanceAttenuate method;
         private int size;
         private float sigmafactor;
-        private float porcent;
-        private float porcentI;
+        private float porcent = 1.0F;
+        private float porcentI = 0.0F;
         #endregion
 
         #region Propiedades
