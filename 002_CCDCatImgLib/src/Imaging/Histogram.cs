@@ -193,7 +193,7 @@ namespace CCDCatImgLib.Imaging
 				g.DrawLine(pen2, 0, idw,width-1,idw);
 			}
 			// Draw histogram
-			int	cant		=  depth/width;
+			int	cant		=  Math.Max(1, depth/width);
 			float[,] histSamples = new float[width, colorplanes];
 			// This local shadows the stretch limits and holds each plane's peak column, which is
 			// used only to scale heights.
@@ -256,9 +256,9 @@ namespace CCDCatImgLib.Imaging
 		/// <param name="srcImg">The stat's parameter.</param>
 		public void Stats(RGBImage srcImg)
 		{
-          // This local shadows the field st that AutoStretch reads. minV and maxV take the arrays
+          // The stats are kept in the field st that AutoStretch reads. minV and maxV take the arrays
           // the stats return, unscaled, unlike AutoStretch's values scaled by 65536.
-          RGBImageStats st = new RGBImageStats( srcImg );
+          st = new RGBImageStats( srcImg );
           minV=st.Min;
           maxV=st.Max;
 		  for (int i=0;i<srcImg.ColorPlanes;i++)
