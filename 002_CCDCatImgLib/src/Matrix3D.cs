@@ -43,13 +43,13 @@ namespace CCDCatImgLib
             /// <param name="M"></param>
             public Matrix3D(double[,] M)
             {
-                if (M.Length == 3 && M.GetLength(0) == 3 && M.GetLength(1) == 3 && M.GetLength(2) == 3)
+                if (M.Length == 9 && M.GetLength(0) == 3 && M.GetLength(1) == 3)
                 {
                     m = new double[4, 4];
                     m[0, 0] = M[0, 0]; m[0, 1] = M[0, 1]; m[0, 2] = M[0, 2]; m[0, 3] = 0;
                     m[1, 0] = M[1, 0]; m[1, 1] = M[1, 1]; m[1, 2] = M[1, 2]; m[1, 3] = 0;
                     m[2, 0] = M[2, 0]; m[2, 1] = M[2, 1]; m[2, 2] = M[2, 2]; m[2, 3] = 0;
-                    m[3, 0] = M[3, 0]; m[3, 1] = M[3, 1]; m[3, 2] = M[3, 2]; m[3, 3] = 1;
+                    m[3, 0] = 0; m[3, 1] = 0; m[3, 2] = 0; m[3, 3] = 1;
                 }
             }
             /// <summary>
@@ -82,12 +82,12 @@ namespace CCDCatImgLib
             /// <param name="M"></param>
             public virtual void Asign(double[,] M)
             {
-                if (M.Length == 3 && M.GetLength(0) == 3 && M.GetLength(1) == 3 && M.GetLength(2) == 3)
+                if (M.Length == 9 && M.GetLength(0) == 3 && M.GetLength(1) == 3)
                 {
                     m[0, 0] = M[0, 0]; m[0, 1] = M[0, 1]; m[0, 2] = M[0, 2]; m[0, 3] = 0;
                     m[1, 0] = M[1, 0]; m[1, 1] = M[1, 1]; m[1, 2] = M[1, 2]; m[1, 3] = 0;
                     m[2, 0] = M[2, 0]; m[2, 1] = M[2, 1]; m[2, 2] = M[2, 2]; m[2, 3] = 0;
-                    m[3, 0] = M[3, 0]; m[3, 1] = M[3, 1]; m[3, 2] = M[3, 2]; m[3, 3] = 1;
+                    m[3, 0] = 0; m[3, 1] = 0; m[3, 2] = 0; m[3, 3] = 1;
                 }
             }
             /// <summary>
