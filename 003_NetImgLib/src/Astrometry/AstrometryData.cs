@@ -171,8 +171,16 @@ public class AstrometryData
 		}
 		
 		// Cramer's rule on the 3x3 normal equations. Det1 is zero when the stars are collinear or
-		// fewer than three, which gives infinities or NaN.
+		// fewer than three, and that case is reported as an error.
+		if (npos < 3)
+		{
+			throw new InvalidOperationException(MSG_NOTENOUGHTSTARS);
+		}
 		double Det1 = yy1 * (yy2 * npos - sumY * sumY) - yy3 * (yy3 * npos - sumX * sumY) + sumX * (yy3 * sumY - sumX * yy2);
+		if (Det1 == 0 || double.IsNaN(Det1))
+		{
+			throw new InvalidOperationException(MSG_CERODETERMINANT);
+		}
 		double yyx1 = yy5 * (yy2 * npos - sumY * sumY) - yy3 * (yy6 * npos - yy4 * sumY) + sumX * (yy6 * sumY - yy4 * yy2);
 		double yyx2 = yy1 * (yy6 * npos - yy4 * sumY) - yy5 * (yy3 * npos - sumX * sumY) + sumX * (yy3 * yy4 - sumX * yy6);
 		double yyx3 = yy1 * (yy2 * yy4 - sumY * yy6) - yy3 * (yy3 * yy4 - sumX * yy6) + yy5 * (yy3 * sumY - sumX * yy2);
