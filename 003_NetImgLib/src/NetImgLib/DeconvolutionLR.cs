@@ -22,6 +22,20 @@ namespace NetImgLib
 
 			double[] imData = new double[imagesize], conv = new double[imagesize], RL = new double[imagesize], psfF = new double[imagesize], 
 						AReye= new double[imagesize];
+			for (y = 0; y < height; y++)
+			{
+				for (x = 0; x < width; x++)
+				{
+					Color c = img.GetPixel(x, y);
+					imData[x + y * width] = (c.R + c.G + c.B) / 3.0;
+					if (x < psf.Width && y < psf.Height)
+					{
+						Color p = psf.GetPixel(x, y);
+						psfF[x + y * width] = (p.R + p.G + p.B) / 3.0;
+					}
+				}
+			}
+			normpsf(ref psfF, width, height);
 			
 			for (x = 0; x < imagesize;x++)
 			{
@@ -139,9 +153,9 @@ namespace NetImgLib
 		{
 			for (int y = 0 ; y < h ; y ++)
 			{
-				for (int x = 0 ; x < h; x++)
+				for (int x = 0 ; x < w; x++)
 				{
-					outF[x] = inF[x];
+					outF[x + y * w] = inF[x + y * w];
 				}
 			}
 		}
