@@ -27,6 +27,10 @@ namespace NetImgLib.Tests
             Assert.Equal(new Size(7, 7), a.Size);
             Assert.Equal(41, Img.Px(a, 3, 3, 2));
             Assert.Equal(0, Img.Px(a, 3, 3, 1));
+
+            // Radius 2 has 11 taps, more than a 5-pixel line holds: the taps used stay centred and
+            // are divided by their own sum, so a flat level stays flat.
+            Assert.Equal(200, Img.Px(new GaussianBlur { Radious = 2 }.Apply(Spot(5, 200, 200, 2, 2)), 2, 2));
         }
 
         [Fact]

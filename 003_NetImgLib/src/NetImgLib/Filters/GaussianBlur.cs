@@ -189,9 +189,17 @@ namespace NetImgLib.Filters
 
 			// On lines shorter than the kernel, this keeps stop - dimHalf from falling below
 			// dimHalf, so the three phases below keep their order.
+			UInt32 dimOffset = 0;
+			int midDenominator = m_Denominator;
 			if( dimHalf > ( stop >> 1 ) )
 			{
+				dimOffset = dimHalf - ( stop >> 1 );
 				dimHalf = stop >> 1 ;
+				midDenominator = 0;
+				for( UInt32 k = dimOffset ; k <= dimOffset + 2 * dimHalf ; ++k )
+				{
+					midDenominator += m_FilterVector[ k ];
+				}
 			}
 
 			for( int p = 0 ; p < 3 ; ++p, ++srcPtr, ++desPtr )
@@ -217,7 +225,7 @@ namespace NetImgLib.Filters
 						// the sum of the weights used.
 						for( till = 0 ; till < dimHalf ; ++ till  )
 						{
-							int max = (int)( dimHalf - till );
+							int max = (int)( dimOffset + dimHalf - till );
 							UInt32 end = till + dimHalf;
 
 							if( end > stop )
@@ -252,7 +260,7 @@ namespace NetImgLib.Filters
 
 						for( ; till < (stop - dimHalf) ; ++till )
 						{
-							int max = 0 ; 
+							int max = (int)dimOffset ; 
 							int val1 = 0;
 
 							UInt32 startIndex = till - dimHalf;
@@ -265,7 +273,7 @@ namespace NetImgLib.Filters
 								max += 1;
 								pTmp += inc;
 							}
-							val1 /= m_Denominator;
+							val1 /= midDenominator;
 							pDesT[0]  = (byte)( val1 );
 							pDesT += inc2;
 						}
@@ -274,7 +282,7 @@ namespace NetImgLib.Filters
 						// the leading edge.
 						for( ; till < stop; ++till )
 						{
-							int till1 = 0 ;
+							int till1 = (int)dimOffset ;
 							int val2 = 0 ;
 							int val3 = 0 ;
 
