@@ -62,6 +62,16 @@ public class FilterTests
     }
 
     [Fact]
+    public void GaussianBlurOnALineShorterThanItsKernelKeepsAFlatLevel()
+    {
+        // Radius 2 has 11 taps, more than a 5-pixel line holds: the taps used stay centred and are
+        // divided by their own sum.
+        var flat = new RGBImage(5, 5, 1);
+        for (int i = 0; i < flat.Data.Length; i++) flat.Data[i] = 0.5f;
+        Assert.Equal(0.5f, new GaussianBlur(2).Apply(flat).Data[flat.IndexOf(2, 2, 0)], 5);
+    }
+
+    [Fact]
     public void ThreeStarCalcMatInterpolatesSkyCoordinates()
     {
         var data = new AstrometryData();

@@ -171,10 +171,19 @@ namespace CCDCatImgLib.Filters
 
 
             // The half-width is capped at half the line length, keeping the leading-edge, interior
-            // and trailing-edge segments inside the line.
+            // and trailing-edge segments inside the line. offset keeps the taps used centred on the
+            // kernel's middle tap, and denominator is their sum.
+            uint offset = 0;
+            float denominator = m_Denominator;
             if (order > (xdim / 2))
             {
+                offset = order - xdim / 2;
                 order = (uint)xdim / 2;
+                denominator = 0;
+                for (uint k = offset; k <= offset + 2 * order; k++)
+                {
+                    denominator += m_FilterVector[k];
+                }
             }
 
             uint srcIdx = 0;
@@ -196,7 +205,7 @@ namespace CCDCatImgLib.Filters
                     {
                         // Leading edge: v2 skips the taps that would fall before the line start,
                         // and the sum is divided by the weights actually used.
-                        uint v2 = order - j;
+                        uint v2 = offset + order - j;
                         uint v3 = j + order;
 
                         if (v3>xdim)
@@ -223,10 +232,10 @@ namespace CCDCatImgLib.Filters
                        
                     }
 
-                    // Interior: a full window of taps, normalised by m_Denominator.
+                    // Interior: a full window of taps, normalised by the sum of its weights.
                     for (uint j=order; j<xdim-order; j++)
                     {
-                        uint count = 0;
+                        uint count = offset;
                         float sum = 0.0f;
                         uint vj = j - order;
                         uint probe = (uint)(inpixelsIdx + (vj*p));
@@ -237,7 +246,7 @@ namespace CCDCatImgLib.Filters
                             probe += p;
                         }
 
-                        sum /= m_Denominator;
+                        sum /= denominator;
                         dstImg.Data[outindexIdx] = sum;
                         outindexIdx += q;
                     }
@@ -246,7 +255,7 @@ namespace CCDCatImgLib.Filters
                     // weights used.
                     for (uint j = xdim-order; j < xdim; j++)
                     {
-                        uint CurrentCount = 0;
+                        uint CurrentCount = offset;
                         float scale = 0.0f;
                         float sum = 0.0f;
                         uint vj = j - order;
