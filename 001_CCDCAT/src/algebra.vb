@@ -34,11 +34,11 @@ Public Class Matrix3D
   'Constructor
   Public Sub New(ByVal m(,) As Double)
      ReDim _m(3, 3)
-     If m.Length = 3 And m.GetLength(0) = 3 And m.GetLength(1) = 3 And m.GetLength(2) = 3 Then
+     If m.Length = 9 And m.GetLength(0) = 3 And m.GetLength(1) = 3 Then
         _m(0, 0) = m(0, 0) : _m(0, 1) = m(0, 1) : _m(0, 2) = m(0, 2) : _m(0, 3) = 0
         _m(1, 0) = m(1, 0) : _m(1, 1) = m(1, 1) : _m(1, 2) = m(1, 2) : _m(1, 3) = 0
         _m(2, 0) = m(2, 0) : _m(2, 1) = m(2, 1) : _m(2, 2) = m(2, 2) : _m(2, 3) = 0
-        _m(3, 0) = m(3, 0) : _m(3, 1) = m(3, 1) : _m(3, 2) = m(3, 2) : _m(3, 3) = 1
+        _m(3, 0) = 0 : _m(3, 1) = 0 : _m(3, 2) = 0 : _m(3, 3) = 1
      End If
   End Sub
 
@@ -58,11 +58,11 @@ Public Class Matrix3D
   '--------------------------------------------------------------------------
   'Asignar
   Public Sub Asign(ByVal m(,) As Double)
-     If m.Length = 3 And m.GetLength(0) = 3 And m.GetLength(1) = 3 And m.GetLength(2) = 3 Then
+     If m.Length = 9 And m.GetLength(0) = 3 And m.GetLength(1) = 3 Then
         _m(0, 0) = m(0, 0) : _m(0, 1) = m(0, 1) : _m(0, 2) = m(0, 2) : _m(0, 3) = 0
         _m(1, 0) = m(1, 0) : _m(1, 1) = m(1, 1) : _m(1, 2) = m(1, 2) : _m(1, 3) = 0
         _m(2, 0) = m(2, 0) : _m(2, 1) = m(2, 1) : _m(2, 2) = m(2, 2) : _m(2, 3) = 0
-        _m(3, 0) = m(3, 0) : _m(3, 1) = m(3, 1) : _m(3, 2) = m(3, 2) : _m(3, 3) = 1
+        _m(3, 0) = 0 : _m(3, 1) = 0 : _m(3, 2) = 0 : _m(3, 3) = 1
      End If
   End Sub
 
