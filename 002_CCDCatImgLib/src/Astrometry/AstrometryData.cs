@@ -201,11 +201,19 @@ namespace CCDCatImgLib.Astrometry
 			}
 
 			// Determinant of the 3x3 normal equations [[Sxx, Sxy, Sx], [Sxy, Syy, Sy], [Sx, Sy,
-			// n]]; it is shared by both axes and becomes zero when all stars are collinear, making
-			// every coefficient infinite or NaN.
+			// n]]; it is shared by both axes and becomes zero when all stars are collinear, which is
+			// reported as an error, as are fewer than three stars.
 			det = sum_x2 * (sum_y2 * numSt - sum_ey * sum_ey) -
 				sum_xy * (sum_xy * numSt - sum_ex * sum_ey) +
 				sum_ex * (sum_xy * sum_ey - sum_ex * sum_y2);
+			if (numSt < 3)
+			{
+				throw new InvalidOperationException(MSG_NOTENOUGHTSTARS);
+			}
+			if (det == 0 || double.IsNaN(det))
+			{
+				throw new InvalidOperationException(MSG_CERODETERMINANT);
+			}
 			// Cramer's rule: each coefficient replaces one column of the normal matrix with the
 			// sums against the residual.
 			v[0] = sum_xxi * (sum_y2 * numSt - sum_ey * sum_ey) -

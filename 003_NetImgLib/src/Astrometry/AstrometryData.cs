@@ -76,6 +76,10 @@ public class AstrometryData
         // Twice the area of the stars' triangle; each star weighs the share of it that (x, y)
         // cuts off opposite that star, so the weights sum to 1 and give each star its own value.
         double Det1 = (X[1] - X[0]) * (Y[2] - Y[0]) - (X[2] - X[0]) * (Y[1] - Y[0]);
+        if (Det1 == 0)
+        {
+            throw new InvalidOperationException(MSG_CERODETERMINANT);
+        }
         AR = 0;
         DC = 0;
         for (int i = 0; i < 3; i++)
