@@ -1320,7 +1320,7 @@ Public Class FRRegistration
         ShowImage()
     End Sub
 
-    Private Sub lstDark_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lstImage.KeyDown
+    Private Sub lstImage_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lstImage.KeyDown
         If e.KeyCode = Keys.Delete Then
             DeleteImgList()
 
@@ -1392,7 +1392,7 @@ Public Class FRRegistration
             TestForm(img, path)
         End If
     End Sub
-    Private Sub lstImage_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lstDark.KeyDown
+    Private Sub lstDark_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lstDark.KeyDown
         If e.KeyCode = Keys.Delete Then
             DeleteDarkList()
 
