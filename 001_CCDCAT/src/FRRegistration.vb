@@ -783,12 +783,12 @@ Public Class FRRegistration
 
                     'Bias correct
                     'Divisor que depende del tiempo
-                    Dim MasterDark As Double = System.Convert.ToDouble(DarkTime.Value)
-                    Dim MasterFlat As Double = System.Convert.ToDouble(FlatTime.Value)
+                    Dim dDarkTime As Double = System.Convert.ToDouble(DarkTime.Value)
+                    Dim dFlatTime As Double = System.Convert.ToDouble(FlatTime.Value)
                     Dim auxMasterFlat As New CCDCatImgLib.RGBRegiStak()
                     auxMasterFlat = CType(Me.imgMasterDark.Clone, CCDCatImgLib.RGBRegiStak)
                     auxMasterFlat.Sub(Me.imgMasterBias)
-                    auxMasterFlat.Mul(CSng(MasterFlat / MasterDark))
+                    auxMasterFlat.Mul(CSng(dFlatTime / dDarkTime))
                     auxMasterFlat.Add(Me.imgMasterBias)
                     auxMasterFlat.Mul(CSng(-1))
                     auxMasterFlat.Add(Me.imgMasterFlat)
