@@ -968,8 +968,8 @@ Public Class FRRegistration
         Dim imgDarkStack As CCDCatImgLib.RGBRegiStak
         Dim ImgTmp As CCDCatImgLib.RGBImage
         Dim i As Integer
-        Dim CFlat As Integer = lstDarkFlat.Items.Count
-        For i = 0 To CFlat - 1
+        Dim CDarkFlat As Integer = lstDarkFlat.Items.Count
+        For i = 0 To CDarkFlat - 1
             ImgTmp = New CCDCatImgLib.RGBImage
             ImgTmp = ImgTmp.FromFile(lstDarkFlat.Items(i).SubItems(1).Text)
 
@@ -988,7 +988,7 @@ Public Class FRRegistration
         End If
         If Not imgDarkStack Is Nothing Then
 
-            imgDarkStack.Div(CFlat)
+            imgDarkStack.Div(CDarkFlat)
 
             imgMasterDarkFlat = imgDarkStack
 
@@ -1014,8 +1014,8 @@ Public Class FRRegistration
         Dim BiasStack As CCDCatImgLib.RGBRegiStak
         Dim ImgTmp As CCDCatImgLib.RGBImage
         Dim i As Integer
-        Dim CFlat As Integer = lstBias.Items.Count
-        For i = 0 To CFlat - 1
+        Dim CBias As Integer = lstBias.Items.Count
+        For i = 0 To CBias - 1
             ImgTmp = New CCDCatImgLib.RGBImage
             ImgTmp = ImgTmp.FromFile(lstBias.Items(i).SubItems(1).Text)
             If i = 0 Then
@@ -1032,7 +1032,7 @@ Public Class FRRegistration
         End If
 
         If Not BiasStack Is Nothing Then
-            BiasStack.Div(CFlat)
+            BiasStack.Div(CBias)
 
             imgMasterBias = BiasStack
             TestForm(CType(imgMasterBias.Clone, CCDCatImgLib.RGBImage), "Master Bias")
