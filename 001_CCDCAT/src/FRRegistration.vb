@@ -1504,7 +1504,7 @@ Public Class FRRegistration
             If chkHistoStretch.Checked = True Then
                 StkTmp.HistoStretch()
             End If
-            m_ImageFrm.RGBImage = CType(StkTmp, CCDCatImgLib.RGBImage)
+            m_ImageFrm.RGBImage = StkTmp
             SetCursor(Cursors.Default)
         End If
 
@@ -1536,7 +1536,7 @@ Public Class FRRegistration
             Dim StkTmp As New CCDCatImgLib.RGBRegiStak(imgStack.Clone)
 
             SigmaClipping(StkTmp)
-            m_ImageFrm.RGBImage = CType(StkTmp, CCDCatImgLib.RGBImage)
+            m_ImageFrm.RGBImage = StkTmp
             m_ImageFrm.Text = "Imagen promedio"
             SetCursor(Cursors.Default)
         End If
@@ -1546,7 +1546,7 @@ Public Class FRRegistration
             SetCursor(Cursors.WaitCursor)
             Dim StkTmp As New CCDCatImgLib.RGBRegiStak(imgStack.Clone)
             SigmaClipping(StkTmp)
-            m_ImageFrm.RGBImage = CType(StkTmp, CCDCatImgLib.RGBImage)
+            m_ImageFrm.RGBImage = StkTmp
             m_ImageFrm.Text = "Imagen promedio"
             SetCursor(Cursors.Default)
         End If
@@ -1640,7 +1640,7 @@ Public Class FRRegistration
         BarBinning.Maximum = maximum
         BarBinning.Value = maximum
         LBinning.Text = BarBinning.Value
-        _BinningDivisor = CInt(BarBinning.Value)
+        _BinningDivisor = BarBinning.Value
 
 
         ' Binning changes the frame dimensions, so any star positions already picked no longer
@@ -1652,7 +1652,7 @@ Public Class FRRegistration
 
     Private Sub BarBinning_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles BarBinning.Scroll
         LBinning.Text = BarBinning.Value
-        _BinningDivisor = CInt(BarBinning.Value)
+        _BinningDivisor = BarBinning.Value
         InitStarsBase()
         ShowImage()
     End Sub
