@@ -381,7 +381,7 @@ Public Class FRRegistration
         SetCursor(Cursors.WaitCursor)
 
         Dim iDFrame As Integer
-        Dim h As frameInfo
+        Dim frame As frameInfo
 
         ' Entry 0 is always the base frame, because pass 1 records the base before any other
         ' frame. All the other frames are mapped onto its stars.
@@ -424,7 +424,7 @@ Public Class FRRegistration
         Dim rad As Integer
         Dim xCalc As Single, yCalc As Single
         N = RotateInfo.Count
-        Dim PendBASE As Single
+        Dim PendFrame As Single
         Dim Ang As Double
         Dim ImgTmp As CCDCatImgLib.RGBImage
         Dim StarRef As CCDCatImgLib.FloatPoint()
@@ -465,8 +465,8 @@ Public Class FRRegistration
         ImgBaseCorr.DrawImage(ImgBase, New Point(-CInt(xCalc), -CInt(yCalc)))
 
         For iRot = 1 To N - 1
-            h = CType(RotateInfo(iRot), frameInfo)
-            iDFrame = h.iDFrame
+            frame = CType(RotateInfo(iRot), frameInfo)
+            iDFrame = frame.iDFrame
             m_ImageFrm.Text = "Promediando " & ExtractName(lstImage.Items(iDFrame).SubItems(1).Text)
 
 
@@ -477,10 +477,10 @@ Public Class FRRegistration
             ImgStkTmp.DrawImage(ImgTmp, New Point(despX, despY))
             ImgTmp.Dispose()
 
-            PendBASE = h.Pendiente
+            PendFrame = frame.Pendiente
             ' The rotation is the difference between the star-line angles of this frame and the
             ' base frame, converted to degrees below for DrawImage.
-            Ang = Math.Atan(PendBASE) - Math.Atan(ROrig.Pendiente)
+            Ang = Math.Atan(PendFrame) - Math.Atan(ROrig.Pendiente)
             While Ang > Pi2
                 Ang = Ang - Pi2
             End While
@@ -492,8 +492,8 @@ Public Class FRRegistration
             Ang = Ang * 180 / Math.PI
             ImgBaseRot = New CCDCatImgLib.RGBRegiStak(w, h1, ImgTmp.ColorPlanes)
             StarRef = New CCDCatImgLib.FloatPoint(1) {}
-            StarRef(0) = New CCDCatImgLib.FloatPoint(h.Star1.X + despX, h.Star1.Y + despY)
-            StarRef(1) = New CCDCatImgLib.FloatPoint(h.Star2.X + despX, h.Star2.Y + despY)
+            StarRef(0) = New CCDCatImgLib.FloatPoint(frame.Star1.X + despX, frame.Star1.Y + despY)
+            StarRef(1) = New CCDCatImgLib.FloatPoint(frame.Star2.X + despX, frame.Star2.Y + despY)
 
             ' DrawImage receives this frame's star pair and the base star pair, so it can place
             ' the frame where its stars land on the base stars.
