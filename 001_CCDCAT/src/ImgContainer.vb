@@ -177,19 +177,19 @@ Public Class ImgContainer
             g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
 
             vv = _aData.FoundStars.DefaultView()
-            Dim pxa As Point
+            Dim center As Point
             Dim pul As Point
             Dim pbr As Point
-            Dim Diam As Integer
-            pxa = New Point(vv(0)("LocalX"), vv(0)("LocalY"))
+            Dim Radious As Integer
+            center = New Point(vv(0)("LocalX"), vv(0)("LocalY"))
             pul = New Point(vv(0)("pULX"), vv(0)("pULY"))
             pbr = New Point(vv(0)("pBRX"), vv(0)("pBRY"))
-            Diam = vv(0)("Radious")
-            g.DrawEllipse(New Pen(Drawing.Color.Red), General.FindCircleRect(pxa.X, pxa.Y, Diam))
+            Radious = vv(0)("Radious")
+            g.DrawEllipse(New Pen(Drawing.Color.Red), General.FindCircleRect(center.X, center.Y, Radious))
             ' Red circle at the star radius, yellow at twice that radius, and the centre pixel set
             ' red.
-            g.DrawEllipse(New Pen(Drawing.Color.Yellow), General.FindCircleRect(pxa.X, pxa.Y, Diam * 2))
-            CType(img.Image, Bitmap).SetPixel(pxa.X, pxa.Y, Drawing.Color.Red)
+            g.DrawEllipse(New Pen(Drawing.Color.Yellow), General.FindCircleRect(center.X, center.Y, Radious * 2))
+            CType(img.Image, Bitmap).SetPixel(center.X, center.Y, Drawing.Color.Red)
             g.Dispose()
             vv = Nothing
         End If
