@@ -1184,7 +1184,7 @@ Public Class FRRegistration
     End Sub
 
     Private Sub ProcessManual(ByVal PosX As Integer, ByVal PosY As Integer)
-        Dim ARef As Double
+        Dim Pendiente As Double
         Dim b As Integer
         Dim f As frameInfo
         Dim Temp As CCDCatImgLib.FloatPoint
@@ -1212,13 +1212,13 @@ Public Class FRRegistration
                 ' rotating.
                 For b = 0 To RotateInfo.Count() - 1
                     f = CType(RotateInfo(b), frameInfo)
-                    ARef = (f.Star2.Y - f.Star1.Y) / (f.Star2.X - f.Star1.X)
+                    Pendiente = (f.Star2.Y - f.Star1.Y) / (f.Star2.X - f.Star1.X)
                     If f.Star1.X > f.Star2.X Then
                         Temp = New CCDCatImgLib.FloatPoint(f.Star2.X, f.Star2.Y)
                         CType(RotateInfo(b), frameInfo).Star2 = f.Star1
                         CType(RotateInfo(b), frameInfo).Star1 = Temp
                     End If
-                    f.Pendiente = ARef
+                    f.Pendiente = Pendiente
 
                 Next
 
