@@ -164,7 +164,7 @@ Public Class Histogram
                 splinesB.GetGraph(gr, 255, 255)
         End Select
 
-        bitmap.SetPixel(CInt(splinesAll.Points(1).X), CInt(splinesAll.Points(1).Y), Color.White)
+        bitmap.SetPixel(splinesAll.Points(1).X, splinesAll.Points(1).Y, Color.White)
 
 
         Me.imgCurve.Image = bitmap
@@ -220,9 +220,9 @@ Public Class Histogram
             HistControl.Color1 = Color.Black
             HistControl.Color2 = Color.White
             ' Restores the slider from this curve's stored x positions.
-            HistControl.Min = CSng(CType(splinesAll.Points(0), ControlPoint).x)
-            HistControl.Mid = CSng(CType(splinesAll.Points(1), ControlPoint).x)
-            HistControl.Max = CSng(CType(splinesAll.Points(2), ControlPoint).x)
+            HistControl.Min = CSng(splinesAll.Points(0).x)
+            HistControl.Mid = CSng(splinesAll.Points(1).x)
+            HistControl.Max = CSng(splinesAll.Points(2).x)
             drawHist()
         End If
     End Sub
@@ -235,9 +235,9 @@ Public Class Histogram
             currentMode = opMode.R
             HistControl.Color1 = Color.Black
             HistControl.Color2 = Color.Red
-            HistControl.Min = CSng(CType(splinesR.Points(0), ControlPoint).x)
-            HistControl.Mid = CSng(CType(splinesR.Points(1), ControlPoint).x)
-            HistControl.Max = CSng(CType(splinesR.Points(2), ControlPoint).x)
+            HistControl.Min = CSng(splinesR.Points(0).x)
+            HistControl.Mid = CSng(splinesR.Points(1).x)
+            HistControl.Max = CSng(splinesR.Points(2).x)
             drawHist()
         End If
     End Sub
@@ -250,9 +250,9 @@ Public Class Histogram
             currentMode = opMode.G
             HistControl.Color1 = Color.Black
             HistControl.Color2 = Color.Green
-            HistControl.Min = CSng(CType(splinesG.Points(0), ControlPoint).x)
-            HistControl.Mid = CSng(CType(splinesG.Points(1), ControlPoint).x)
-            HistControl.Max = CSng(CType(splinesG.Points(2), ControlPoint).x)
+            HistControl.Min = CSng(splinesG.Points(0).x)
+            HistControl.Mid = CSng(splinesG.Points(1).x)
+            HistControl.Max = CSng(splinesG.Points(2).x)
             drawHist()
         End If
     End Sub
@@ -265,9 +265,9 @@ Public Class Histogram
             currentMode = opMode.B
             HistControl.Color1 = Color.Black
             HistControl.Color2 = Color.Blue
-            HistControl.Min = CSng(CType(splinesB.Points(0), ControlPoint).x)
-            HistControl.Mid = CSng(CType(splinesB.Points(1), ControlPoint).x)
-            HistControl.Max = CSng(CType(splinesB.Points(2), ControlPoint).x)
+            HistControl.Min = CSng(splinesB.Points(0).x)
+            HistControl.Mid = CSng(splinesB.Points(1).x)
+            HistControl.Max = CSng(splinesB.Points(2).x)
             drawHist()
         End If
     End Sub
