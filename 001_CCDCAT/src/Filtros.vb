@@ -294,7 +294,7 @@ Public Class Filtros
                 CType(Filter(IdFilters("Contrast")), CCDCatImgLib.Filters.ContrastCorrection).Factor = clsHSL.Contrast
             Case "Gamma"
                 Dim clsGammaCorrection As CCDCat.Filters.Gamma = CType(pnContainer.Controls.Item(0), CCDCat.Filters.Gamma)
-                ' The control member a supplies the gamma value.
+                ' The control's Gamma supplies the gamma value.
                 CType(Filter.Item(IdFilters("Gamma")), CCDCatImgLib.Filters.GammaCorrection).Gamma = clsGammaCorrection.Gamma
             Case "Convolución"
                 Dim clsConvolute As CCDCat.Filters.Convolute = CType(pnContainer.Controls.Item(0), CCDCat.Filters.Convolute)
