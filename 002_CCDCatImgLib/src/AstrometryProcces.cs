@@ -130,9 +130,9 @@ using System.Data;
                     {
                         // Creates luminance value from RGB
                         if (img.ColorPlanes == 3)
-                            curBr = 0.299f * (float)img.Data[addr + 2] + 0.587f * (float)img.Data[addr + 1] + 0.114f * (float)img.Data[addr];
+                            curBr = 0.299f * img.Data[addr + 2] + 0.587f * img.Data[addr + 1] + 0.114f * img.Data[addr];
                         else
-                            curBr = (float)img.Data[addr];
+                            curBr = img.Data[addr];
                         if (curBr < minBr)
                         {
                             minBr = curBr;
@@ -188,14 +188,14 @@ using System.Data;
                             row["xyID"] = sID;     // identificador único de objeto
                             row["LocalX"] = mcX;
                             row["LocalY"] = mcY;
-                            row["pULX"] = (int)pUL.X;
-                            row["pULY"] = (int)pUL.Y;
-                            row["pBRX"] = (int)pBR.X;
-                            row["pBRY"] = (int)pBR.Y;
+                            row["pULX"] = pUL.X;
+                            row["pULY"] = pUL.Y;
+                            row["pBRX"] = pBR.X;
+                            row["pBRY"] = pBR.Y;
                             row["Assigned"] = false;
-                            row["AR"] = (double)0.0;
-                            row["DC"] = (double)0.0;
-                            row["Radious"] = (int)(rM);
+                            row["AR"] = 0.0;
+                            row["DC"] = 0.0;
+                            row["Radious"] = rM;
                             FoundStars.Rows.Add(row);
                             // Committed after each row so that Select and the overlap check for
                             // the next zone see it.
@@ -215,9 +215,9 @@ using System.Data;
                 // pixel is marked visited and grows the bounding box.
                 int addr = y * img.Stride + x * img.ColorPlanes;
                 if (img.ColorPlanes == 3)
-                    luma = 0.299f * (float)img.Data[addr + 2] + 0.587f * (float)img.Data[addr + 1] + 0.114f * (float)img.Data[addr];
+                    luma = 0.299f * img.Data[addr + 2] + 0.587f * img.Data[addr + 1] + 0.114f * img.Data[addr];
                 else
-                    luma = (float)img.Data[addr];
+                    luma = img.Data[addr];
                 if (luma > br)
                 {
                     mat[x, y] = true;
@@ -263,11 +263,11 @@ using System.Data;
                     {
                         int addr = py * img.Stride + px * stride;
                         if (img.ColorPlanes == 3)
-                            temp1 += 0.299f * (float)img.Data[addr + 2] + 0.587f * (float)img.Data[addr + 1] + 0.114f * (float)img.Data[addr];
+                            temp1 += 0.299f * img.Data[addr + 2] + 0.587f * img.Data[addr + 1] + 0.114f * img.Data[addr];
                         else
-                            temp1 += (float)img.Data[addr];
+                            temp1 += img.Data[addr];
                     }
-                    tL += (float)temp1;
+                    tL += temp1;
                     xIL += (float)px * temp1;
                 }
                 for (int py = pUL.Y; py <= pBR.Y; py++)
@@ -277,9 +277,9 @@ using System.Data;
                     for (int px = pUL.X; px <= pBR.X; px++)
                     {
                         if (img.ColorPlanes == 3)
-                            temp2 += 0.299f * (float)img.Data[addr + 2] + 0.587f * (float)img.Data[addr + 1] + 0.114f * (float)img.Data[addr];
+                            temp2 += 0.299f * img.Data[addr + 2] + 0.587f * img.Data[addr + 1] + 0.114f * img.Data[addr];
                         else
-                            temp2 += (float)img.Data[addr];
+                            temp2 += img.Data[addr];
                         addr += stride;
                     }
                     yIL += (float)py * temp2;
@@ -287,8 +287,8 @@ using System.Data;
                 // Asignamos las posibles soluciones 
                 if (tL > 0)
                 {
-                    pX = ((float)xIL) / ((float)tL);
-                    pY = ((float)yIL) / ((float)tL);
+                    pX = xIL / tL;
+                    pY = yIL / tL;
                 }
             }
         }
