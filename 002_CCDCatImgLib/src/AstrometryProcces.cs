@@ -208,7 +208,7 @@ using System.Data;
             /// <summary>
             /// Flood filling with limits
             /// </summary>
-            private bool floodFill4(ref RGBImage img, int w, int h, ref bool[,] mat, int x, int y, float br, ref System.Drawing.Point pUL, ref System.Drawing.Point pBR, int MaxObjLenght)
+            private bool floodFill4(ref RGBImage img, int w, int h, ref bool[,] visited, int x, int y, float br, ref System.Drawing.Point pUL, ref System.Drawing.Point pBR, int MaxObjLenght)
             {
                 float luma;
                 // A pixel at or below br is an edge of the object and returns true. A brighter
@@ -220,7 +220,7 @@ using System.Data;
                     luma = img.Data[addr];
                 if (luma > br)
                 {
-                    mat[x, y] = true;
+                    visited[x, y] = true;
                     // Localizamos los limites de la estrella o objeto
                     if (x > pBR.X) pBR.X = x;
                     if (x < pUL.X) pUL.X = x;
@@ -229,12 +229,12 @@ using System.Data;
                     // Evitamos trabajo innecesario debido a estrellas extendidas que producen basura
                     bool res = (pBR.X - pUL.X < MaxObjLenght && pBR.Y - pUL.Y < MaxObjLenght);
                     // Continuamos con el flood filling
-                    if (res && x + 1 < w && mat[x + 1, y] == false) res = floodFill4(ref img, w, h, ref mat, x + 1, y, br, ref pUL, ref pBR, MaxObjLenght);
+                    if (res && x + 1 < w && visited[x + 1, y] == false) res = floodFill4(ref img, w, h, ref visited, x + 1, y, br, ref pUL, ref pBR, MaxObjLenght);
                     // Visited flags keep each pixel from being entered twice. The recursion depth
                     // grows with the object size.
-                    if (res && x > 0 && mat[x - 1, y] == false) res = floodFill4(ref img, w, h, ref mat, x - 1, y, br, ref pUL, ref pBR, MaxObjLenght);
-                    if (res && y + 1 < h && mat[x, y + 1] == false) res = floodFill4(ref img, w, h, ref mat, x, y + 1, br, ref pUL, ref pBR, MaxObjLenght);
-                    if (res && y > 0 && mat[x, y - 1] == false) res = floodFill4(ref img, w, h, ref mat, x, y - 1, br, ref pUL, ref pBR, MaxObjLenght);
+                    if (res && x > 0 && visited[x - 1, y] == false) res = floodFill4(ref img, w, h, ref visited, x - 1, y, br, ref pUL, ref pBR, MaxObjLenght);
+                    if (res && y + 1 < h && visited[x, y + 1] == false) res = floodFill4(ref img, w, h, ref visited, x, y + 1, br, ref pUL, ref pBR, MaxObjLenght);
+                    if (res && y > 0 && visited[x, y - 1] == false) res = floodFill4(ref img, w, h, ref visited, x, y - 1, br, ref pUL, ref pBR, MaxObjLenght);
 
                     return res;
                 }
@@ -252,37 +252,37 @@ using System.Data;
             {
                 float xIL = 0.0f; float yIL = 0.0f;
                 float tL = 0.0f;
-                float temp1;
-                float temp2;
+                float columnSum;
+                float rowSum;
                 int stride = img.ColorPlanes;
                 // Hallamos las proyecciones X e Y de la celda
                 for (int px = pUL.X; px <= pBR.X; px++)
                 {
-                    temp1 = 0.0f;
+                    columnSum = 0.0f;
                     for (int py = pUL.Y; py <= pBR.Y; py++)
                     {
                         int addr = py * img.Stride + px * stride;
                         if (img.ColorPlanes == 3)
-                            temp1 += 0.299f * img.Data[addr + 2] + 0.587f * img.Data[addr + 1] + 0.114f * img.Data[addr];
+                            columnSum += 0.299f * img.Data[addr + 2] + 0.587f * img.Data[addr + 1] + 0.114f * img.Data[addr];
                         else
-                            temp1 += img.Data[addr];
+                            columnSum += img.Data[addr];
                     }
-                    tL += temp1;
-                    xIL += (float)px * temp1;
+                    tL += columnSum;
+                    xIL += (float)px * columnSum;
                 }
                 for (int py = pUL.Y; py <= pBR.Y; py++)
                 {
-                    temp2 = 0.0f;
+                    rowSum = 0.0f;
                     int addr = py * img.Stride + pUL.X * stride;
                     for (int px = pUL.X; px <= pBR.X; px++)
                     {
                         if (img.ColorPlanes == 3)
-                            temp2 += 0.299f * img.Data[addr + 2] + 0.587f * img.Data[addr + 1] + 0.114f * img.Data[addr];
+                            rowSum += 0.299f * img.Data[addr + 2] + 0.587f * img.Data[addr + 1] + 0.114f * img.Data[addr];
                         else
-                            temp2 += img.Data[addr];
+                            rowSum += img.Data[addr];
                         addr += stride;
                     }
-                    yIL += (float)py * temp2;
+                    yIL += (float)py * rowSum;
                 }
                 // Asignamos las posibles soluciones 
                 if (tL > 0)
