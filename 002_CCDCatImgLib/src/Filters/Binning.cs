@@ -40,12 +40,11 @@ using System;
 			int byplanes = tmp.ColorPlanes;
 			try
 			{
-				int y = 0;
+				int col = 0;
 				int index = 0;
-				// x walks output rows and y walks output columns.
-				for (int x = 0; x < newheight; x++)
+				for (int row = 0; row < newheight; row++)
 				{
-					for (y = 0; y < newwidth; y++)
+					for (col = 0; col < newwidth; col++)
 					{
 						// for each pixel color plane
 						for (int c = 0; c < byplanes; c++)
@@ -54,12 +53,12 @@ using System;
 							// as we process big pixels, we have to jump by quad pixel sectors
 							sum = 0;
 							int counter = 0;
-							m = (x * size * tmpstride);
-							for (k = x; k < x + size; k++)
+							m = (row * size * tmpstride);
+							for (k = row; k < row + size; k++)
 							{
 								if (k >= tmp.Height) break;
-								n = m + (y * size * byplanes);
-								for (l = y; l < y + size; l++)
+								n = m + (col * size * byplanes);
+								for (l = col; l < col + size; l++)
 								{
 									if (l < tmp.Width)
 									{
