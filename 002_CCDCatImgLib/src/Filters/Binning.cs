@@ -71,7 +71,7 @@ using System;
 							};
 							// The sum is divided by Divisor, not by the sample count. At size 2,
 							// divisor 4 gives the block mean and divisor 1 gives the plain sum.
-							sum /= (float)divisor;
+							sum /= divisor;
 							// index fills the output in row, column, plane order.
 							img.Data[index] = sum;
 							index++;

@@ -151,16 +151,16 @@ namespace CCDCatImgLib.Filters
 
                         // Example with porcent 1, source 0.6 and reference 0.4: 0.6 + 0.2 - 1 =
                         // -0.2.
-                        fimg = (fImgSrc + (float)Math.Abs(fImgSrc - fref) - 1) * porcent
+                        fimg = (fImgSrc + Math.Abs(fImgSrc - fref) - 1) * porcent
                              + (fImgSrc) * mp;
 
                         // The reference term gets a fixed weight of 0.1. Continuing the example,
                         // min(1, 0.2) * 0.1 + (-0.2) * 0.9 = -0.16.
-                        fimg =(float) Math.Min(1, fimg + fref) * fInf
+                        fimg = Math.Min(1, fimg + fref) * fInf
                              + fimg * fSup;
 
                         // Values are capped at 1 at each step, but nothing here raises them to 0.
-                        fimg = (float)Math.Min(1, fimg + destImaux.Data[z]);
+                        fimg = Math.Min(1, fimg + destImaux.Data[z]);
 
                         destImaux.Data[z] = fimg;
                     }

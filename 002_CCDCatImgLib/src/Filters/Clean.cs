@@ -139,7 +139,7 @@ namespace CCDCatImgLib.Filters
 
                         // Example with clean weight 0.1, source 0.6 and reference 0.4: (0.6 + 0.2
                         // - 1) * 0.1 + 0.6 * 0.9 = 0.52.
-                        fimg = (fImgSrc + (float)Math.Abs(fImgSrc - fref) - 1) * porcentClean
+                        fimg = (fImgSrc + Math.Abs(fImgSrc - fref) - 1) * porcentClean
                              + (fImgSrc) * porcentIClean;
                         // Inv blends the restore term with the source instead of the cleaned
                         // value. Continuing the example, restore 0.15 gives 0.92 * 0.15 + 0.52 *
@@ -147,12 +147,12 @@ namespace CCDCatImgLib.Filters
                         // is capped.
                         if (inv)
                         {
-                            fimg = (float)Math.Min(1, fimg + fref) * porcentRestore
+                            fimg = Math.Min(1, fimg + fref) * porcentRestore
                                  + (fImgSrc) * porcentIRestore;
                         }
                         else
                         {
-                            fimg = (float)Math.Min(1, fimg + fref) * porcentRestore
+                            fimg = Math.Min(1, fimg + fref) * porcentRestore
                                 + fimg * porcentIRestore;
                         }
                         destImaux.Data[z] = fimg;

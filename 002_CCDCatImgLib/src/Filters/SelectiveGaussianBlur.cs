@@ -124,7 +124,7 @@ public bool Lagrange { set { lagrange = value; } }
 								if (j < tmpwidth && nx <= r)
 								{
 									index = i * tmpstride + j * tmp.ColorPlanes;
-									sum += (float)tmp.Data[index + c];
+									sum += tmp.Data[index + c];
 									counter++;
 								}
 							}
@@ -149,7 +149,7 @@ public bool Lagrange { set { lagrange = value; } }
 								if (j < tmpwidth && nx <= r)
 								{
 									index = i * tmpstride + j * tmp.ColorPlanes;
-									float diff = (float)tmp.Data[index + c] - sum;
+									float diff = tmp.Data[index + c] - sum;
 									sum2 += diff * diff;
 								}
 							}

@@ -76,7 +76,7 @@ namespace CCDCatImgLib.ImgMath
 						float val = cImg.Data[pixel];
 						// The result is blended with the source. With val 0.6, operand 0.2 and
 						// Porcent 0.5: |0.6-0.2|*0.5 + 0.6*0.5 = 0.5.
-						val = (float)Math.Abs(val - tImg.Data[pixel])*porcent+val*porcentI;  //absolute difference value
+						val = Math.Abs(val - tImg.Data[pixel])*porcent+val*porcentI;  //absolute difference value
 						dstImg.Data[pixel]=val;
 						pixel++;
 						
