@@ -178,7 +178,7 @@ namespace CCDCatImgLib.Filters
             if (order > (xdim / 2))
             {
                 offset = order - xdim / 2;
-                order = (uint)xdim / 2;
+                order = xdim / 2;
                 denominator = 0;
                 for (uint k = offset; k <= offset + 2 * order; k++)
                 {
@@ -238,7 +238,7 @@ namespace CCDCatImgLib.Filters
                         uint count = offset;
                         float sum = 0.0f;
                         uint vj = j - order;
-                        uint probe = (uint)(inpixelsIdx + (vj*p));
+                        uint probe = inpixelsIdx + (vj*p);
 
                         for (uint u=vj; u<= j+order; u++)
                         {
@@ -264,7 +264,7 @@ namespace CCDCatImgLib.Filters
                         {
                             vj = 0;
                         }
-                        uint probe = (uint)(inpixelsIdx + (vj * p));
+                        uint probe = inpixelsIdx + (vj * p);
                         for (uint u = vj; u < xdim; u++)
                         {
                             scale += m_FilterVector[CurrentCount];

@@ -165,7 +165,7 @@ using System;
 						// dx holds the vertical fraction here and dy the horizontal one. Floor keeps
 						// both fractions in [0,1) also for ty in (-1,0), where iy is -1.
 						iy = (int)Math.Floor(ty);
-						dx = (float)(ty - iy);
+						dx = ty - iy;
 
 						// for each pixel
 						for (int x = 0; x < newWidth; x++)
@@ -173,7 +173,7 @@ using System;
 							// X coordinates
 							tx = x * xFactor - 0.5f;
 							ix = (int)Math.Floor(tx);
-							dy = (float)(tx - ix);
+							dy = tx - ix;
 
 							for(int k=0;k<colorplanes;k++)
 							{

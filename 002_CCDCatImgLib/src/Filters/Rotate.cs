@@ -230,10 +230,10 @@ using System;
 								iy2 = (iy == ylimit) ? iy : iy + 1;
 
 								// weights
-								if ((dx = (float)(tx - ix)) < 0) dx = 0;
+								if ((dx = tx - ix) < 0) dx = 0;
 								dx1 = 1.0f - dx;
 
-								if ((dy = (float)(ty - iy)) < 0) dy = 0;
+								if ((dy = ty - iy) < 0) dy = 0;
 								dy1 = 1.0f - dy;
 
 								index1 = index2 = iy * rowsize;
@@ -300,8 +300,8 @@ using System;
 								// whose neighbourhood starts at -1 and repeats the edge pixel.
 								ix = (int)Math.Floor(tx);
 								iy = (int)Math.Floor(ty);
-								dx = (float)(tx - ix);
-								dy = (float)(ty - iy);
+								dx = tx - ix;
+								dy = ty - iy;
 
 
 								for(int k=0;k<colorplanes;k++){

@@ -187,8 +187,8 @@ namespace CCDCatImgLib.Imaging
 			// 50, 100, 150.
 			for (int i=1; i < 4; i++)
 			{
-				idh =(int) (i*(width)/4);
-				idw =(int) (i*(height)/4);
+				idh = i*(width)/4;
+				idw = i*(height)/4;
 				g.DrawLine(pen2, idh, 0,idh,height-1);
 				g.DrawLine(pen2, 0, idw,width-1,idw);
 			}
