@@ -162,10 +162,9 @@ using System;
 					{
 						// Y coordinates
 						ty = y * yFactor - 0.5f;
-						// dx holds the vertical fraction here and dy the horizontal one. Floor keeps
-						// both fractions in [0,1) also for ty in (-1,0), where iy is -1.
+						// Floor keeps both fractions in [0,1) also for ty in (-1,0), where iy is -1.
 						iy = (int)Math.Floor(ty);
-						dx = ty - iy;
+						dy = ty - iy;
 
 						// for each pixel
 						for (int x = 0; x < newWidth; x++)
@@ -173,7 +172,7 @@ using System;
 							// X coordinates
 							tx = x * xFactor - 0.5f;
 							ix = (int)Math.Floor(tx);
-							dy = tx - ix;
+							dx = tx - ix;
 
 							for(int k=0;k<colorplanes;k++)
 							{
@@ -182,7 +181,7 @@ using System;
 								for (int m = -1; m < 3; m++)
 								{
 									// get Y cubic
-									Ky = Interpolation.BiCubicKernel(dx - m);
+									Ky = Interpolation.BiCubicKernel(dy - m);
 
 									// get Y offset
 									Cy = iy + m;
@@ -197,7 +196,7 @@ using System;
 									for (int n = -1; n < 3; n++)
 									{
 										// get X cubic
-										Kx = Ky * Interpolation.BiCubicKernel(n - dy);
+										Kx = Ky * Interpolation.BiCubicKernel(n - dx);
 
 										// get X offset
 										Cx = ix + n;
