@@ -181,16 +181,15 @@ namespace CCDCatImgLib.Imaging
 						  new Pen(System.Drawing.Color.Green), 
 						  new Pen(System.Drawing.Color.Red)};
 			//Draw Grid in fondo
-			int idh, idw;
-			// The grid lines sit at a quarter, a half and three quarters. idh is an x position
-			// taken from width and idw a y position taken from height; a width of 200 gives x =
-			// 50, 100, 150.
+			int gridX, gridY;
+			// The grid lines sit at a quarter, a half and three quarters of width and height; a
+			// width of 200 gives x = 50, 100, 150.
 			for (int i=1; i < 4; i++)
 			{
-				idh = i*(width)/4;
-				idw = i*(height)/4;
-				g.DrawLine(pen2, idh, 0,idh,height-1);
-				g.DrawLine(pen2, 0, idw,width-1,idw);
+				gridX = i*(width)/4;
+				gridY = i*(height)/4;
+				g.DrawLine(pen2, gridX, 0,gridX,height-1);
+				g.DrawLine(pen2, 0, gridY,width-1,gridY);
 			}
 			// Draw histogram
 			int	cant		=  Math.Max(1, depth/width);
