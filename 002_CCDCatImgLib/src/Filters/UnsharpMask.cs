@@ -89,12 +89,12 @@ namespace CCDCatImgLib.Filters
                 // Channel is a bit mask read from the low bit up: bit 0 selects plane 0, bit 1
                 // plane 1, and so on.
                 uint cover = (uint)channel;
-                int colorplanes, colorplanesCOV = srcImg.ColorPlanes;
+                int plane, planes = srcImg.ColorPlanes;
                 bool applycolor;
                 double descale;
                 int index;
-                for (colorplanes = 0; colorplanes < colorplanesCOV;
-                                             colorplanes++)
+                for (plane = 0; plane < planes;
+                                             plane++)
                 {
                     applycolor = ((cover & 1) != 0);
                     cover >>= 1;
@@ -107,7 +107,7 @@ namespace CCDCatImgLib.Filters
                             {
                                 // res is indexed with ImgAux's positions, so the blur must keep
                                 // the crop's size and layout.
-                                index = ImgAux.IndexOf(j, i, colorplanes);
+                                index = ImgAux.IndexOf(j, i, plane);
                                 float val = ImgAux.Data[index];
                                 // res is (Depth + 1) * value - Depth * blurred, clamped to [0, 1].
                                 // With Depth 1, value 0.6 and blurred 0.5 the result is 0.7; Depth
@@ -128,7 +128,7 @@ namespace CCDCatImgLib.Filters
                         {
                             for (int j = 0; j < res.Width; j++)
                             {
-                                index = ImgAux.IndexOf(j, i, colorplanes);
+                                index = ImgAux.IndexOf(j, i, plane);
                                 val = ImgAux.Data[index];
                                 res.Data[index] = val;
                             }

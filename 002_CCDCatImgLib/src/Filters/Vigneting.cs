@@ -197,16 +197,16 @@ namespace CCDCatImgLib.Filters
             // the unscaled background.
             RGBImageStats pStats = new RGBImageStats(pBlur);
             int i = 0, j = 0, windowindex;
-            int colorplanes;
+            int plane;
             float val;
             for (i = 0, windowindex = 0; i < Height; i++)
             {
                 for (j = 0; j < Width; j++)
                 {
-                    for (colorplanes = 0; colorplanes < img.ColorPlanes;
-                                          colorplanes++)
+                    for (plane = 0; plane < img.ColorPlanes;
+                                          plane++)
                     {
-                        val = pBlur.Data[windowindex] * pStats.Median[colorplanes];
+                        val = pBlur.Data[windowindex] * pStats.Median[plane];
                         pBlur.Data[windowindex] = val;
                         windowindex++;
                     }
@@ -217,8 +217,8 @@ namespace CCDCatImgLib.Filters
             {
                 for (j = 0; j < Width; j++)
                 {
-                    for (colorplanes = 0; colorplanes < img.ColorPlanes;
-                                          colorplanes++)
+                    for (plane = 0; plane < img.ColorPlanes;
+                                          plane++)
                     {
                         val = 1.0F - pBlur.Data[windowindex];
                         res.Data[windowindex] = res.Data[windowindex] * val;
@@ -230,10 +230,10 @@ namespace CCDCatImgLib.Filters
             {
                 for (j = 0; j < Width; j++)
                 {
-                    for (colorplanes = 0; colorplanes < img.ColorPlanes;
-                                          colorplanes++)
+                    for (plane = 0; plane < img.ColorPlanes;
+                                          plane++)
                     {
-                        val = res.Data[windowindex] * (1 - pStats.Median[colorplanes]);
+                        val = res.Data[windowindex] * (1 - pStats.Median[plane]);
                         res.Data[windowindex] = val;
                         windowindex++;
                     }
