@@ -86,13 +86,13 @@ namespace CCDCatImgLib.Filters
             RGBImage realimg = new RGBImage(Width, Height, ImgAux.ColorPlanes);
             realimg.Depth = ImgAux.Depth;
             int xStride = ImgAux.Stride;
-            int xHeight;
+            int winCol;
             int index;
             int k = size;
             // The window is a disc, not a square: an offset counts when dx² + dy² <= k². For k = 3
             // that is 29 pixels, fewer at the borders. The centre always counts, so count is never
             // 0, and k = 0 uses the pixel alone.
-            float areaRect = k * k;
+            float radius2 = k * k;
             float Average, stdev;
             
             // Each element costs two passes over its window, so the run time grows with the square
@@ -105,24 +105,24 @@ namespace CCDCatImgLib.Filters
                     {                        
                         int count = 0;
                         Average = 0;
-                        int ksizeinc;
+                        int winRow;
                         float dy, dx, sum;
                         /*Calculo del valor Promedio La imagen*/
-                        for (ksizeinc = i - k; ksizeinc <= i + k; ksizeinc++)
+                        for (winRow = i - k; winRow <= i + k; winRow++)
                         {
-                            if (ksizeinc < 0) continue;
-                            if (ksizeinc >= Height) break;
+                            if (winRow < 0) continue;
+                            if (winRow >= Height) break;
                             
-                            dy = i - ksizeinc;
+                            dy = i - winRow;
                             dy *= dy;
-                            index = ksizeinc * xStride;
-                            for (xHeight = j - k; xHeight <= j + k; xHeight++)
+                            index = winRow * xStride;
+                            for (winCol = j - k; winCol <= j + k; winCol++)
                             {
-                                if (xHeight < 0) continue;
-                                dx = dy + (float)(j - xHeight) * (float)(j - xHeight);
-                                if (xHeight < Width && dx <= areaRect)
+                                if (winCol < 0) continue;
+                                dx = dy + (float)(j - winCol) * (float)(j - winCol);
+                                if (winCol < Width && dx <= radius2)
                                 {
-                                    index = ksizeinc * xStride + xHeight * ImgAux.ColorPlanes;
+                                    index = winRow * xStride + winCol * ImgAux.ColorPlanes;
                                     Average += ImgAux.Data[index+a];
                                     count++;
                                 }
@@ -133,21 +133,21 @@ namespace CCDCatImgLib.Filters
                         stdev = 0;
                         float val;
                         /*Calculo de la Desviacion tipica de la Img*/
-                        for (ksizeinc = i - k; ksizeinc <= i + k; ksizeinc++)
+                        for (winRow = i - k; winRow <= i + k; winRow++)
                         {
-                            if (ksizeinc < 0) continue;
-                            if (ksizeinc >= Height) break;
-                            index = ksizeinc * xStride;
-                            dy = i - ksizeinc;
+                            if (winRow < 0) continue;
+                            if (winRow >= Height) break;
+                            index = winRow * xStride;
+                            dy = i - winRow;
                             dy *= dy;
-                            for (xHeight = j - k; xHeight <= j + k; xHeight++)
+                            for (winCol = j - k; winCol <= j + k; winCol++)
                             {
-                                index += xHeight * ImgAux.ColorPlanes;
-                                if (xHeight < 0) continue;
-                                sum = dy + (float)(j - xHeight) * (float)(j - xHeight);
-                                if (xHeight < Width && sum <= areaRect)
+                                index += winCol * ImgAux.ColorPlanes;
+                                if (winCol < 0) continue;
+                                sum = dy + (float)(j - winCol) * (float)(j - winCol);
+                                if (winCol < Width && sum <= radius2)
                                 {
-                                    index = ksizeinc * xStride + xHeight * ImgAux.ColorPlanes;
+                                    index = winRow * xStride + winCol * ImgAux.ColorPlanes;
                                     val = ImgAux.Data[index+a] - Average;
                                     stdev += val * val;
                                 }
