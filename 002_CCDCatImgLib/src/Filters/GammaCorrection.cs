@@ -78,7 +78,6 @@ namespace CCDCatImgLib.Filters
             // depth.
             RGBImage lastImg = new RGBImage(tempImg.Width, tempImg.Height, tempImg.ColorPlanes);
             lastImg.Depth = tempImg.Depth;
-			int	colorPlanes = colorplanes;
 			int	pos = 0;
 			// Each output value is value^(1/gamma), capped at 1. For example, gamma 2.2 maps 0.25
 			// to about 0.53.
@@ -89,7 +88,7 @@ namespace CCDCatImgLib.Filters
 				for ( x = 0; x < width; x++ )
 				{
 					// for each pixel
-					for ( int n = 0; n < colorPlanes; n++, pos++ )
+					for ( int n = 0; n < colorplanes; n++, pos++ )
 					{
 						// gamma correction
 						float tmp = (float) Math.Min( 1.0, Math.Pow( (double) tempImg.Data[pos], exponent ) );
