@@ -81,7 +81,7 @@ namespace CCDCatImgLib.Filters
             RGBImage destImg = new RGBImage(Width, Height,srcImg.ColorPlanes);
             destImg.Depth = srcImg.Depth;
             int xStride = srcImg.Stride;
-            int xWidth;
+            int destCol;
             int index, destindex;
             int colorplanes = srcImg.ColorPlanes;
 
@@ -90,12 +90,12 @@ namespace CCDCatImgLib.Filters
             // Width 4, column 0 goes to column 3.
             for (int i = 0, z = 0; i < Height; i++)
             {
-                xWidth = Width;
+                destCol = Width;
                 index = i * xStride;
                 for (int j = 0; j < Width; j++)
                 {
-                    xWidth--;
-                    destindex = index + (xWidth * colorplanes);
+                    destCol--;
+                    destindex = index + (destCol * colorplanes);
 
                     for (int a = 0; a < colorplanes; a++, z++)
                     {
@@ -119,17 +119,17 @@ namespace CCDCatImgLib.Filters
             RGBImage destImg = new RGBImage(Width, Height, srcImg.ColorPlanes);
             destImg.Depth = srcImg.Depth;
             int xStride = srcImg.Stride;
-            int xWidth;
+            int destRow;
             int index, destindex;
             int colorplanes = srcImg.ColorPlanes;
 
             // Source row i is written to destination row Height-1-i; with Height 3, row 0 goes to
             // row 2.
-            xWidth = Height;
+            destRow = Height;
             for (int i = 0, z = 0; i < Height; i++)
             {
-                xWidth--;
-                index = xWidth * xStride;
+                destRow--;
+                index = destRow * xStride;
                 for (int j = 0; j < Width; j++)
                 {
                     destindex = index + (j * colorplanes);
@@ -155,7 +155,7 @@ namespace CCDCatImgLib.Filters
             RGBImage destImg = new RGBImage(Height, Width, srcImg.ColorPlanes);
             destImg.Depth = srcImg.Depth;
             int xStride = destImg.Stride;
-            int xWidth;
+            int destRow;
             int index, destindex;
             int colorplanes = srcImg.ColorPlanes;
 
@@ -165,11 +165,11 @@ namespace CCDCatImgLib.Filters
             for (int i = 0, z = 0; i < Height; i++)
             {
                 index = i * colorplanes;
-                xWidth = Width;
+                destRow = Width;
                 for (int j = 0; j < Width; j++)
                 {
-                    xWidth--;
-                    destindex =(xWidth * xStride) + index;
+                    destRow--;
+                    destindex =(destRow * xStride) + index;
 
                     for (int a = 0; a < colorplanes; a++,z++)
                     {
@@ -193,18 +193,18 @@ namespace CCDCatImgLib.Filters
             RGBImage destImg = new RGBImage(Height, Width, srcImg.ColorPlanes);
             destImg.Depth = srcImg.Depth;
             int xStride = destImg.Stride;
-            int xWidth;
+            int destCol;
             int index, destindex;
             int colorplanes = srcImg.ColorPlanes;
 
             // Source pixel (row i, column j) goes to destination row j, column Height-1-i, a
             // quarter turn clockwise. With Height 2 the source's top-left pixel ends at row 0,
             // column 1.
-            xWidth = Height;
+            destCol = Height;
             for (int i = 0, z = 0; i < Height; i++)
             {
-                xWidth--;
-                index = colorplanes * xWidth;
+                destCol--;
+                index = colorplanes * destCol;
                 for (int j = 0; j < Width; j++)
                 {
                     destindex = j * xStride + index;
@@ -228,21 +228,21 @@ namespace CCDCatImgLib.Filters
             RGBImage destImg = new RGBImage(Width, Height, srcImg.ColorPlanes);
             destImg.Depth = srcImg.Depth;
             int xStride = srcImg.Stride;
-            int xWidth, xHeight;
+            int destCol, destRow;
             int index, destindex;
             int colorplanes = srcImg.ColorPlanes;
 
             // Both row and column are reversed, so (i, j) goes to (Height-1-i, Width-1-j).
-            xHeight = Height;
+            destRow = Height;
             for (int i = 0, z = 0; i < Height; i++)
             {
-                xWidth = Width;
-                xHeight--;
-                index = xHeight * xStride;
+                destCol = Width;
+                destRow--;
+                index = destRow * xStride;
                 for (int j = 0; j < Width; j++)
                 {
-                    xWidth--;
-                    destindex = index +(xWidth * colorplanes);
+                    destCol--;
+                    destindex = index +(destCol * colorplanes);
                     for (int a = 0; a < colorplanes; a++,z++)
                     {
                         destImg.Data[destindex + a] = srcImg.Data[z];
