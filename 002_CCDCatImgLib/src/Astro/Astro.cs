@@ -130,13 +130,12 @@ namespace CCDCatImgLib.Astro
 			ref double Acimut,ref double Altitude)
 		{
 			Time t = new Time();
-			double  tsl,H,tl;
+			double  tsl,H;
 
 			tsl = t.SideralLocalTime(day, month, year, hour, longitude);
-			tl=tsl;
 		
 			// Hour angle in hours, wrapped once into 0 to 24 and then converted to degrees.
-			H=tl-RA;
+			H=tsl-RA;
 			if(H < 0) H = H + 24;
 			H = H*15;
 
