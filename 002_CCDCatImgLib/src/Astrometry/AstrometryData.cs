@@ -277,12 +277,10 @@ namespace CCDCatImgLib.Astrometry
 			double pdesvsy = pdesvcy / ppffl * 3600 / deg2rad;
 			double pdesvst = Math.Sqrt(rest / (numSt - 3));
 			double pdesvss = pdesvst / ppffl * 3600 / deg2rad;
-			double xp = xP;
-			double yp = yP;
 			// Converts the target pixel to tangent-plane coordinates: the fitted correction plus
 			// the scaled pixel position.
-			double px = u[0] * xp + u[1] * yp + u[2] + xp / ppffl;
-			double py = v[0] * xp + v[1] * yp + v[2] + yp / ppffl;
+			double px = u[0] * xP + u[1] * yP + u[2] + xP / ppffl;
+			double py = v[0] * xP + v[1] * yP + v[2] + yP / ppffl;
 			u[1] = cos_ref - py * sin_ref;
 			double rr = Math.Sqrt(px * px + u[1] * u[1]);
 			// Atan alone covers half a turn; adding PI when the denominator is negative restores
