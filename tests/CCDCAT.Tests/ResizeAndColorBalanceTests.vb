@@ -2,8 +2,8 @@ Imports CCDCAT
 Imports CCDCatImgLib
 Imports W = CCDCAT.Tests.ImgContainerTests
 
-''' <summary>Faults the first commit's comments told of, seen from the program's windows.</summary>
-Public Class CommentFaultTests
+''' <summary>Tamaño and Niveles RGB, driven from the program's windows.</summary>
+Public Class ResizeAndColorBalanceTests
     ''' <summary>
     ''' Tamaño on a 1000x800 image, which opens at 70%, scales the image's own size; the Niveles RGB
     ''' boxes take a lone sign, letters and an empty box on the way to a negative value.

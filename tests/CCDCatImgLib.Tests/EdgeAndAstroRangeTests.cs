@@ -9,8 +9,9 @@ using CCDCatImgLib.ImgMath;
 using CCDCatImgLib.Imaging;
 using Xunit;
 
-// Faults the first commit's comments told of, each mended.
-public class CommentFaultTests
+// Filters at image edges, on planes and on rectangles; astronomical angles, times, plate solutions
+// and star IDs.
+public class EdgeAndAstroRangeTests
 {
     static RGBImage Flat(int w, int h, int planes, float v)
     {
@@ -22,7 +23,7 @@ public class CommentFaultTests
     [Fact]
     public void FiltersKeepEdgePixelsPlanesAndRectangles()
     {
-        // Bicubic resize and rotation of a flat image stay flat at the edges (were 0.4896 and 0.42);
+        // Bicubic resize and rotation of a flat image stay flat at the edges;
         // a nearest rotation gives the fill colour just outside the top and left edges.
         Assert.All(new Resize(8, 8, InterpolationMethod.Bicubic).Apply(Flat(4, 4, 1, 0.5f)).Data, v => Assert.Equal(0.5f, v, 4));
         Assert.All(new Rotate(30, InterpolationMethod.Bicubic).Apply(Flat(10, 10, 1, 0.5f)).Data,
@@ -31,8 +32,8 @@ public class CommentFaultTests
         Assert.Equal(0f, rot.Data[rot.IndexOf(6, 0, 0)]);
         Assert.Equal(0f, rot.Data[rot.IndexOf(0, 4, 0)]);
 
-        // A hot pixel: no Amount leaves the image (was all 0); Amount 100 with "Usar Gaussiana"
-        // unchecked puts the mean of the others in its place (was 0.48).
+        // A hot pixel: no Amount leaves the image; Amount 100 with "Usar Gaussiana"
+        // unchecked puts the mean of the others in its place.
         RGBImage hot = Flat(9, 9, 1, 0.5f);
         hot.Data[40] = 0.8f;
         var sgb = new SelectiveGaussianBlur();
@@ -42,10 +43,10 @@ public class CommentFaultTests
         sgb.Amount = 100;
         Assert.Equal(0.5f, sgb.Apply(hot).Data[40], 4);
 
-        // Shift keeps the top-left pixel (was 1).
+        // Shift keeps the top-left pixel.
         Assert.Equal(0.5f, new Shift().Apply(Flat(4, 4, 1, 0.5f)).Data[0], 4);
 
-        // DDP colour enhance divides every plane by its own blurred value (G, B were 0.2667, 0.1333).
+        // DDP colour enhance divides every plane by its own blurred value.
         var rgb = new RGBImage(6, 6, 3);
         for (int i = 0; i < rgb.Data.Length; i++) rgb.Data[i] = 0.2f * (i % 3 + 1);
         var ddp = new DDP(1, 1, 1, 0);
@@ -53,15 +54,14 @@ public class CommentFaultTests
         RGBImage d = ddp.Apply(rgb);
         Assert.Equal(new[] { 0.125f, 0.25f, 0.5f }, new[] { d.Data[21], d.Data[22], d.Data[23] }, new Near(1e-4f));
 
-        // A sequence cuts to the rectangle once (was 3x3).
+        // A sequence cuts to the rectangle once.
         var seq = new FiltersSequence();
         seq.Add(new GammaCorrection(1));
         seq.Add(new Invert());
         RGBImage cut = seq.Apply(Flat(10, 10, 1, 0.5f), new Rectangle(2, 2, 5, 5));
         Assert.Equal(new[] { 5, 5 }, new[] { cut.Width, cut.Height });
 
-        // Image operations on a rectangle lower in a narrow image equal those on the cut
-        // (Diferencia of an image with itself was -0.0575 here, not 0).
+        // Image operations on a rectangle lower in a narrow image equal those on the cut.
         var tall = new RGBImage(3, 300, 1);
         for (int i = 0; i < tall.Data.Length; i++) tall.Data[i] = 0.1f + (i / 3) / 400f;
         var rect = new Rectangle(0, 23, 3, 254);
@@ -78,7 +78,7 @@ public class CommentFaultTests
             Assert.Equal(0, bmp.GetPixel(0, 30).B);
         }
 
-        // Clean and Vigneting take their constructors' percentages as percentages (were -67.5 and 1).
+        // Clean and Vigneting take their constructors' percentages as percentages.
         Assert.Equal(0.475f, new Clean().Apply(Flat(20, 20, 1, 0.5f)).Data[210], 4);
         RGBImage bump = Flat(9, 9, 1, 0.5f);
         bump.Data[40] = 0.51f;
@@ -88,7 +88,7 @@ public class CommentFaultTests
     [Fact]
     public void AnglesAndTimesFoldIntoOneTurnAndTwoStarPolarFormsRoundTrip()
     {
-        // Right ascensions and sidereal times fold into 0..360 and 0..24 (were -90, -10.82, -2.75).
+        // Right ascensions and sidereal times fold into 0..360 and 0..24.
         double ra = 0, dc = 0, r = 0;
         new Coordinates().Rect2Esferic(0, -1, 0, ref ra, ref dc, ref r);
         Assert.Equal(270, ra, 9);
@@ -97,11 +97,10 @@ public class CommentFaultTests
         Assert.Equal(13.18, t.SideralTime(10, 4, 1987, 0), 0.01);
         Assert.Equal(21.25, t.SideralLocalTime(10, 4, 1987, 19 + 21 / 60.0, -170), 0.01);
 
-        // 1582-10-15 is the first Gregorian day (was 2299170.5).
+        // 1582-10-15 is the first Gregorian day.
         Assert.Equal(2299160.5, t.JulianDay(15, 10, 1582, 0), 6);
 
-        // The two-star drift is star 2's less star 1's, and its inverse gives back the polar
-        // errors (were 0.008727, 0.005236).
+        // The two-star drift is star 2's less star 1's, and its inverse gives back the polar errors.
         var pa = new PolarAlign();
         var t1 = new DateTime(2020, 3, 1, 22, 0, 0);
         var t2 = new DateTime(2020, 3, 1, 23, 30, 0);
@@ -115,7 +114,7 @@ public class CommentFaultTests
         Assert.Equal(0.5, alt, 9);
         Assert.Equal(0.3, az, 9);
 
-        // A plate solution west of AR 0 gives 23.95 (was -0.05).
+        // A plate solution west of AR 0 gives 23.95.
         var data = new AstrometryData();
         foreach (var s in new[] { new[] { 0.0, 0 }, new[] { 100.0, 0 }, new[] { 0.0, 200 } })
             data.KnownStarsData.Rows.Add("s", "c", "k", 0.1 + s[0] / 1000, 20 - s[1] / 100, s[0], s[1]);
@@ -123,7 +122,7 @@ public class CommentFaultTests
         Assert.True(data.CalcMat(-150, 0, ref ra, ref dc, ref msg));
         Assert.Equal(23.95, ra, 9);
 
-        // Stars clicked at (12,345) and (123,45) are two stars (their IDs were both "12345").
+        // Stars clicked at (12,345) and (123,45) are two stars.
         var field = Flat(160, 400, 1, 0.1f);
         foreach (var s in new[] { new Point(12, 345), new Point(123, 45) })
         {

@@ -8,7 +8,7 @@ using Xunit;
 
 namespace NetImgLib.Tests
 {
-    public class CommentFaultTests
+    public class ConstructorGreyAndAstrometryTests
     {
         [Fact]
         public void ConstructorsGreyWindowsStarIDsAndThreeStarPlateGiveTheRightResult()
