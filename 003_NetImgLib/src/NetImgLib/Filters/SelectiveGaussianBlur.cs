@@ -204,16 +204,16 @@ namespace NetImgLib.Filters
             }
             else
             {
-                float HalfPixLevel;
-                float HalfSpaceLevel;
-                float FullLevel;
+                float meanR;
+                float meanG;
+                float meanB;
                 // do the job
                 byte* pB;
                 for (j = 0; j < height; j++)
                 {
                     for (i = 0; i < width; i++)
                     {
-                        HalfPixLevel = 0; HalfSpaceLevel = 0; FullLevel = 0;
+                        meanR = 0; meanG = 0; meanB = 0;
                         ss = 0;
                         // In colour both passes apply the round window, so ss counts only pixels
                         // within the circle.
@@ -243,17 +243,17 @@ namespace NetImgLib.Filters
                                             // red, 1 green and 0 blue; each channel is averaged
                                             // separately.
                                             pB = &src[yy * srcStride + xx * 3];
-                                            HalfPixLevel += (float)(*(pB + (2)));
-                                            HalfSpaceLevel += (float)(*(pB + 1));
-                                            FullLevel += (float)(*pB);
+                                            meanR += (float)(*(pB + (2)));
+                                            meanG += (float)(*(pB + 1));
+                                            meanB += (float)(*pB);
                                             ++ss;
                                         }
                                     }
                                 }
                             }
-                        HalfPixLevel = HalfPixLevel / ss;
-                        HalfSpaceLevel = HalfSpaceLevel / ss;
-                        FullLevel = FullLevel / ss;
+                        meanR = meanR / ss;
+                        meanG = meanG / ss;
+                        meanB = meanB / ss;
 
                         // Standard Deviation
                         float stdevR;
@@ -283,11 +283,11 @@ namespace NetImgLib.Filters
                                         if (xx < width && xw <= wsize)
                                         {
                                             pB = &src[yy * srcStride + xx * 3];
-                                            float val = ((float)(*(pB + 2)) - HalfPixLevel);
+                                            float val = ((float)(*(pB + 2)) - meanR);
                                             stdevR += val * val;
-                                            val = ((float)(*(pB + 1)) - HalfSpaceLevel);
+                                            val = ((float)(*(pB + 1)) - meanG);
                                             stdevG += val * val;
-                                            val = ((float)(*pB) - FullLevel);
+                                            val = ((float)(*pB) - meanB);
                                             stdevB += val * val;
                                         }
                                     }
@@ -304,19 +304,19 @@ namespace NetImgLib.Filters
                         // Re-point at the centre pixel after the window loops have moved pB.
                         pB = &src[(j) * srcStride + i * (3)];
                         float NewBColor = (float)(*(pB + 2));
-                        if (!(sigmahi) && sigmalow && HalfPixLevel - NewBColor > sigmaR) NewBColor = HalfPixLevel;
-                        if (sigmahi && !(sigmalow) && NewBColor - HalfPixLevel > sigmaR) NewBColor = HalfPixLevel;
-                        if (sigmahi && sigmalow && Math.Abs(NewBColor - HalfPixLevel) > sigmaR) NewBColor = HalfPixLevel;
+                        if (!(sigmahi) && sigmalow && meanR - NewBColor > sigmaR) NewBColor = meanR;
+                        if (sigmahi && !(sigmalow) && NewBColor - meanR > sigmaR) NewBColor = meanR;
+                        if (sigmahi && sigmalow && Math.Abs(NewBColor - meanR) > sigmaR) NewBColor = meanR;
                         *(dst + (2)) = (byte)NewBColor;
                         NewBColor = (float)(*(pB + 1));
-                        if (!(sigmahi) && sigmalow && HalfSpaceLevel - NewBColor > sigmaG) NewBColor = HalfSpaceLevel;
-                        if (sigmahi && !(sigmalow) && NewBColor - HalfSpaceLevel > sigmaG) NewBColor = HalfSpaceLevel;
-                        if (sigmahi && sigmalow && Math.Abs(NewBColor - HalfSpaceLevel) > sigmaG) NewBColor = HalfSpaceLevel;
+                        if (!(sigmahi) && sigmalow && meanG - NewBColor > sigmaG) NewBColor = meanG;
+                        if (sigmahi && !(sigmalow) && NewBColor - meanG > sigmaG) NewBColor = meanG;
+                        if (sigmahi && sigmalow && Math.Abs(NewBColor - meanG) > sigmaG) NewBColor = meanG;
                         *(dst + (1)) = (byte)NewBColor;
                         NewBColor = (float)(*pB);
-                        if (!(sigmahi) && sigmalow && FullLevel - NewBColor > sigmaB) NewBColor = FullLevel;
-                        if (sigmahi && !(sigmalow) && NewBColor - FullLevel > sigmaB) NewBColor = FullLevel;
-                        if (sigmahi && sigmalow && Math.Abs(NewBColor - FullLevel) > sigmaB) NewBColor = FullLevel;
+                        if (!(sigmahi) && sigmalow && meanB - NewBColor > sigmaB) NewBColor = meanB;
+                        if (sigmahi && !(sigmalow) && NewBColor - meanB > sigmaB) NewBColor = meanB;
+                        if (sigmahi && sigmalow && Math.Abs(NewBColor - meanB) > sigmaB) NewBColor = meanB;
                         *dst = (byte)NewBColor;
                         ++dst;
                         ++dst;

@@ -213,9 +213,9 @@ namespace NetImgLib.Filters
             }
             else
             {
-                float HalfPixLevel;
-                float HalfSpaceLevel;
-                float FullLevel;
+                float meanR;
+                float meanG;
+                float meanB;
                 // do the job
                 float pixelp;
                 byte* pB;
@@ -232,7 +232,7 @@ namespace NetImgLib.Filters
                         float intensity4G = src[pbase + 1];
                         float intensity4B = src[pbase];
 
-                        HalfPixLevel = 0; HalfSpaceLevel = 0; FullLevel = 0;
+                        meanR = 0; meanG = 0; meanB = 0;
                         ss = 0;
                         for (yy = j - w; yy <= j + w; yy++)
                             if (yy >= 0)
@@ -257,9 +257,9 @@ namespace NetImgLib.Filters
                                         if (xx < width && xw <= wsize)
                                         {
                                             pB = &src[yy * srcStride + xx * 3];
-                                            HalfPixLevel += (float)(*(pB + (2)));
-                                            HalfSpaceLevel += (float)(*(pB + 1));
-                                            FullLevel += (float)(*pB);
+                                            meanR += (float)(*(pB + (2)));
+                                            meanG += (float)(*(pB + 1));
+                                            meanB += (float)(*pB);
                                             // Absolute difference of each neighbour from the
                                             // centre pixel, per channel, for sorting below.
                                             ReadPix[mbase] = (int)System.Math.Abs((*(pB + (2))) - intensity4);
@@ -272,9 +272,9 @@ namespace NetImgLib.Filters
                                 }
                             }
 
-                        HalfPixLevel = HalfPixLevel / ss;
-                        HalfSpaceLevel = HalfSpaceLevel / ss;
-                        FullLevel = FullLevel / ss;
+                        meanR = meanR / ss;
+                        meanG = meanG / ss;
+                        meanB = meanB / ss;
 
                         // Only the first mbase entries are filled, so the sort is limited to them;
                         // entries left over from earlier pixels are ignored.
@@ -323,11 +323,11 @@ namespace NetImgLib.Filters
                                         if (xx < width && xw <= wsize)
                                         {
                                             pB = &src[yy * srcStride + xx * 3];
-                                            float val = ((float)(*(pB + 2)) - HalfPixLevel);
+                                            float val = ((float)(*(pB + 2)) - meanR);
                                             stdevR += val * val;
-                                            val = ((float)(*(pB + 1)) - HalfSpaceLevel);
+                                            val = ((float)(*(pB + 1)) - meanG);
                                             stdevG += val * val;
-                                            val = ((float)(*pB) - FullLevel);
+                                            val = ((float)(*pB) - meanB);
                                             stdevB += val * val;
                                         }
                                     }
@@ -344,25 +344,25 @@ namespace NetImgLib.Filters
                         float OldPixLevel = (float)(*(pB + 2));
                         // Same mean-without-centre as in the greyscale branch, computed before
                         // OldPixLevel is overwritten by the sharpened value.
-                        NewLevel = (HalfPixLevel - OldPixLevel / ss) * ss / (ss - 1);
-                        if (!(sigmahi) && sigmalow && HalfPixLevel - OldPixLevel < sigmaR || (sigmahi && !(sigmalow) && OldPixLevel - HalfPixLevel < sigmaR) || (sigmahi && sigmalow && Math.Abs(OldPixLevel - HalfPixLevel) < sigmaR))
-                            OldPixLevel = Channel * OldPixLevel - amount * HalfPixLevel;
+                        NewLevel = (meanR - OldPixLevel / ss) * ss / (ss - 1);
+                        if (!(sigmahi) && sigmalow && meanR - OldPixLevel < sigmaR || (sigmahi && !(sigmalow) && OldPixLevel - meanR < sigmaR) || (sigmahi && sigmalow && Math.Abs(OldPixLevel - meanR) < sigmaR))
+                            OldPixLevel = Channel * OldPixLevel - amount * meanR;
                         else OldPixLevel = NewLevel;
                         OldPixLevel = Math.Min(255, Math.Max(OldPixLevel, 0));
                         *(dst + (2)) = (byte)OldPixLevel;
                         // Reloads the green source value, because OldPixLevel now holds the red
                         // result.
                         OldPixLevel = (float)(*(pB + 1));
-                        NewLevel = (HalfSpaceLevel - OldPixLevel / ss) * ss / (ss - 1);
-                        if (!(sigmahi) && sigmalow && HalfSpaceLevel - OldPixLevel < sigmaG || (sigmahi && !(sigmalow) && OldPixLevel - HalfSpaceLevel < sigmaG) || (sigmahi && sigmalow && Math.Abs(OldPixLevel - HalfSpaceLevel) < sigmaG))
-                            OldPixLevel = Channel * OldPixLevel - amount * HalfSpaceLevel;
+                        NewLevel = (meanG - OldPixLevel / ss) * ss / (ss - 1);
+                        if (!(sigmahi) && sigmalow && meanG - OldPixLevel < sigmaG || (sigmahi && !(sigmalow) && OldPixLevel - meanG < sigmaG) || (sigmahi && sigmalow && Math.Abs(OldPixLevel - meanG) < sigmaG))
+                            OldPixLevel = Channel * OldPixLevel - amount * meanG;
                         else OldPixLevel = NewLevel;
                         OldPixLevel = Math.Min(255, Math.Max(OldPixLevel, 0));
                         *(dst + (1)) = (byte)OldPixLevel;
                         OldPixLevel = (float)(*pB);
-                        NewLevel = (FullLevel - OldPixLevel / ss) * ss / (ss - 1);
-                        if (!(sigmahi) && sigmalow && FullLevel - OldPixLevel < sigmaB || (sigmahi && !(sigmalow) && OldPixLevel - FullLevel < sigmaB) || (sigmahi && sigmalow && Math.Abs(OldPixLevel - FullLevel) < sigmaB))
-                            OldPixLevel = Channel * OldPixLevel - amount * FullLevel;
+                        NewLevel = (meanB - OldPixLevel / ss) * ss / (ss - 1);
+                        if (!(sigmahi) && sigmalow && meanB - OldPixLevel < sigmaB || (sigmahi && !(sigmalow) && OldPixLevel - meanB < sigmaB) || (sigmahi && sigmalow && Math.Abs(OldPixLevel - meanB) < sigmaB))
+                            OldPixLevel = Channel * OldPixLevel - amount * meanB;
                         else OldPixLevel = NewLevel;
                         OldPixLevel = Math.Min(255, Math.Max(OldPixLevel, 0));
                         *dst = (byte)OldPixLevel;

@@ -205,16 +205,16 @@ namespace NetImgLib.Filters
             }
             else
             {
-                float HalfPixLevel;
-                float HalfSpaceLevel;
-                float FullLevel;
+                float meanR;
+                float meanG;
+                float meanB;
                 // do the job
                 byte* pB;
                 for ( j = 0; j < height; j++ )
                 {
                     for ( i = 0; i < width; i++ )
                     {
-                        HalfPixLevel = 0; HalfSpaceLevel = 0; FullLevel = 0;
+                        meanR = 0; meanG = 0; meanB = 0;
                         ss = 0;
                         for (yy = j - w; yy <= j + w; yy++)
                             if (yy >= 0)
@@ -239,17 +239,17 @@ namespace NetImgLib.Filters
                                         if (xx < width && xw <= wsize)
                                         {
                                             pB = &src[yy * srcStride + xx * 3];
-                                            HalfPixLevel += (float)(*(pB + (2)));
-                                            HalfSpaceLevel += (float)(*(pB + 1));
-                                            FullLevel += (float)(*pB);
+                                            meanR += (float)(*(pB + (2)));
+                                            meanG += (float)(*(pB + 1));
+                                            meanB += (float)(*pB);
                                             ++ss;
                                         }
                                     }
                                 }
                             }
-                        HalfPixLevel = HalfPixLevel / ss;
-                        HalfSpaceLevel = HalfSpaceLevel / ss;
-                        FullLevel = FullLevel / ss;
+                        meanR = meanR / ss;
+                        meanG = meanG / ss;
+                        meanB = meanB / ss;
 
                         // Standard Deviation
                         float stdevR;
@@ -279,11 +279,11 @@ namespace NetImgLib.Filters
                                         if (xx < width && xw <= wsize)
                                         {
                                             pB = &src[yy * srcStride + xx * 3];
-                                            float val = ((float)(*(pB + 2)) - HalfPixLevel);
+                                            float val = ((float)(*(pB + 2)) - meanR);
                                             stdevR += val * val;
-                                            val = ((float)(*(pB + 1)) - HalfSpaceLevel);
+                                            val = ((float)(*(pB + 1)) - meanG);
                                             stdevG += val * val;
-                                            val = ((float) (*pB) - FullLevel);
+                                            val = ((float) (*pB) - meanB);
                                             stdevB += val * val;
                                         }
                                     }
@@ -301,9 +301,9 @@ namespace NetImgLib.Filters
                         float NewPixLevel = OldPixLevel;
                         // Each channel is rejected and blended on its own, using that channel's
                         // mean and sigma.
-                        if (!(sigmahi) && sigmalow && HalfPixLevel - NewPixLevel > sigmaR) NewPixLevel = HalfPixLevel;
-                        if (sigmahi && !(sigmalow) && NewPixLevel - HalfPixLevel > sigmaR) NewPixLevel = HalfPixLevel;
-                        if (sigmahi && sigmalow && Math.Abs(NewPixLevel - HalfPixLevel) > sigmaR) NewPixLevel = HalfPixLevel;
+                        if (!(sigmahi) && sigmalow && meanR - NewPixLevel > sigmaR) NewPixLevel = meanR;
+                        if (sigmahi && !(sigmalow) && NewPixLevel - meanR > sigmaR) NewPixLevel = meanR;
+                        if (sigmahi && sigmalow && Math.Abs(NewPixLevel - meanR) > sigmaR) NewPixLevel = meanR;
                         NewPixLevel = amount * NewPixLevel + commonv * OldPixLevel;
                         NewPixLevel = Math.Min(255, Math.Max(NewPixLevel, 0));
                         *(dst + (2)) = (byte)NewPixLevel;
@@ -311,17 +311,17 @@ namespace NetImgLib.Filters
                         // for each channel in turn.
                         OldPixLevel = (float)(*(pB + 1));
                         NewPixLevel = OldPixLevel;
-                        if (!(sigmahi) && sigmalow && HalfSpaceLevel - NewPixLevel > sigmaG) NewPixLevel = HalfSpaceLevel;
-                        if (sigmahi && !(sigmalow) && NewPixLevel - HalfSpaceLevel > sigmaG) NewPixLevel = HalfSpaceLevel;
-                        if (sigmahi && sigmalow && Math.Abs(NewPixLevel - HalfSpaceLevel) > sigmaG) NewPixLevel = HalfSpaceLevel;
+                        if (!(sigmahi) && sigmalow && meanG - NewPixLevel > sigmaG) NewPixLevel = meanG;
+                        if (sigmahi && !(sigmalow) && NewPixLevel - meanG > sigmaG) NewPixLevel = meanG;
+                        if (sigmahi && sigmalow && Math.Abs(NewPixLevel - meanG) > sigmaG) NewPixLevel = meanG;
                         NewPixLevel = amount * NewPixLevel + commonv * OldPixLevel;
                         NewPixLevel = Math.Min(255, Math.Max(NewPixLevel, 0));
                         *(dst + (1)) = (byte)NewPixLevel;
                         OldPixLevel = (float)(*pB);
                         NewPixLevel = OldPixLevel;
-                        if (!(sigmahi) && sigmalow && FullLevel - NewPixLevel > sigmaB) NewPixLevel = FullLevel;
-                        if (sigmahi && !(sigmalow) && NewPixLevel - FullLevel > sigmaB) NewPixLevel = FullLevel;
-                        if (sigmahi && sigmalow && Math.Abs(NewPixLevel - FullLevel) > sigmaB) NewPixLevel = FullLevel;
+                        if (!(sigmahi) && sigmalow && meanB - NewPixLevel > sigmaB) NewPixLevel = meanB;
+                        if (sigmahi && !(sigmalow) && NewPixLevel - meanB > sigmaB) NewPixLevel = meanB;
+                        if (sigmahi && sigmalow && Math.Abs(NewPixLevel - meanB) > sigmaB) NewPixLevel = meanB;
                         NewPixLevel = amount * NewPixLevel + commonv * OldPixLevel;
                         NewPixLevel = Math.Min(255, Math.Max(NewPixLevel, 0));
                         *dst = (byte)NewPixLevel;
