@@ -117,7 +117,7 @@ namespace NetImgLib.Filters
             float InputIntensity;
             // Unsharp step: (amount+1)*pixel - amount*mean. With amount 1, pixel 120 and mean 100,
             // the result is 2*120 - 100 = 140.
-            float Channel = amount + 1;
+            float pixelWeight = amount + 1;
             byte* src = (byte*) srcData.Scan0.ToPointer();
             byte* dst = (byte*) dstData.Scan0.ToPointer();
             byte* srcbcolor;
@@ -200,7 +200,7 @@ namespace NetImgLib.Filters
                         // are sharpened, while outliers beyond sigma take the mean of their
                         // neighbours.
                         if (!(sigmahi) && sigmalow && NewLevel - InputIntensity < sigma || (sigmahi && !(sigmalow) && InputIntensity - NewLevel < sigma) || (sigmahi && sigmalow && Math.Abs(InputIntensity - NewLevel) < sigma))
-                            InputIntensity = Channel * InputIntensity - amount * NewLevel;
+                            InputIntensity = pixelWeight * InputIntensity - amount * NewLevel;
                         else InputIntensity = tempv;
                         // Sharpening can overshoot, so the result is clamped to 0..255 before it
                         // is cast to a byte.
@@ -346,7 +346,7 @@ namespace NetImgLib.Filters
                         // OldPixLevel is overwritten by the sharpened value.
                         NewLevel = (meanR - OldPixLevel / ss) * ss / (ss - 1);
                         if (!(sigmahi) && sigmalow && meanR - OldPixLevel < sigmaR || (sigmahi && !(sigmalow) && OldPixLevel - meanR < sigmaR) || (sigmahi && sigmalow && Math.Abs(OldPixLevel - meanR) < sigmaR))
-                            OldPixLevel = Channel * OldPixLevel - amount * meanR;
+                            OldPixLevel = pixelWeight * OldPixLevel - amount * meanR;
                         else OldPixLevel = NewLevel;
                         OldPixLevel = Math.Min(255, Math.Max(OldPixLevel, 0));
                         *(dst + (2)) = (byte)OldPixLevel;
@@ -355,14 +355,14 @@ namespace NetImgLib.Filters
                         OldPixLevel = (float)(*(pB + 1));
                         NewLevel = (meanG - OldPixLevel / ss) * ss / (ss - 1);
                         if (!(sigmahi) && sigmalow && meanG - OldPixLevel < sigmaG || (sigmahi && !(sigmalow) && OldPixLevel - meanG < sigmaG) || (sigmahi && sigmalow && Math.Abs(OldPixLevel - meanG) < sigmaG))
-                            OldPixLevel = Channel * OldPixLevel - amount * meanG;
+                            OldPixLevel = pixelWeight * OldPixLevel - amount * meanG;
                         else OldPixLevel = NewLevel;
                         OldPixLevel = Math.Min(255, Math.Max(OldPixLevel, 0));
                         *(dst + (1)) = (byte)OldPixLevel;
                         OldPixLevel = (float)(*pB);
                         NewLevel = (meanB - OldPixLevel / ss) * ss / (ss - 1);
                         if (!(sigmahi) && sigmalow && meanB - OldPixLevel < sigmaB || (sigmahi && !(sigmalow) && OldPixLevel - meanB < sigmaB) || (sigmahi && sigmalow && Math.Abs(OldPixLevel - meanB) < sigmaB))
-                            OldPixLevel = Channel * OldPixLevel - amount * meanB;
+                            OldPixLevel = pixelWeight * OldPixLevel - amount * meanB;
                         else OldPixLevel = NewLevel;
                         OldPixLevel = Math.Min(255, Math.Max(OldPixLevel, 0));
                         *dst = (byte)OldPixLevel;
