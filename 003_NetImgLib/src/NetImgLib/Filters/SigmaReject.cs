@@ -107,7 +107,6 @@ namespace NetImgLib.Filters
             int ss;
             int i, j;
             int w = size;
-            float Channel = amount + 1;
             // Blend weight for the original: the output is amount*filtered + (1-amount)*original.
             // With amount 0.5, original 200 and mean 100, the output is 150.
             float commonv = 1 - amount;
