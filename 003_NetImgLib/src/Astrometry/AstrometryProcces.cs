@@ -139,18 +139,16 @@ public class AstrometryProcces
         int BRToP = 0;
         int x, y;
         double pX = 0, pY = 0;
-        // The names are swapped: yMin/yMax bound X and xMin/xMax bound Y, as the loops below use
-        // them.
-        int yMin = p.X - rad;
-        int yMax = p.X + rad;
-        int xMin = p.Y - rad;
-        int xMax = p.Y + rad;
+        int xMin = p.X - rad;
+        int xMax = p.X + rad;
+        int yMin = p.Y - rad;
+        int yMax = p.Y + rad;
         int val;
         
-        if ((p.X - rad) < 0) { yMin = 0; }
-        if ((p.X + rad) >= img.Width) { yMax = img.Width - 1; }
-        if ((p.Y - rad) < 0) { xMin = 0; }
-        if ((p.Y + rad) >= img.Height) { xMax = img.Height - 1; }
+        if ((p.X - rad) < 0) { xMin = 0; }
+        if ((p.X + rad) >= img.Width) { xMax = img.Width - 1; }
+        if ((p.Y - rad) < 0) { yMin = 0; }
+        if ((p.Y + rad) >= img.Height) { yMax = img.Height - 1; }
 
         int height = img.Height;
         int width = img.Width;
@@ -166,9 +164,9 @@ public class AstrometryProcces
 
             //To detemine the center of brigth in area
             //The mass center is the ingentsity of brigth on distanec of center of the object.
-            for (y = xMin; y < xMax; y++)
+            for (y = yMin; y < yMax; y++)
             {
-                for (x = yMin; x < yMax; x++)
+                for (x = xMin; x < xMax; x++)
                 {
                     // Reads the blue byte of the 24bpp pixel (offset 0).
                     val = (int)imgPtr[bmpData.Stride * y + x * 3];
@@ -192,8 +190,8 @@ public class AstrometryProcces
         bool[,] AreasScaned = new bool[img.Width, img.Height];
         // Bounds start inverted (UL at the max, BR at the min) so the first filled pixel sets
         // both.
-        Point pUL = new Point(yMax, xMax);
-        Point pBR = new Point(yMin, xMin);
+        Point pUL = new Point(xMax, yMax);
+        Point pBR = new Point(xMin, yMin);
         if (floodFill4(ref bmpData, width, height, ref AreasScaned, (int)pX, (int)pY, Thresshold, ref pUL, ref pBR, MaxObjLenght))
         {
 
