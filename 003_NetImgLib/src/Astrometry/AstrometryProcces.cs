@@ -251,13 +251,13 @@ public class AstrometryProcces
     /// false once either side reaches MaxObjLenght, which stops the whole recursion. Recursion
     /// depth grows with blob size.
     /// </summary>
-    unsafe private bool floodFill4(ref BitmapData imgPtr, int w, int h, ref bool[,] mat, int x, int y, int br, ref Point pUL, ref Point pBR, int MaxObjLenght)
+    unsafe private bool floodFill4(ref BitmapData bmpData, int w, int h, ref bool[,] mat, int x, int y, int br, ref Point pUL, ref Point pBR, int MaxObjLenght)
     {
         //1)Detect limits of star
 
         int Val;
-        Byte* p = (Byte*)(void*)imgPtr.Scan0;
-        Val = (int)p[imgPtr.Stride * y + x * 3 ];
+        Byte* p = (Byte*)(void*)bmpData.Scan0;
+        Val = (int)p[bmpData.Stride * y + x * 3 ];
         //If the value in position 'x, y' is greater than 'br' then it
         //is star and set the mat[x, y] as true;
         if (Val > br)
@@ -279,22 +279,22 @@ public class AstrometryProcces
             //scan positions at the right of 'x, y'
             if (_continue && x + 1 < w && mat[x + 1, y] == false)
             {
-                _continue = floodFill4(ref imgPtr, w, h, ref mat, x + 1, y, br, ref pUL, ref pBR, MaxObjLenght);
+                _continue = floodFill4(ref bmpData, w, h, ref mat, x + 1, y, br, ref pUL, ref pBR, MaxObjLenght);
             }
             //Scan Positions at the left
             if (_continue && x > 0 && mat[x - 1, y] == false)
             {
-                _continue = floodFill4(ref imgPtr, w, h, ref mat, x - 1, y, br, ref pUL, ref pBR, MaxObjLenght);
+                _continue = floodFill4(ref bmpData, w, h, ref mat, x - 1, y, br, ref pUL, ref pBR, MaxObjLenght);
             }
             //scan positions bellow
             if (_continue && y + 1 < h && mat[x, y + 1] == false)
             {
-                _continue = floodFill4(ref imgPtr, w, h, ref mat, x, y + 1, br, ref pUL, ref pBR, MaxObjLenght);
+                _continue = floodFill4(ref bmpData, w, h, ref mat, x, y + 1, br, ref pUL, ref pBR, MaxObjLenght);
             }
             //scan positions above
             if (_continue && y > 0 && mat[x, y - 1] == false)
             {
-                _continue = floodFill4(ref imgPtr, w, h, ref mat, x, y - 1, br, ref pUL, ref pBR, MaxObjLenght);
+                _continue = floodFill4(ref bmpData, w, h, ref mat, x, y - 1, br, ref pUL, ref pBR, MaxObjLenght);
             }
             return _continue;
         }
@@ -305,16 +305,16 @@ public class AstrometryProcces
     /// Intensity-weighted centroid over the inclusive box pUL..pBR. When every pixel is zero, pX
     /// and pY stay unchanged.
     /// </summary>
-    unsafe private void  MassCenter(ref double pX, ref double pY, ref BitmapData imgPtr, int w, int h, ref Point pUL, ref Point pBR)
+    unsafe private void  MassCenter(ref double pX, ref double pY, ref BitmapData bmpData, int w, int h, ref Point pUL, ref Point pBR)
     {
         int x = 0, y = 0;
         double PositionX = 0, PositionY = 0, TotalBright = 0;
 
         double xAcum, yAcum;
         int rgb;
-        Byte* p = (Byte*)(void*)imgPtr.Scan0;
-        int bmpStride = imgPtr.Stride;
-        PixelFormat Format = imgPtr.PixelFormat;
+        Byte* p = (Byte*)(void*)bmpData.Scan0;
+        int bmpStride = bmpData.Stride;
+        PixelFormat Format = bmpData.PixelFormat;
         
         //To find X
         for (x = pUL.X; x <= pBR.X; x++)
@@ -322,7 +322,7 @@ public class AstrometryProcces
             xAcum = 0;
             for (y = pUL.Y; y <= pBR.Y; y++)
             {
-                rgb = p[imgPtr.Stride * y + x * 3]; 
+                rgb = p[bmpData.Stride * y + x * 3]; 
                 xAcum += rgb;
             }
             TotalBright +=  xAcum;
@@ -334,7 +334,7 @@ public class AstrometryProcces
             yAcum = 0;
             for (x = pUL.X; x <= pBR.X; x++)
             {
-                rgb =  p[imgPtr.Stride * y + x * 3]; 
+                rgb =  p[bmpData.Stride * y + x * 3]; 
                 yAcum += rgb;
             }
             PositionY += y * yAcum;
