@@ -237,7 +237,7 @@ public class AstrometryData
         // uff this is coordinates transform
         double Rc = Math.Sqrt(x1 * x1 + y * y);
         // Atan covers only half a turn; the quadrant is restored below when y is negative.
-        double t = (double)Math.Atan(x1 / y);
+        double t = Math.Atan(x1 / y);
 
         if (y < 0)
         {

@@ -341,8 +341,8 @@ public class AstrometryProcces
         }
         if (TotalBright > 0)
         {
-            pX = (double)((double)PositionX / TotalBright);
-            pY = (double)((double)PositionY / TotalBright);
+            pX = PositionX / TotalBright;
+            pY = PositionY / TotalBright;
         }
     }
     
