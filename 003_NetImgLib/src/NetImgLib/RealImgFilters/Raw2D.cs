@@ -325,8 +325,8 @@ namespace NetImgLib.RealImgFilters
 			
 			float min, max, color;
 			float min1, max1;
-			float MaxValue = 1e6f;
-			float MinValue = -1e6f;
+			float MinValue = 1e6f;
+			float MaxValue = -1e6f;
 
 			width = this.getXsize();
 			height = this.getYsize();
@@ -342,10 +342,10 @@ namespace NetImgLib.RealImgFilters
 							if (n== 0)
 							{
 								color = (float)System.Math.Sqrt(pX.get(i, j, z)*pX.get(i, j, z) + pY.get(i, j, z)*pY.get(i, j, z));
-								if (MinValue < color) 
-									MinValue = color;
-								if (MaxValue > color) 
+								if (MaxValue < color) 
 									MaxValue = color;
+								if (MinValue > color) 
+									MinValue = color;
 								min = max = color;
 								pMinStack.put(i, j, z, 0, min);
 								pMaxStack.put(i, j, z, 0, max);
@@ -386,7 +386,7 @@ namespace NetImgLib.RealImgFilters
 			float Value;
 			// The return value is beta times the difference of the two running extremes, and the
 			// caller uses it as R.
-			Value = beta * (MinValue - MaxValue);
+			Value = beta * (MaxValue - MinValue);
 
 			return Value;
 		}
