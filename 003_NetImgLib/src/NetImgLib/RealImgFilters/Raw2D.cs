@@ -264,7 +264,7 @@ namespace NetImgLib.RealImgFilters
 			float sigmaR = FTheta = R;
 
 			pSrcImg.BilateralGradientFilter(ref pX, ref pY, ref pSmoothX, ref pSmoothY, sigmaC,
-				R, (int) filterSize);
+				R, filterSize);
 
 			Theta.findAdaptiveRegion(ref pMinStack, ref pMaxStack, FTheta, levelMax);
 			
@@ -362,8 +362,8 @@ namespace NetImgLib.RealImgFilters
 									{
 										if ((i + step_y >=0) && (i + step_y < width) && (j + step_x >=0) && (j + step_x < height))
 										{
-											min1 = (float) pMinStack.get(i + step_y, j + step_x, z, n-1);
-											max1 = (float) pMaxStack.get(i + step_y, j + step_x, z, n-1);
+											min1 = pMinStack.get(i + step_y, j + step_x, z, n-1);
+											max1 = pMaxStack.get(i + step_y, j + step_x, z, n-1);
 											if (min > min1)
 											{
 												min = min1;
@@ -405,7 +405,7 @@ namespace NetImgLib.RealImgFilters
 
 			// Integer half-width: filterSize 5 gives 2, and filterSize 0 or 1 gives 0, so the
 			// window always includes at least the centre.
-			int filter_s2 = (int) (filterSize-1) / 2;
+			int filter_s2 = (filterSize-1) / 2;
 			int i, j;
 			float d;
 			float fGradMag;
