@@ -457,8 +457,8 @@ namespace NetImgLib.Imaging
 			// One range is used for all channels: the averages of the three minima and the three
 			// maxima. Example: minima 0.1, 0.2, 0.3 and maxima 0.7, 0.8, 0.9 give 0.2..0.8, so 0.8
 			// maps to 1. If MyRange is 0, float division gives infinities or NaN.
-			MyMin = (float)((minR+minG+minB)/(3.0f));
-			MyMax = (float)((maxR+maxG+maxB)/(3.0f));
+			MyMin = (minR+minG+minB)/(3.0f);
+			MyMax = (maxR+maxG+maxB)/(3.0f);
 				MyRange = MyMax - MyMin;
 	
 				for(int i=0;i<height;i++)
