@@ -412,9 +412,9 @@ namespace NetImgLib.RealImgFilters
 			float Gauss;
 			float Edge;
 
-			for(h=0;h<width;h++)
+			for(w=0;w<width;w++)
 			{
-				for(w=0;w<height;w++)
+				for(h=0;h<height;h++)
 				{
 					for(int n=0; n<3; n++)
 					{
@@ -428,19 +428,19 @@ namespace NetImgLib.RealImgFilters
 								d = i*i+j*j;
 								Gauss = (float) System.Math.Pow(M_EXP, -d/(2.0f*sigmaC*sigmaC));
 
-								if (((h + i) >=0) && ((h + i) < width) && ((w + j) >=0) && ((w + j) < height))
+								if (((w + i) >=0) && ((w + i) < width) && ((h + j) >=0) && ((h + j) < height))
 								{
-									float p1 = (float) ((System.Math.Pow(pX.get(h+i, w+j, n), 2) + System.Math.Pow(pY.get(h+i, w+j, n), 2)));
-									float p2 = (float) ((System.Math.Pow(pX.get(h, w, n), 2) + System.Math.Pow(pY.get(h, w, n), 2)));
+									float p1 = (float) ((System.Math.Pow(pX.get(w+i, h+j, n), 2) + System.Math.Pow(pY.get(w+i, h+j, n), 2)));
+									float p2 = (float) ((System.Math.Pow(pX.get(w, h, n), 2) + System.Math.Pow(pY.get(w, h, n), 2)));
 
 									float pMagSquared = (float) (System.Math.Sqrt(p1) - System.Math.Sqrt(p2));
 
 									Edge = (float) System.Math.Pow(M_EXP, -(pMagSquared*pMagSquared)/(2.0f*sigmaR*sigmaR));
 									
-									float pXprime = pX.get(h+i, w+j, n) * Gauss * Edge;
+									float pXprime = pX.get(w+i, h+j, n) * Gauss * Edge;
 									px += pXprime;
 
-									float pYprime = pY.get(h+i, w+j, n) * Gauss  * Edge;
+									float pYprime = pY.get(w+i, h+j, n) * Gauss  * Edge;
 									py += pYprime;
 
 									fGradMag = fGradMag + Gauss * Edge;
@@ -452,8 +452,8 @@ namespace NetImgLib.RealImgFilters
 						px /= fGradMag;
 						py /= fGradMag;
 
-						pSmoothX.put(h, w, n, px);
-						pSmoothY.put(h, w, n, py);
+						pSmoothX.put(w, h, n, px);
+						pSmoothY.put(w, h, n, py);
 					}
 				}
 			}
@@ -509,9 +509,9 @@ namespace NetImgLib.RealImgFilters
 			float SmoothedValue;
 			int filter_s2;
 
-			for(h=0;h<width;h++)
+			for(w=0;w<width;w++)
 			{
-				for(w=0;w<height;w++)
+				for(h=0;h<height;h++)
 				{
 					for(int n=0; n<3; n++)
 					{
@@ -519,15 +519,15 @@ namespace NetImgLib.RealImgFilters
 						NormalizeFactor = 0.0f;
 
 						// Get Theta value
-						filter_s2 = (int) fTheta.get(h, w, n);
+						filter_s2 = (int) fTheta.get(w, h, n);
 						// The int cast applies to the power before halving. Theta 3 gives 8/2 = 4,
 						// a 9x9 window; Theta 0 or -1 gives 0, which leaves only the centre.
 						filter_s2 = (int) System.Math.Pow(2, filter_s2)/2;
 
-						float MySmoothX = pSmoothX.get(h, w, n);
-						float MySmoothY = pSmoothY.get(h, w, n);
+						float MySmoothX = pSmoothX.get(w, h, n);
+						float MySmoothY = pSmoothY.get(w, h, n);
 
-						Input = srcImg.get(h, w, n);
+						Input = srcImg.get(w, h, n);
 						for(i=-filter_s2; i<=filter_s2; i++)
 						{
 							for(j=-filter_s2; j<=filter_s2; j++)
@@ -535,12 +535,12 @@ namespace NetImgLib.RealImgFilters
 								d = i*i+j*j;
 								Gf = (float) System.Math.Pow(M_EXP, -d/(2.0f*sigmaCTheta*sigmaCTheta));
 							
-								if (((h + i) >=0) && ((h + i) < width) && ((w + j) >=0) && ((w + j) < height))
+								if (((w + i) >=0) && ((w + i) < width) && ((h + j) >=0) && ((h + j) < height))
 								{
 									// p is the neighbour's offset from the plane through Input
 									// tilted by the smoothed gradients, so smooth ramps are kept
 									// while detail is averaged out.
-									p = (srcImg.get(h+i, w+j, n) - MySmoothX*i - MySmoothY*j-Input);
+									p = (srcImg.get(w+i, h+j, n) - MySmoothX*i - MySmoothY*j-Input);
 									Ce = (float) System.Math.Pow(M_EXP, -(p*p)/(2.0f*sigmaRTheta*sigmaRTheta));
 
 									SmoothedValue += p*Gf*Ce;
@@ -554,7 +554,7 @@ namespace NetImgLib.RealImgFilters
 						SmoothedValue /= NormalizeFactor;
 						SmoothedValue += Input;
 
-						this.put(h, w, n, SmoothedValue);
+						this.put(w, h, n, SmoothedValue);
 					}
 				}
 			}
