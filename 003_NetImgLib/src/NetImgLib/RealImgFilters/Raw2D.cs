@@ -356,14 +356,14 @@ namespace NetImgLib.RealImgFilters
 								min = pMinStack.get(i, j, z, n-1);
 								max = pMaxStack.get(i, j, z, n-1);
 
-								for(int step_y=-1; step_y <= 1; step_y++)
+								for(int step_x=-1; step_x <= 1; step_x++)
 								{
-									for(int step_x=-1; step_x <= 1; step_x++)
+									for(int step_y=-1; step_y <= 1; step_y++)
 									{
-										if ((i + step_y >=0) && (i + step_y < width) && (j + step_x >=0) && (j + step_x < height))
+										if ((i + step_x >=0) && (i + step_x < width) && (j + step_y >=0) && (j + step_y < height))
 										{
-											min1 = pMinStack.get(i + step_y, j + step_x, z, n-1);
-											max1 = pMaxStack.get(i + step_y, j + step_x, z, n-1);
+											min1 = pMinStack.get(i + step_x, j + step_y, z, n-1);
+											max1 = pMaxStack.get(i + step_x, j + step_y, z, n-1);
 											if (min > min1)
 											{
 												min = min1;
