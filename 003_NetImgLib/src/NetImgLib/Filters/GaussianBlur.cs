@@ -225,7 +225,7 @@ namespace NetImgLib.Filters
 						// the sum of the weights used.
 						for( till = 0 ; till < dimHalf ; ++ till  )
 						{
-							int max = (int)( dimOffset + dimHalf - till );
+							int tap = (int)( dimOffset + dimHalf - till );
 							UInt32 end = till + dimHalf;
 
 							if( end > stop )
@@ -239,11 +239,11 @@ namespace NetImgLib.Filters
 
 							for( UInt32 iy = 0 ; iy < end ; ++ iy )
 							{
-								val1 += m_FilterVector[ max ];
-								val2 += m_FilterVector[ max ] * ( pTmp[0] );
+								val1 += m_FilterVector[ tap ];
+								val2 += m_FilterVector[ tap ] * ( pTmp[0] );
 
 								pTmp += inc;
-								max += 1;
+								tap += 1;
 							}
 
 							if( val1 != 0 )
@@ -260,7 +260,7 @@ namespace NetImgLib.Filters
 
 						for( ; till < (stop - dimHalf) ; ++till )
 						{
-							int max = (int)dimOffset ; 
+							int tap = (int)dimOffset ; 
 							int val1 = 0;
 
 							UInt32 startIndex = till - dimHalf;
@@ -269,8 +269,8 @@ namespace NetImgLib.Filters
 
 							for( UInt32 stepindex = startIndex ; stepindex <= till + dimHalf ; ++stepindex )
 							{
-								val1 += m_FilterVector[ max ] * ( pTmp[0] );
-								max += 1;
+								val1 += m_FilterVector[ tap ] * ( pTmp[0] );
+								tap += 1;
 								pTmp += inc;
 							}
 							val1 /= midDenominator;
@@ -282,7 +282,7 @@ namespace NetImgLib.Filters
 						// the leading edge.
 						for( ; till < stop; ++till )
 						{
-							int till1 = (int)dimOffset ;
+							int tap = (int)dimOffset ;
 							int val2 = 0 ;
 							int val3 = 0 ;
 
@@ -296,9 +296,9 @@ namespace NetImgLib.Filters
 
 							for( int iy = startIndex ; iy < stop ; ++ iy  )
 							{
-								val2 += m_FilterVector[till1];
-								val3 += m_FilterVector[till1] * ( pTmp[0] );
-								till1 += 1;
+								val2 += m_FilterVector[tap];
+								val3 += m_FilterVector[tap] * ( pTmp[0] );
+								tap += 1;
 
 								pTmp += inc;
 							}
