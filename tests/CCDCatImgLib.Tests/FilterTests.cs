@@ -8,6 +8,10 @@ using CCDCatImgLib.Imaging;
 using CCDCatImgLib.Math3D;
 using Xunit;
 
+// GaussianBlur keeps its kernel in static fields, shared by every filter built on it, so the test
+// classes run one at a time.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
 public class FilterTests
 {
     static RGBImage Pixel(float b, float g, float r)

@@ -3,6 +3,10 @@ using System.Drawing;
 using System.Drawing.Imaging;
 using System.Runtime.InteropServices;
 
+// GaussianBlur keeps its kernel in static fields, shared by every filter built on it, so the test
+// classes run one at a time.
+[assembly: Xunit.CollectionBehavior(DisableTestParallelization = true)]
+
 namespace NetImgLib.Tests
 {
     // Bitmaps the tests make and read, byte by byte (B, G, R for colour; the index for 8bpp grey).
