@@ -13,9 +13,9 @@ Friend Module AstroFunctions
         'Cálculos
         Horas = Fix(h)
         Minutos = Fix((h - Fix(h)) * 60)
-        Segundos = Math.Round(((h - Fix(h)) * 60 - Minutos) * 60, 2)
+        Segundos = Math.Round(((h - Fix(h)) * 60 - Minutos) * 60, 0, MidpointRounding.AwayFromZero)
 
-        ' Rounding to hundredths can reach 60 seconds, and the carry then moves into minutes and
+        ' Rounding to whole seconds can reach 60 seconds, and the carry then moves into minutes and
         ' hours. Hours are not wrapped, so input just below 24 can print as 24h.
         If Segundos >= 60 Then
             Minutos += 1
@@ -224,8 +224,8 @@ Friend Module AstroFunctions
     Public Sub CoordRect2Esferic(ByVal X As Double, ByVal Y As Double, ByVal z As Double, ByRef AR As Double, ByRef DC As Double, ByRef r As Double)
         r = Math.Sqrt(X * X + Y * Y + z * z)
         AR = Rango360(C_degs * atn2(Y, X))
-        ' The horizontal part is never negative, so DC stays within -90..90.
-        DC = C_degs * atn2(z, Math.Sqrt(X * X + Y * Y))
+        ' The horizontal part is never negative, so Math.Atan2 keeps DC within -90..90.
+        DC = C_degs * Math.Atan2(z, Math.Sqrt(X * X + Y * Y))
     End Sub
 
     Public Function atn2(ByVal Y As Double, ByVal X As Double) As Double
