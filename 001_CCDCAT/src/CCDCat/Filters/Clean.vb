@@ -10,8 +10,7 @@ Public Class Clean
 
 
     ''' <summary>
-    ''' These fields are set only by the handlers below, never from the designer's starting bar
-    ''' values.
+    ''' These fields start from the designer's bar values and are then set by the handlers below.
     ''' </summary>
     Private _Radious As Double
     Private _PorcentClean As Double
@@ -24,6 +23,10 @@ Public Class Clean
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
+        _Radious = BarClGauss.Value / 10
+        _PorcentClean = BarClClean.Value
+        _PorcentRestore = BarClSharpen.Value
+        _MinimumSize = BarClnMinimum.Value
 
     End Sub
 
@@ -100,9 +103,10 @@ Public Class Clean
         RaiseEvent Apply()
     End Sub
     ''' <summary>
-    ''' Only the label follows the drag; the size itself is stored on release.
+    ''' The label and the stored size follow every change of the bar.
     ''' </summary>
     Private Sub BarClnMinimum_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles BarClnMinimum.Scroll
+        _MinimumSize = BarClnMinimum.Value
         TClnMinimum.Text = BarClnMinimum.Value
     End Sub
 
