@@ -143,7 +143,7 @@ Partial Class DDP
         Me.BarBlurGauss.Size = New System.Drawing.Size(144, 16)
         Me.BarBlurGauss.TabIndex = 57
         Me.BarBlurGauss.TickFrequency = 20
-        Me.BarBlurGauss.Value = 10
+        Me.BarBlurGauss.Value = 20
         '
         'TK
         '
