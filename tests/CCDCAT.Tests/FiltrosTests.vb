@@ -17,12 +17,12 @@ Public Class FiltrosTests
         c.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {e})
     End Sub
 
-    ''' <summary>Drags a panel's slider to value and lets go of it.</summary>
-    Private Shared Sub Slide(p As Control, name As String, value As Integer)
+    ''' <summary>Drags a panel's slider to value and lets go of it (or, with keys, moves it by keyboard: no mouse-up).</summary>
+    Private Shared Sub Slide(p As Control, name As String, value As Integer, Optional keys As Boolean = False)
         Dim bar = CType(Find(p, name), TrackBar)
         bar.Value = value
         Raise(bar, "OnScroll", EventArgs.Empty)
-        Raise(bar, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
+        If Not keys Then Raise(bar, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
     End Sub
 
     ''' <summary>Clicks a filter node of the tree (or, with group, a group node).</summary>
@@ -130,6 +130,7 @@ Public Class FiltrosTests
 
     <Fact> Public Sub Gamma()
         Check(Ajus, Nothing, Sub(p) Find(p, "TGamma").Text = "2", New F.GammaCorrection(2))
+        Check(Ajus, Nothing, Sub(p) Slide(p, "BarGamma", 150, keys:=True), New F.GammaCorrection(1.5))
     End Sub
 
     <Fact> Public Sub BrightnessContrast()

@@ -23,7 +23,7 @@ Public Class Gamma
     End Sub
 
     Private Sub BarGamma_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles BarGamma.Scroll
-        lScrolling = True
+        lScrolling = (System.Windows.Forms.Control.MouseButtons <> System.Windows.Forms.MouseButtons.None)
         ' Slider counts hundredths: 0..500 gives 0..5, e.g. 100 gives 1.
         _Gamma = BarGamma.Value / 100
         TGamma.Text = _Gamma
