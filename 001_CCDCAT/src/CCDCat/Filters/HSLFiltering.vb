@@ -38,7 +38,7 @@ Public Class HSLFiltering
     End Sub
 
     Private Sub BarBrightness_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles BarBrightness.Scroll
-        lScrolling = True
+        lScrolling = (System.Windows.Forms.Control.MouseButtons <> System.Windows.Forms.MouseButtons.None)
         ' Bar -1000..1000 maps to -1..1 and the box shows percent: bar 250 gives 0.25, shown as
         ' 25.
         _Brightness = BarBrightness.Value / 1000
@@ -62,7 +62,7 @@ Public Class HSLFiltering
     End Sub
 
     Private Sub BarContrast_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles BarContrast.Scroll
-        lScrolling = True
+        lScrolling = (System.Windows.Forms.Control.MouseButtons <> System.Windows.Forms.MouseButtons.None)
         Dim contrastRaw As Double
         contrastRaw = BarContrast.Value / 1000
         If contrastRaw = 0 Then
@@ -104,7 +104,7 @@ Public Class HSLFiltering
     End Sub
 
     Private Sub BarSaturation_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles BarSaturation.Scroll
-        lScrolling = True
+        lScrolling = (System.Windows.Forms.Control.MouseButtons <> System.Windows.Forms.MouseButtons.None)
         _Saturation = BarSaturation.Value / 1000
         TSaturation.Text = _Saturation * 100.0
     End Sub
