@@ -171,7 +171,7 @@
     '
     'Button1
     '
-    Me.Button1.DialogResult = System.Windows.Forms.DialogResult.Cancel
+    Me.Button1.DialogResult = System.Windows.Forms.DialogResult.None
     Me.Button1.FlatStyle = System.Windows.Forms.FlatStyle.Flat
     Me.Button1.ForeColor = System.Drawing.SystemColors.ActiveBorder
     Me.Button1.ImageIndex = 2
