@@ -244,10 +244,10 @@ Public Class Convolucion
 
     Select Case MatrixSize
       Case 3
-        ' The weights add up to 1: 4 x 0.0625 + 4 x 0.125 + 0.25 = 1.
-        DSFilter.Tables("3x3").Rows.Add(New Object() {0.0625, 0.125, 0.0625})
-        DSFilter.Tables("3x3").Rows.Add(New Object() {0.125, 0.25, 0.125})
-        DSFilter.Tables("3x3").Rows.Add(New Object() {0.0625, 0.125, 0.0625})
+        ' The weights add up to 16: 4 x 1 + 4 x 2 + 4 = 16, and AForge divides by that sum.
+        DSFilter.Tables("3x3").Rows.Add(New Object() {1, 2, 1})
+        DSFilter.Tables("3x3").Rows.Add(New Object() {2, 4, 2})
+        DSFilter.Tables("3x3").Rows.Add(New Object() {1, 2, 1})
 
       Case 5
         DSFilter.Tables("5x5").Rows.Add(New Object() {1, 1, 1, 1, 1})
@@ -532,10 +532,10 @@ Public Class Convolucion
 
     Select Case MatrixSize
       Case 3
-        ' The sum is 0 (8 - 8), so the divisor is 1.
-        DSFilter.Tables("3x3").Rows.Add(New Object() {1, 1, 1})
-        DSFilter.Tables("3x3").Rows.Add(New Object() {1, -8, 1})
-        DSFilter.Tables("3x3").Rows.Add(New Object() {1, 1, 1})
+        ' The sum is 1 (9 - 8), so the divisor is 1.
+        DSFilter.Tables("3x3").Rows.Add(New Object() {-1, -1, -1})
+        DSFilter.Tables("3x3").Rows.Add(New Object() {-1, 9, -1})
+        DSFilter.Tables("3x3").Rows.Add(New Object() {-1, -1, -1})
 
       Case 5
         DSFilter.Tables("5x5").Rows.Add(New Object() {1, 1, 1, 1, 1})
@@ -695,8 +695,8 @@ Public Class Convolucion
   End Sub
 
   ''' <summary>
-  ''' Builds the four kernel tables. The columns are Double, so fractional presets such as
-  ''' SmallLowPassFilter fit. Each table has exactly n columns, and DoConvolution checks that count
+  ''' Builds the four kernel tables. The columns are Double, so fractional values
+  ''' fit. Each table has exactly n columns, and DoConvolution checks that count
   ''' against MatrixSize.
   ''' </summary>
   Private Sub InitDataSet()
@@ -805,9 +805,9 @@ Public Class Convolucion
       TextCs.MappingName = "C" & n.ToString
       TextCs.Width = 40
       ts3.GridColumnStyles.Add(TextCs)
-      ts5.GridColumnStyles.Add(TextCs)
-      ts7.GridColumnStyles.Add(TextCs)
-      ts9.GridColumnStyles.Add(TextCs)
+      ts5.GridColumnStyles.Add(NewKernelColumn(n))
+      ts7.GridColumnStyles.Add(NewKernelColumn(n))
+      ts9.GridColumnStyles.Add(NewKernelColumn(n))
     Next
 
     For n As Integer = 4 To 5
@@ -815,8 +815,8 @@ Public Class Convolucion
       TextCs.MappingName = "C" & n.ToString
       TextCs.Width = 40
       ts5.GridColumnStyles.Add(TextCs)
-      ts7.GridColumnStyles.Add(TextCs)
-      ts9.GridColumnStyles.Add(TextCs)
+      ts7.GridColumnStyles.Add(NewKernelColumn(n))
+      ts9.GridColumnStyles.Add(NewKernelColumn(n))
     Next
 
     For n As Integer = 6 To 7
@@ -824,7 +824,7 @@ Public Class Convolucion
       TextCs.MappingName = "C" & n.ToString
       TextCs.Width = 40
       ts7.GridColumnStyles.Add(TextCs)
-      ts9.GridColumnStyles.Add(TextCs)
+      ts9.GridColumnStyles.Add(NewKernelColumn(n))
     Next
 
     For n As Integer = 8 To 9
@@ -847,6 +847,13 @@ Public Class Convolucion
 
   End Sub
 
+  Private Function NewKernelColumn(ByVal n As Integer) As DataGridTextBoxColumn
+    Dim col As New DataGridTextBoxColumn
+    col.MappingName = "C" & n.ToString
+    col.Width = 40
+    Return col
+  End Function
+
 #End Region
 
 
@@ -860,11 +867,12 @@ Public Class Convolucion
   End Sub
 
   ''' <summary>
-  ''' Runs the convolution again before SetImage, so after a preview the kernel is applied to the
-  ''' already filtered image. The dialog closes even when DoConvolution only showed the size
+  ''' Restores the image and runs the convolution again before SetImage, so after a preview the
+  ''' kernel is applied once. The dialog closes even when DoConvolution only showed the size
   ''' message.
   ''' </summary>
   Private Sub cmdApply_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdApply.Click
+    m_ImageFrm.Reset()
     DoConvolution()
     m_ImageFrm.SetImage()
     Me.Close()
@@ -936,9 +944,13 @@ Public Class Convolucion
 
       ' Apply returns a new bitmap and leaves its input unchanged. Pixel formats the filter does
       ' not support throw.
-      bmp = filter.Apply(bmp)
+      Dim src As Bitmap = bmp
+      bmp = filter.Apply(src)
+      src.Dispose()
 
+      Dim shown As System.Drawing.Image = m_ImageFrm.img.Image
       m_ImageFrm.img.Image = bmp
+      shown.Dispose()
       Cursor = Cursors.Default
     Else
       ' Shown when the table's shape does not match the chosen size. The image is left as it was.
