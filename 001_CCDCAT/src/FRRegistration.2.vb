@@ -63,7 +63,7 @@ Public Class FRRegistration
 
 #Region "Propiedades"
     ''' <summary>
-    ''' SigmaClipping reads "OUT" + index + ".bmp" from this path.
+    ''' Stored for callers; SigmaClipping reads "OUT" + index + ".bmp" from the folder the frames are saved to.
     ''' </summary>
     Public WriteOnly Property workPath() As String
         Set(ByVal Value As String)
@@ -275,6 +275,7 @@ Public Class FRRegistration
                         FoundStars.FoundStars.Rows.Clear()
                         General.AstroUtils.FindLightsSources(cImag, lThreshold, FoundStars.FoundStars, MaxStarRad, ThresholdReduction, 15, CntrRad, IniZoneDist, False)
                         If FoundStars.FoundStars.Rows.Count < 2 Then lThreshold += 10
+                        If FoundStars.FoundStars.Rows.Count < 2 AndAlso Now.Ticks - IniTime.Ticks > 2000 * 20000 Then GoTo lblFinish
                         If FoundStars.FoundStars.Rows.Count > 1 Then
 
                             With FoundStars.FoundStars.Rows()
@@ -302,8 +303,8 @@ Public Class FRRegistration
                             TimerWait = Now
                             ' Ticks are 100 ns, so 2000 * 20000 = 40,000,000 ticks = 4 seconds per
                             ' frame, counted from IniTime. On timeout, all remaining frames are
-                            ' abandoned and the failure message is shown. The limit is only
-                            ' checked on passes that found at least two sources.
+                            ' abandoned and the failure message is shown. Passes that found fewer
+                            ' than two sources check the same limit above.
                             If TimerWait.Ticks - IniTime.Ticks > 2000 * 20000 Then
                                 GoTo lblFinish
                             End If
@@ -432,7 +433,7 @@ lblFinish:
 
         Me.Cursor = Cursors.WaitCursor
         Dim idxStack As Integer = lstImage.SelectedItems(0).Index
-        Dim bSave As Boolean = chkSaveCalImages.Checked
+        Dim bSave As Boolean = chkSaveCalImages.Checked OrElse chkSigmaReject.Checked
         If bSave Then
             ' Saved frames go to an "out" folder beside the reference frame, created if missing.
             tmpLocalPath = General.ExtractPath(lstImage.Items(idxStack).SubItems(1).Text) + "out\"
@@ -483,7 +484,8 @@ lblFinish:
                 ' Only this clone is divided, for the running preview; stackedImg keeps the raw
                 ' sum.
                 Dim stkImg As RealRGBImage = CType(stackedImg.Clone(), RealRGBImage)
-                stkImg.Divide(c + 2, c + 2, c + 2)
+                Dim nAdded As Integer = IIf(c < idxStack, c + 2, c + 1)
+                stkImg.Divide(nAdded, nAdded, nAdded)
                 Dim bmpStack As Bitmap = stkImg.ToBitmap()
                 stkImg.Dispose()
                 stkImg = Nothing
@@ -521,7 +523,7 @@ lblFinish:
     End Sub
 
     ''' <summary>
-    ''' Rebuilds CStack from the saved OUT&lt;n&gt;.bmp files under m_workPath. It computes each
+    ''' Rebuilds CStack from the saved OUT&lt;n&gt;.bmp files under tmpLocalPath. It computes each
     ''' pixel's mean and population standard deviation, then sums the frames again, replacing any
     ''' value farther than one sigma from the mean with the mean.
     ''' </summary>
@@ -549,7 +551,7 @@ lblFinish:
             s += "."
             If s.Length > 20 Then s = ""
             m_ImageFrm.Text = "Calculando Sigma" + s
-            Dim auxBmp As New Bitmap(m_workPath + "OUT" + c.ToString + ".bmp")
+            Dim auxBmp As New Bitmap(tmpLocalPath + "OUT" + c.ToString + ".bmp")
             ' True for 8-bit indexed files: one byte per pixel goes to the red plane only.
             ' Otherwise three bytes per pixel are read in B, G, R order.
             Col3Bytes = (auxBmp.PixelFormat = PixelFormat.Format8bppIndexed)
@@ -611,7 +613,7 @@ lblFinish:
             s += "."
             If s.Length > 20 Then s = ""
             m_ImageFrm.Text = "Recorte Sigma" + s
-            Dim auxBmp As New Bitmap(m_workPath + "OUT" + c.ToString + ".bmp")
+            Dim auxBmp As New Bitmap(tmpLocalPath + "OUT" + c.ToString + ".bmp")
             Dim bmpData As BitmapData = auxBmp.LockBits(New Rectangle(0, 0, ImgWidth, ImgHeight), ImageLockMode.ReadOnly, auxBmp.PixelFormat)
 
             If Col3Bytes Then
@@ -682,6 +684,8 @@ lblFinish:
         FIComImg = FIComImg.FromBitmap(CType(FI.Clone, Bitmap), True)
         Dim x, y, XOffset, YOffset As Integer
         FIComImg.Correlation(zoneBmp, x, y)
+        zoneBmp.Dispose()
+        FIComImg.Dispose()
         ' The correlation peak index runs from 0 to FDim-1. Indices in the upper half stand for
         ' negative shifts, and each axis is treated on its own. Example: FDim 128, peak x=120
         ' gives XOffset -8, while peak x=5 gives XOffset 5.
@@ -737,7 +741,7 @@ lblFinish:
     Private Sub RotateImages()
         Me.Cursor = Cursors.WaitCursor
         Dim idxStack As Integer
-        Dim bSave As Boolean = chkSaveCalImages.Checked
+        Dim bSave As Boolean = chkSaveCalImages.Checked OrElse chkSigmaReject.Checked
         If bSave Then
             tmpLocalPath = General.ExtractPath(lstImage.Items(StarsIndices(0)).SubItems(1).Text) + "out\"
             If Not IO.Directory.Exists(tmpLocalPath) Then IO.Directory.CreateDirectory(tmpLocalPath)
@@ -767,7 +771,7 @@ lblFinish:
             Dim auxBmp As New Bitmap(lstImage.Items(idxStack).SubItems(1).Text)
             Call ComposeImage(auxBmp)
             'Calcular angulo y rotacion en X e Y
-            ang = angulos(0)(0) - angulos(c)(0)
+            ang = Math.Atan(angulos(0)(0)) - Math.Atan(angulos(c)(0))
             While ang < 0
                 ang += 2 * Math.PI
             End While
@@ -807,9 +811,8 @@ lblFinish:
             gr.DrawImage(auxBmp, DestinationPoints)
             gr.Dispose()
 
-            ' Files here are named by position in StarsIndices, while the reference frame is saved
-            ' under its list index.
-            If bSave Then destBmp.Save(tmpLocalPath + "OUT" + c.ToString + ".bmp", Drawing.Imaging.ImageFormat.Bmp)
+            ' Files here are named by list index, like the reference frame.
+            If bSave Then destBmp.Save(tmpLocalPath + "OUT" + idxStack.ToString + ".bmp", Drawing.Imaging.ImageFormat.Bmp)
             stackedImg.AddImage(destBmp)
             Dim stkImg As RealRGBImage = CType(stackedImg.Clone(), RealRGBImage)
             ' A clone of the sum is divided by the frames added so far (reference plus c) for the
@@ -822,6 +825,7 @@ lblFinish:
             m_ImageFrm.img.Image = bmpStack
             m_ImageFrm.img.Refresh()
             auxBmp.Dispose()
+            destBmp.Dispose()
         Next
 
         Call EndStack(stackedImg)
@@ -936,19 +940,22 @@ lblFinish:
     ''' <summary>
     ''' Calibrates img in place: it rebuilds the correction images if marked dirty, subtracts the
     ''' dark, then divides by the flat. Frames and masters must share size and pixel format for the
-    ''' AForge Difference filter. The ByRef parameter is replaced by a new bitmap.
+    ''' AForge Subtract filter. The ByRef parameter is replaced by a new bitmap.
     ''' </summary>
     Private Sub ComposeImage(ByRef img As Bitmap, Optional ByVal bCalc As Boolean = False)
         If CalibChanges Then Call CalcCalibrateImages()
         If chkDark.Checked And Not imgResta Is Nothing Then
-            Dim d As New AForge.Imaging.Filters.Difference(imgResta)
-            img = d.Apply(img)
+            Dim d As New AForge.Imaging.Filters.Subtract(imgResta)
+            Dim srcImg As Bitmap = img
+            img = d.Apply(srcImg)
+            srcImg.Dispose()
         End If
         If chkFlat.Checked And Not imgDivisor Is Nothing Then
             Dim cImg As New RealRGBImage()
             cImg = cImg.FromBitmap(img)
             Dim d As New NetImgLib.RealImgFilters.Math.Divide(imgDivisor)
             cImg = d.Apply(cImg)
+            img.Dispose()
             img = cImg.ToBitmap()
             cImg.Dispose()
         End If
@@ -1124,6 +1131,7 @@ lblFinish:
             Else
                 AvrgImg.AddImage(auxBmp)
             End If
+            auxBmp.Dispose()
         Next
 
         Dim d As New NetImgLib.RealImgFilters.Math.Divide(AvrgImg)
@@ -1160,15 +1168,18 @@ lblFinish:
         For c = 0 To numImages - 1
             auxBmp = New Bitmap(lstFlat.Items(c).SubItems(1).Text)
             If Not imgMasterBias Is Nothing Then
-                Dim df As AForge.Imaging.Filters.Difference = _
-                    New AForge.Imaging.Filters.Difference(imgMasterBias)
-                auxBmp = df.Apply(auxBmp)
+                Dim df As AForge.Imaging.Filters.Subtract = _
+                    New AForge.Imaging.Filters.Subtract(imgMasterBias)
+                Dim srcBmp As Bitmap = auxBmp
+                auxBmp = df.Apply(srcBmp)
+                srcBmp.Dispose()
             End If
             If c = 0 Then
                 AvrgImg = AvrgImg.FromBitmap(auxBmp)
             Else
                 AvrgImg.AddImage(auxBmp)
             End If
+            auxBmp.Dispose()
         Next
 
         Dim d As New NetImgLib.RealImgFilters.Math.Divide(AvrgImg)
@@ -1203,6 +1214,7 @@ lblFinish:
             Else
                 AvrgImg.AddImage(auxBmp)
             End If
+            auxBmp.Dispose()
         Next
 
         Dim d As New NetImgLib.RealImgFilters.Math.Divide(AvrgImg)
@@ -1237,6 +1249,7 @@ lblFinish:
             Else
                 AvrgImg.AddImage(auxBmp)
             End If
+            auxBmp.Dispose()
         Next
 
         Dim d As New NetImgLib.RealImgFilters.Math.Divide(AvrgImg)
