@@ -157,10 +157,10 @@ Partial Public Class Filtros
     End Sub
 
     Private Sub BarBrightness_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles BarBrightness.Scroll
-        ' Setting lScrolling makes the TextChanged that the next line raises update the bar
-        ' without a preview, so dragging never re-runs the filter chain; MouseUp clears the flag
-        ' and previews once.
-        lScrolling = True
+        ' Setting lScrolling while a mouse button is down makes the TextChanged that the next line
+        ' raises update the bar without a preview, so dragging never re-runs the filter chain;
+        ' MouseUp clears the flag and previews once. Keyboard and wheel changes preview at once.
+        lScrolling = (System.Windows.Forms.Control.MouseButtons <> System.Windows.Forms.MouseButtons.None)
         TBrightness.Text = CStr(BarBrightness.Value / 1000)
     End Sub
 
@@ -184,7 +184,7 @@ Partial Public Class Filtros
     End Sub
 
     Private Sub BarContrast_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles BarContrast.Scroll
-        lScrolling = True
+        lScrolling = (System.Windows.Forms.Control.MouseButtons <> System.Windows.Forms.MouseButtons.None)
         TContrast.Text = CStr(BarContrast.Value / 100)
     End Sub
 
@@ -203,7 +203,7 @@ Partial Public Class Filtros
     End Sub
 
     Private Sub BarSaturation_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles BarSaturation.Scroll
-        lScrolling = True
+        lScrolling = (System.Windows.Forms.Control.MouseButtons <> System.Windows.Forms.MouseButtons.None)
         TSaturation.Text = CStr(BarSaturation.Value / 1000)
     End Sub
 
@@ -221,7 +221,7 @@ Partial Public Class Filtros
     End Sub
 
     Private Sub BarGamma_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles BarGamma.Scroll
-        lScrolling = True
+        lScrolling = (System.Windows.Forms.Control.MouseButtons <> System.Windows.Forms.MouseButtons.None)
         TGamma.Text = CStr(BarGamma.Value / 100)
     End Sub
 
