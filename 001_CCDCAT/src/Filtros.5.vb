@@ -221,9 +221,9 @@ Partial Public Class Filtros
             textcol.MappingName = "C" & Idx.ToString
             textcol.Width = 40
             Style1.GridColumnStyles.Add(textcol)
-            Style2.GridColumnStyles.Add(textcol)
-            Style3.GridColumnStyles.Add(textcol)
-            Style4.GridColumnStyles.Add(textcol)
+            Style2.GridColumnStyles.Add(NewKernelColumn(Idx))
+            Style3.GridColumnStyles.Add(NewKernelColumn(Idx))
+            Style4.GridColumnStyles.Add(NewKernelColumn(Idx))
         Next
 
         'Estilos 4 y 5
@@ -232,8 +232,8 @@ Partial Public Class Filtros
             textcol.MappingName = "C" & Idx.ToString
             textcol.Width = 40
             Style2.GridColumnStyles.Add(textcol)
-            Style3.GridColumnStyles.Add(textcol)
-            Style4.GridColumnStyles.Add(textcol)
+            Style3.GridColumnStyles.Add(NewKernelColumn(Idx))
+            Style4.GridColumnStyles.Add(NewKernelColumn(Idx))
         Next
 
         'Estilos 6 y 7
@@ -242,7 +242,7 @@ Partial Public Class Filtros
             textcol.MappingName = "C" & Idx.ToString
             textcol.Width = 40
             Style3.GridColumnStyles.Add(textcol)
-            Style4.GridColumnStyles.Add(textcol)
+            Style4.GridColumnStyles.Add(NewKernelColumn(Idx))
         Next
 
         'Estilos 8 y 9
@@ -263,6 +263,13 @@ Partial Public Class Filtros
         ' The grid is read-only, so the cells are filled by code rather than typed in by the user.
         grdConvolution.ReadOnly = True
     End Sub
+
+    Private Function NewKernelColumn(Idx As Integer) As DataGridTextBoxColumn
+        Dim col As New DataGridTextBoxColumn
+        col.MappingName = "C" & Idx.ToString
+        col.Width = 40
+        Return col
+    End Function
 
     ''' <summary>
     ''' Copies the table for the current MatrixSize into Kernel. It returns False when the table is
