@@ -241,6 +241,9 @@ Public Class Filtros
     End Sub
     Private Sub LoadControl(ByVal ctrl As CCDCat.FilterControl.IFilterControl)
         ' Keeps exactly one control in the panel, so Preview can read it as Controls.Item(0).
+        Do While pnContainer.Controls.Count > 0
+            pnContainer.Controls.Item(0).Dispose()
+        Loop
         pnContainer.Controls.Clear()
         pnContainer.Controls.Add(ctrl)
         ' Each new control's Apply event re-runs Preview, giving the live update as settings
@@ -252,10 +255,16 @@ Public Class Filtros
         ' after m_ImageFrm is known to be set.
         If m_ImageFrm Is Nothing Or bClosing = True Then Exit Sub
         If m_ImageFrm.img.Image Is Nothing = True Then Exit Sub
-        If treeFilter.SelectedNode Is Nothing Then Exit Sub
         ' The node text picks both the control type cast below and the IdFilters key.
         ' BuildFilters loads the control matching this same text, so the casts line up.
-        Dim sFilter As String = treeFilter.SelectedNode.Text
+        ' Clean has no node, so its shown control picks it instead.
+        Dim sFilter As String
+        If pnContainer.Controls.Count > 0 AndAlso TypeOf pnContainer.Controls.Item(0) Is CCDCat.Filters.Clean AndAlso IdFilters.ContainsKey("Clean") Then
+            sFilter = "Clean"
+        Else
+            If treeFilter.SelectedNode Is Nothing Then Exit Sub
+            sFilter = treeFilter.SelectedNode.Text
+        End If
         Select Case sFilter
             Case "Clean"
                 Dim clsClean As CCDCat.Filters.Clean = CType(pnContainer.Controls.Item(0), CCDCat.Filters.Clean)
