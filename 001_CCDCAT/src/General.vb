@@ -39,7 +39,7 @@ Module General
         ' then hours.
         hor = Fix(h)
         min = Fix((h - Fix(h)) * 60)
-        sec = Math.Round(((((h - Fix(h)) * 60) - min) * 60), 2)
+        sec = Math.Round(((((h - Fix(h)) * 60) - min) * 60), 0, MidpointRounding.AwayFromZero)
         If sec >= 60 Then
             min = min + 1
             sec = sec - 60
