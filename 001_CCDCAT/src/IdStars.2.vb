@@ -128,6 +128,8 @@ Public Class IdStars
     End Sub
 
 
+    Private m_Marked As Bitmap  'Última copia marcada que se mostró
+
     Private Sub grdData_CurrentCellChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdData.CurrentCellChanged
         ' An index past the last data row is the grid's new-row line; the last row is deleted, the
         ' cursor goes back, and nothing is drawn.
@@ -155,17 +157,24 @@ Public Class IdStars
         ind = grdData.CurrentRowIndex
         _data.FoundStars.AcceptChanges()
 
-        Dim x As Double = _data.FoundStars.Rows(ind)("LocalX")
-        Dim y As Double = _data.FoundStars.Rows(ind)("LocalY")
+        Dim row As DataRow = _data.FoundStars.DefaultView(ind).Row
+        Dim x As Double = row("LocalX")
+        Dim y As Double = row("LocalY")
         ' Red circle at the star radius, yellow at twice it; for (100, 50) and radius 3 the boxes
         ' are (97, 47, 6, 6) and (94, 44, 12, 12).
-        Dim Rad As Double = _data.FoundStars.Rows(ind)("Radious")
-        gr.DrawEllipse(New Pen(Color.Red), FindCircleRect(x, y, Rad))
-        gr.DrawEllipse(New Pen(Color.Yellow), FindCircleRect(x, y, Rad * 2))
+        Dim Rad As Double = row("Radious")
+        Using pRed As New Pen(Color.Red), pYellow As New Pen(Color.Yellow)
+            gr.DrawEllipse(pRed, FindCircleRect(x, y, Rad))
+            gr.DrawEllipse(pYellow, FindCircleRect(x, y, Rad * 2))
+        End Using
         ' The centre pixel must lie inside the bitmap or SetPixel throws.
         img.SetPixel(x, y, Color.Red)
         gr.Dispose()
+        Dim shown As System.Drawing.Image = m_ImageFrm.img.Image
         m_ImageFrm.img.Image = img
+        shown.Dispose()
+        If Not m_Marked Is Nothing Then m_Marked.Dispose()
+        m_Marked = img
     End Sub
 
     Private Sub grdData_DataSourceChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdData.DataSourceChanged
@@ -174,14 +183,15 @@ Public Class IdStars
 
     Private Sub grdData_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdData.DoubleClick
         Dim c As New inputCoord
-        c.AR = _data.FoundStars.Rows(grdData.CurrentRowIndex)("AR")
-        c.DC = _data.FoundStars.Rows(grdData.CurrentRowIndex)("DC")
+        Dim row As DataRow = _data.FoundStars.DefaultView(grdData.CurrentRowIndex).Row
+        c.AR = row("AR")
+        c.DC = row("DC")
         ' If the dialog is cancelled, the row keeps its coordinates.
         If c.ShowDialog = DialogResult.OK Then
-            _data.FoundStars.Rows(grdData.CurrentRowIndex)("AR") = c.AR
-            _data.FoundStars.Rows(grdData.CurrentRowIndex)("DC") = c.DC
+            row("AR") = c.AR
+            row("DC") = c.DC
         End If
-        c.Close()
+        c.Dispose()
     End Sub
 
 End Class
