@@ -159,13 +159,14 @@ Public Class IdStars
 
     Private Sub grdData_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdData.DoubleClick
         Dim fr As New inputCoord
-        fr.AR = _data.FoundStars.Rows(grdData.CurrentRowIndex)("AR")
-        fr.DC = _data.FoundStars.Rows(grdData.CurrentRowIndex)("DC")
+        Dim row As DataRow = _data.FoundStars.DefaultView(grdData.CurrentRowIndex).Row
+        fr.AR = row("AR")
+        fr.DC = row("DC")
         ' Coordinates are written back only on OK; cancelling keeps the row's previous values.
         If fr.ShowDialog() = DialogResult.OK Then
-            _data.FoundStars.Rows(grdData.CurrentRowIndex)("AR") = fr.AR
-            _data.FoundStars.Rows(grdData.CurrentRowIndex)("DC") = fr.DC
+            row("AR") = fr.AR
+            row("DC") = fr.DC
         End If
-        fr.Close()
+        fr.Dispose()
     End Sub
 End Class
