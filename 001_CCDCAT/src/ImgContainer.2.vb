@@ -182,13 +182,17 @@ Public Class ImgContainer
         For Each dr In aData.FoundStars.Rows
             starPoint = New Point(dr("LocalX"), dr("LocalY"))
             radious = dr("Radious")
-            gra.DrawEllipse(New Pen(Color.Red), FindCircleRect(starPoint.X, starPoint.Y, radious))
-            gra.DrawEllipse(New Pen(Color.Yellow), FindCircleRect(starPoint.X, starPoint.Y, radious * 2))
+            Using redPen As New Pen(Color.Red), yellowPen As New Pen(Color.Yellow)
+                gra.DrawEllipse(redPen, FindCircleRect(starPoint.X, starPoint.Y, radious))
+                gra.DrawEllipse(yellowPen, FindCircleRect(starPoint.X, starPoint.Y, radious * 2))
+            End Using
             ' Star coordinates must lie inside the bitmap or SetPixel throws.
             Img2.SetPixel(starPoint.X, starPoint.Y, Color.Red)
         Next
         gra.Dispose()
+        Dim oldImg As System.Drawing.Image = img.Image
         img.Image = Img2
+        oldImg.Dispose()
         img.Refresh()
 
     End Sub
@@ -260,8 +264,8 @@ Public Class ImgContainer
         sp.Y = Math.Max((sp.Y * 100) / m_Zoom, 0)
         ' Keeps the rectangle inside the original bitmap, because Bitmap.Clone throws for an area
         ' outside it.
-        wa.X = Math.Min((wa.X * 100) / m_Zoom, imgClone.Width - sp.X)
-        wa.Y = Math.Min((wa.Y * 100) / m_Zoom, imgClone.Height - sp.Y)
+        wa.X = Math.Min(Math.Max((wa.X * 100) / m_Zoom, 1), imgClone.Width - sp.X)
+        wa.Y = Math.Min(Math.Max((wa.Y * 100) / m_Zoom, 1), imgClone.Height - sp.Y)
         Dim NewImg As Bitmap = imgClone.Clone(New Rectangle(sp.X, sp.Y, wa.X, wa.Y), imgClone.PixelFormat)
 
         CropOn = False
@@ -274,11 +278,15 @@ Public Class ImgContainer
 
     Private Sub mnEDF_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnEDF.Click
         Me.Cursor = Cursors.WaitCursor
-        Dim h As New NetImgLib.Filters.MinMax(1.0F, 19, CType(0, NetImgLib.Filters.MinMax.type))
-        ' Works on the unmarked original, so drawn circles do not enter the background.
-        Dim imnew As Bitmap = h.Apply(imgClone)
-        Dim blurf As New NetImgLib.Filters.GaussianBlur(30.0F, NetImgLib.Filters.ChannelFlag.ALL_CHANNELS, True, New Rectangle(0, 0, imnew.Width, imnew.Height))
-        imnew = blurf.Apply(imnew)
-        RaiseEvent NewImage(imnew, "EDF", Nothing)
+        Try
+            Dim h As New NetImgLib.Filters.MinMax(1.0F, 19, CType(0, NetImgLib.Filters.MinMax.type))
+            ' Works on the unmarked original, so drawn circles do not enter the background.
+            Dim imnew As Bitmap = h.Apply(imgClone)
+            Dim blurf As New NetImgLib.Filters.GaussianBlur(30.0F, NetImgLib.Filters.ChannelFlag.ALL_CHANNELS, True, New Rectangle(0, 0, imnew.Width, imnew.Height))
+            imnew = blurf.Apply(imnew)
+            RaiseEvent NewImage(imnew, "EDF", Nothing)
+        Finally
+            Me.Cursor = Cursors.Default
+        End Try
     End Sub
 End Class
