@@ -98,6 +98,7 @@ Public Class ImgFFTContainer
             End Select
             ' A low cut-off above the high one undoes the filter and resets both cut-offs.
             If FLow > FHight Then
+                CImage.Dispose()
                 CImage = Nothing
                 CImage = CImgClone.Clone
                 img.Image.Dispose()
