@@ -79,12 +79,14 @@ Public Class VbAstroMetry
                 Dim gP2 As New Point(FoundStars.Rows(i)("pBRX"), FoundStars.Rows(i)("pBRY"))
                 Dim rad As Integer = FoundStars.Rows(i)("Radious")
                 ' Red marks the object radius and yellow marks twice that radius.
-                gra.DrawEllipse(New Pen(Color.Red), FindCircleRect(gp.X, gp.Y, rad))
-                gra.DrawEllipse(New Pen(Color.Yellow), FindCircleRect(gp.X, gp.Y, rad * 2))
+                Using redPen As New Pen(Color.Red), yellowPen As New Pen(Color.Yellow)
+                    gra.DrawEllipse(redPen, FindCircleRect(gp.X, gp.Y, rad))
+                    gra.DrawEllipse(yellowPen, FindCircleRect(gp.X, gp.Y, rad * 2))
+                End Using
                 img.SetPixel(gp.X, gp.Y, Color.Red)
             Next
-            gra.Dispose()
         End If
+        gra.Dispose()
         Return img
         '
     End Function
@@ -112,7 +114,7 @@ Public Class VbAstroMetry
         Dim pUL As Point            ' Upler left point in ROI
         Dim pBR As Point            ' Bottom right point in ROI
         '
-        Dim xyID As String = ""     ' id of stars (firs dobl area for world(64,64) = "6464")
+        Dim xyID As String = ""     ' id of stars (firs dobl area for world(64,64) = "64,64")
         ' *********************************************************************
         maxBR = 0
         ' Starts above any 0..255 value, so the first pixel sets the minimum.
@@ -159,7 +161,7 @@ Public Class VbAstroMetry
             py = pBR.Y + ((pUL.Y - pBR.Y) / 2)
             p.X = px
             p.Y = py
-            xyID = p.X.ToString & p.Y.ToString
+            xyID = p.X.ToString & "," & p.Y.ToString
             'comprueba si la estrella ya esta en el catalogo
             If FoundStars.Select("xyID='" & xyID & "'").Length = 0 Then
                 ' centra el centro de masa exactamente
@@ -185,7 +187,7 @@ Public Class VbAstroMetry
                     Dim rt As New Point(pUL.X - pBR.X, pUL.Y - pBR.Y)
                     ' Half the larger box side. For example, x 10..16 gives 6 and a radius of 3.
                     Dim objRad As Integer = Math.Max(rt.X, rt.Y) / 2 ' radio del objeto formado por el rectangulo final obtenido radio
-                    rRow2.Item("xyID") = p.X.ToString & p.Y.ToString
+                    rRow2.Item("xyID") = xyID
                     rRow2.Item("LocalX") = px
                     rRow2.Item("LocalY") = py
                     ' Upper-left columns come from pBR and bottom-right columns from pUL, because
@@ -269,7 +271,7 @@ Public Class VbAstroMetry
         Dim colBr As Single     ' light of the current column
         Dim momX As Single = 0  ' light moment in x
         sumBr = 0
-        Dim momY As Integer     ' light moment in y
+        Dim momY As Single = 0  ' light moment in y
         For x As Integer = pUL.X To pBR.X
             colBr = 0
             For y As Integer = pUL.Y To pBR.Y
