@@ -323,8 +323,8 @@ Public Class MainForm
             imgDocument = Me.ActiveMdiChild
             nf = General.ExtractName(imgDocument.Text)
             ' Drops the last four characters, for example "m31.jpg" becomes "m31". A name shorter
-            ' than four characters makes Substring throw.
-            nf = nf.Substring(0, nf.Length - 4)
+            ' than four characters is kept as it is.
+            If nf.Length >= 4 Then nf = nf.Substring(0, nf.Length - 4)
             '' Establece los filtros de archivos de la ventana
             Me.SaveFileDialog1.Filter = "Archivos jpg (*.jpg)|*.jpg"
             Me.SaveFileDialog1.Filter = Me.SaveFileDialog1.Filter + "|Archivos gif (*.gif)|*.gif"
@@ -377,6 +377,7 @@ Public Class MainForm
             AddHandler frmImg.CloseImg, AddressOf Me.ClosingImgContainer
             AddHandler frmImg.FocusImg, AddressOf Me.menuStatus
             AddHandler frmImg.ImgMouseMove, AddressOf Me.ImageInfo
+            AddHandler frmImg.ImgMouseDown, AddressOf Me.FindStar
             AddHandler frmImg.NewImage, AddressOf Me.CreateImage
             frmImg.Show()
         End If
@@ -703,7 +704,11 @@ Public Class MainForm
                     Dim destPoints() As Point
                     Dim point1, point2, point3 As Point
 
-                    b = New Bitmap(NewWidth, newHeight, img.PixelFormat)
+                    If System.Drawing.Image.IsIndexedPixelFormat(img.PixelFormat) Then
+                        b = New Bitmap(NewWidth, newHeight, PixelFormat.Format24bppRgb)
+                    Else
+                        b = New Bitmap(NewWidth, newHeight, img.PixelFormat)
+                    End If
                     Graph = Graphics.FromImage(b)
                     Graph.CompositingQuality = Drawing2D.CompositingQuality.HighQuality
                     Graph.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
