@@ -105,8 +105,8 @@ Public Class Preview
             areaW = areaWidth + 2
             areaH = areaHeight + 2
         End If
-        Dim x As Integer = (r.Width - areaW) / 2
-        Dim y As Integer = (r.Height - areaH) / 2
+        Dim x As Integer = (r.Width - areaW) >> 1
+        Dim y As Integer = (r.Height - areaH) >> 1
         ' One is subtracted because DrawRectangle covers width+1 by height+1 pixels.
         g.DrawRectangle(blackPen, x, y, areaW - 1, areaH - 1)
         x = x + 1
