@@ -97,6 +97,7 @@ Public Class VbAstrometryData
         AR = Rango90(AR)
 
         Message = "A.R.:" & strHora(AR) & " DC:" & strGrad(DC, False)
+        Return True
     End Function
 
     ''' <summary>
@@ -260,6 +261,7 @@ Public Class VbAstrometryData
         DC = DC1 / C_rads
 
         Message = "A.R.:" & strHora(AR) & " DC:" & strGrad(DC, False)
+        Return True
     End Function
 
 End Class
