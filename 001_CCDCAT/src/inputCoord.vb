@@ -43,7 +43,10 @@ Public Class inputCoord
         ' Example: 5h 30m 36s gives 5 + 30/60 + 36/3600 = 5.51 hours.
         m_AR = Convert.ToDouble(Me.ARh.Value) + Convert.ToDouble(Me.ARm.Value) / 60 + Convert.ToDouble(Me.ARs.Value) / 3600
         ' Example: 45º 15' 0" gives 45 + 15/60 = 45.25 degrees.
-        m_DC = Convert.ToDouble(Me.DCg.Value) + Convert.ToDouble(Me.DCm.Value) / 60 + Convert.ToDouble(Me.DCs.Value) / 3600
+        m_DC = Math.Abs(Convert.ToDouble(Me.DCg.Value)) + Convert.ToDouble(Me.DCm.Value) / 60 + Convert.ToDouble(Me.DCs.Value) / 3600
+        If Me.DCg.Value < 0 Or Me.DCg.Text.StartsWith("-") Then
+            m_DC = -m_DC
+        End If
         ' Setting DialogResult on a modal form closes it, so the values above must be stored
         ' first.
         Me.DialogResult = DialogResult.OK
