@@ -48,9 +48,10 @@ Public Class ColorBalance
 
     Private Sub BarRedBalance_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BarRedBalance.Scroll
         Dim value As Double
-        ' This flag is set before writing the text box, so its TextChanged handler skips
-        ' recomputing and raising Apply while the user drags. Apply is raised once, in MouseUp.
-        lScrolling = True
+        ' This flag is set before writing the text box while a mouse button is down, so its
+        ' TextChanged handler skips recomputing and raising Apply while the user drags. Apply is
+        ' raised once, in MouseUp; keyboard and wheel changes raise it at once.
+        lScrolling = (System.Windows.Forms.Control.MouseButtons <> System.Windows.Forms.MouseButtons.None)
         ' The bar runs from -1000 to 1000, so value is -1 to 1. Positive values scale up to 5 and
         ' negative values down to 0. For example, 500 gives 3.0 and -500 gives 0.5.
         value = (BarRedBalance.Value / 1000)
@@ -105,7 +106,7 @@ Public Class ColorBalance
 
     Private Sub BarGreenBalance_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BarGreenBalance.Scroll
         Dim value As Double
-        lScrolling = True
+        lScrolling = (System.Windows.Forms.Control.MouseButtons <> System.Windows.Forms.MouseButtons.None)
         value = (BarGreenBalance.Value / 1000)
         If value = 0 Then
             _greenBalance = 1
@@ -151,7 +152,7 @@ Public Class ColorBalance
 
     Private Sub BarBlueBalance_Scroll(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BarBlueBalance.Scroll
         Dim value As Double
-        lScrolling = True
+        lScrolling = (System.Windows.Forms.Control.MouseButtons <> System.Windows.Forms.MouseButtons.None)
         value = (BarBlueBalance.Value / 1000)
         If value = 0 Then
             _blueBalance = 1
