@@ -270,7 +270,7 @@ Public Class FRRegistration
 
                 ImgStkTmp = New CCDCatImgLib.RGBRegiStak(ImgStk.Clone)
 
-                ImgStkTmp.Div(i + 2)
+                ImgStkTmp.Div(k + 1)
                 bmp = ImgStkTmp.ToBitmap
                 ImgStkTmp.Dispose()
                 ImgStkTmp = Nothing
