@@ -283,11 +283,11 @@ Public Class ImgContainer
         Dim _RGB As RGBImage
         g.Dispose()
         ' Clamps the rectangle to the image. For example, on a 400-wide image, sp.X = 350 with
-        ' wa.X = 100 becomes width 50.
+        ' wa.X = 100 becomes width 50. A click without a drag keeps one pixel at any zoom.
         sp.X = Math.Max(((sp.X * 100) / m_Zoom), 0)
         sp.Y = Math.Max(((sp.Y * 100) / m_Zoom), 0)
-        wa.X = Math.Min(((wa.X * 100) / m_Zoom), _RGBImage.Width - sp.X)
-        wa.Y = Math.Min(((wa.Y * 100) / m_Zoom), _RGBImage.Height - sp.Y)
+        wa.X = Math.Min(Math.Max(((wa.X * 100) / m_Zoom), 1), _RGBImage.Width - sp.X)
+        wa.Y = Math.Min(Math.Max(((wa.Y * 100) / m_Zoom), 1), _RGBImage.Height - sp.Y)
         _RGB = _RGBImage.Clone(New Rectangle(sp.X, sp.Y, wa.X, wa.Y))
         CropOn = False
         ' Crop mode ends after one selection, so each crop needs the menu again.

@@ -254,6 +254,14 @@ Public Class ImgContainerTests
             Assert.Equal(Px(frm.RGBImage, 5, 3, p), Px(crop, 3, 2, p))
         Next
         Assert.Equal("t (100%)", frm.Text)
+        frm.Activate()
+        frm.Zoom = 300
+        main.ToolBarAction(TB.evCrop)
+        Raise(pic, "OnMouseDown", Mouse(MB.Left, 6, 3))
+        Raise(pic, "OnMouseUp", Mouse(MB.Left, 6, 3))
+        crop = Last(main).RGBImage
+        Assert.Equal({1, 1}, {crop.Width, crop.Height})
+        Assert.Equal(Px(frm.RGBImage, 2, 1), Px(crop, 0, 0))
         main.Close()
     End Sub
 
