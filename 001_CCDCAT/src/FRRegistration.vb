@@ -650,8 +650,8 @@ Public Class FRRegistration
                 g = Graphics.FromImage(bmp)
                 g.CompositingQuality = Drawing2D.CompositingQuality.HighQuality
                 g.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
-                g.DrawEllipse(New Pen(Color.Red), FindCircleRect(x, y, 5))
-                g.DrawEllipse(New Pen(Color.Yellow), FindCircleRect(x, y, 10))
+                g.DrawEllipse(Pens.Red, FindCircleRect(x, y, 5))
+                g.DrawEllipse(Pens.Yellow, FindCircleRect(x, y, 10))
 
                 bmp.SetPixel(x, y, Color.Red)
                 If Not CType(RotateInfo(Match), frameInfo).Star2 Is Nothing Then
@@ -661,8 +661,8 @@ Public Class FRRegistration
                     If x > 0 And y > 0 Then
 
 
-                        g.DrawEllipse(New Pen(Color.Red), FindCircleRect(x, y, 5))
-                        g.DrawEllipse(New Pen(Color.Yellow), FindCircleRect(x, y, 10))
+                        g.DrawEllipse(Pens.Red, FindCircleRect(x, y, 5))
+                        g.DrawEllipse(Pens.Yellow, FindCircleRect(x, y, 10))
 
                         bmp.SetPixel(x, y, Color.Red)
 
@@ -1278,8 +1278,8 @@ Public Class FRRegistration
                 Dim pULArea As New Point(CInt(.Item(0).Item("pULX")), CInt(.Item(0).Item("pULY")))
                 Dim pBRArea As New Point(CInt(.Item(0).Item("pBRX")), CInt(.Item(0).Item("pBRY")))
                 Dim Radious As Integer = CInt(.Item(0).Item("Radious"))
-                g.DrawEllipse(New Pen(Color.Red), FindCircleRect(center.X, center.Y, Radious))
-                g.DrawEllipse(New Pen(Color.Yellow), FindCircleRect(center.X, center.Y, Radious * 2))
+                g.DrawEllipse(Pens.Red, FindCircleRect(center.X, center.Y, Radious))
+                g.DrawEllipse(Pens.Yellow, FindCircleRect(center.X, center.Y, Radious * 2))
                 CType(m_ImageFrm.img.Image, Bitmap).SetPixel(center.X, center.Y, Color.Red)
                 g.Dispose()
                 ' In pass 1 each hit appends a new frameInfo in visiting order. In pass 2 the hit

@@ -185,10 +185,10 @@ Public Class ImgContainer
             pul = New Point(vv(0)("pULX"), vv(0)("pULY"))
             pbr = New Point(vv(0)("pBRX"), vv(0)("pBRY"))
             Radious = vv(0)("Radious")
-            g.DrawEllipse(New Pen(Drawing.Color.Red), General.FindCircleRect(center.X, center.Y, Radious))
+            g.DrawEllipse(Drawing.Pens.Red, General.FindCircleRect(center.X, center.Y, Radious))
             ' Red circle at the star radius, yellow at twice that radius, and the centre pixel set
             ' red.
-            g.DrawEllipse(New Pen(Drawing.Color.Yellow), General.FindCircleRect(center.X, center.Y, Radious * 2))
+            g.DrawEllipse(Drawing.Pens.Yellow, General.FindCircleRect(center.X, center.Y, Radious * 2))
             CType(img.Image, Bitmap).SetPixel(center.X, center.Y, Drawing.Color.Red)
             g.Dispose()
             vv = Nothing

@@ -115,13 +115,13 @@ public class AstrometryProcces
                     Point pBR = new Point((int)FoundStars.Rows[j]["pBRX"], (int)FoundStars.Rows[j]["pBRY"]);
                     double rad = (double)FoundStars.Rows[j]["Radious"];
                     // Red circle at the estimated radius, yellow at twice that.
-                    G.DrawEllipse(new Pen(Color.Red), FindCircleRect(loc.X, loc.Y, (int)rad));
-                    G.DrawEllipse(new Pen(Color.Yellow), FindCircleRect(loc.X, loc.Y, (int)(rad * 2)));
+                    G.DrawEllipse(Pens.Red, FindCircleRect(loc.X, loc.Y, (int)rad));
+                    G.DrawEllipse(Pens.Yellow, FindCircleRect(loc.X, loc.Y, (int)(rad * 2)));
                     
                     img.SetPixel(loc.X, loc.Y, Color.Red);
                 }
-                G.Dispose();
             }
+            G.Dispose();
             
 		}
 
