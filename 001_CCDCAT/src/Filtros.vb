@@ -140,8 +140,7 @@ Public Class Filtros
                 LoadControl(ctrl)
             Case "Histograma"
                 If IdFilters(FilterName) Is Nothing = True Then
-                    Dim idx As Integer = IdFilters.Count
-                    IdFilters.Add("Histograma", idx)
+                    IdFilters.Add("Histograma", IdFilters.Count)
                     Filter.Add(New CCDCatImgLib.Filters.Curve)
                 End If
                 Dim ctrl As New CCDCat.Filters.Histogram
@@ -151,16 +150,14 @@ Public Class Filtros
                 LoadControl(ctrl)
             Case "Curva tonal"
                 If IdFilters(FilterName) Is Nothing = True Then
-                    Dim idx As Integer = IdFilters.Count
-                    IdFilters.Add(FilterName, idx)
+                    IdFilters.Add(FilterName, IdFilters.Count)
                     Filter.Add(New CCDCatImgLib.Filters.Curve)
                 End If
                 Dim ctrl As New CCDCat.Filters.Curves
                 LoadControl(ctrl)
             Case "Convolución"
                 If IdFilters(FilterName) Is Nothing = True Then
-                    Dim idx As Integer = IdFilters.Count
-                    IdFilters.Add("Convolución", idx)
+                    IdFilters.Add("Convolución", IdFilters.Count)
                     Filter.Add(New CCDCatImgLib.Filters.Convolution)
                 End If
                 Dim ctrl As New CCDCat.Filters.Convolute
@@ -226,8 +223,7 @@ Public Class Filtros
             ' stays in pnContainer.
             Case Else
                 If IdFilters("Dummy") Is Nothing = True Then
-                    Dim n As Integer = IdFilters.Count
-                    IdFilters.Add("Dummy", n)
+                    IdFilters.Add("Dummy", IdFilters.Count)
                     Filter.Add(New CCDCatImgLib.Filters.DummyFilter())
                 End If
         End Select
@@ -394,8 +390,7 @@ Public Class Filtros
         Me.Cursor = Cursors.WaitCursor
         Dim frmNew As ImgContainer = Nothing
         ' The filters run on the document image itself, not on the preview clone.
-        Dim clsTemp As CCDCatImgLib.RGBImage = m_ImageFrm.RGBImage
-        Dim clsTempResult As CCDCatImgLib.RGBImage = Filter.Apply(clsTemp)
+        Dim clsTempResult As CCDCatImgLib.RGBImage = Filter.Apply(m_ImageFrm.RGBImage)
         If chkNewImage.Checked = True Then
             ' frmNew goes ByRef so a handler can hand back the container it creates. Nothing
             ' here reads it afterwards.
