@@ -306,10 +306,8 @@ Public Class Filtros
                 ' The kernel is passed on only once the control has one. Until then the filter
                 ' keeps whatever kernel it had.
                 If clsConvolute.Kernel Is Nothing = False Then
-                    ' The kernel is read from the panel again. It is the same control as
-                    ' clsConvolute.
-                    CType(Filter.Item(IdFilters(sFilter)), CCDCatImgLib.Filters.Convolution).SetKernel(CType(pnContainer.Controls.Item(0), CCDCat.Filters.Convolute).Kernel)
-                    CType(Filter.Item(IdFilters(sFilter)), CCDCatImgLib.Filters.Convolution).CircularWindow = CType(pnContainer.Controls.Item(0), CCDCat.Filters.Convolute).CircularWindow
+                    CType(Filter.Item(IdFilters(sFilter)), CCDCatImgLib.Filters.Convolution).SetKernel(clsConvolute.Kernel)
+                    CType(Filter.Item(IdFilters(sFilter)), CCDCatImgLib.Filters.Convolution).CircularWindow = clsConvolute.CircularWindow
                 End If
             Case "Desenfoque selectivo"
                 Dim clsSelectiveGaussianBlur As CCDCat.Filters.SGB = CType(pnContainer.Controls.Item(0), CCDCat.Filters.SGB)
