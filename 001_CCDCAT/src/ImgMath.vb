@@ -92,10 +92,9 @@ Public Class ImgMath
         Me.cOperator.DisplayMember = "Descripcion"
 
         aForms = New SortedList
-        Dim mdiForm As MainForm = _MainForm
         Dim frm As Form
         Dim imgFrm As ImgContainer
-        For Each frm In mdiForm.MdiChildren
+        For Each frm In _MainForm.MdiChildren
             If frm.Name = "ImgContainer" Then
                 imgFrm = CType(frm, ImgContainer)
                 cImage.Items.Add(imgFrm.Title)
@@ -162,10 +161,9 @@ Public Class ImgMath
         TVigPercent.Text = _Porcent
         _Porcent = _Porcent / 100
         If Not Me.cOperator.SelectedValue = Nothing And Not Me.cImage.Text = "" Then
-            Dim flt As Filters.IFilter = GetFilter()
             ' While a choice is being adjusted, the preview shows only that single operation.
             ' Adding the step brings back the preview of the whole sequence.
-            fltPreview.RGBFilter = flt
+            fltPreview.RGBFilter = GetFilter()
             fltPreview.RefreshFilter()
         End If
     End Sub
@@ -197,16 +195,14 @@ Public Class ImgMath
 
     Private Sub cOperator_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cOperator.SelectedIndexChanged
         If bLoaded AndAlso Not Me.cOperator.SelectedValue = Nothing And Me.cImage.Text <> "" Then
-            Dim flt As Filters.IFilter = GetFilter()
-            fltPreview.RGBFilter = flt
+            fltPreview.RGBFilter = GetFilter()
             fltPreview.RefreshFilter()
         End If
     End Sub
 
     Private Sub cImage_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cImage.SelectedIndexChanged
         If bLoaded AndAlso Not Me.cOperator.SelectedValue = Nothing And Me.cImage.Text <> "" Then
-            Dim flt As Filters.IFilter = GetFilter()
-            fltPreview.RGBFilter = flt
+            fltPreview.RGBFilter = GetFilter()
             fltPreview.RefreshFilter()
         End If
     End Sub
