@@ -117,7 +117,7 @@ Public Class MainForm
     End Sub
 
     Private Sub mnHorizMosaic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnHorizMosaic.Click
-        Dim numCol As Integer = 0
+        Dim numRow As Integer = 0
         Dim ancho As Integer
         Dim subheight As Integer
         Dim frm As Form
@@ -125,12 +125,12 @@ Public Class MainForm
 
         For Each frm In MdiChildren
             If frm.Tag = "IMAGE" Then
-                numCol += 1
+                numRow += 1
             End If
         Next
-        If numCol > 0 Then
+        If numRow > 0 Then
             ancho = (ClientSize.Width - (5))
-            subheight = ((ClientSize.Height - (5)) / numCol)
+            subheight = ((ClientSize.Height - (5)) / numRow)
             For Each frm In MdiChildren
                 If frm.Tag = "IMAGE" Then
                     frm.Location = New Point(0, subTop)
