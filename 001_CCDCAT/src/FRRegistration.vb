@@ -312,15 +312,15 @@ Public Class FRRegistration
     ''' </summary>
     Private Sub CorrDespl(ByVal FI As CCDCatImgLib.RGBImage, ByRef img As CCDCatImgLib.RGBImage, ByVal xIni As Integer, ByVal yIni As Integer, _
                             ByRef xDespl As Integer, ByRef yDespl As Integer)
-        Dim ImgStk As AForge.Fourier.ComplexImage
+        Dim ImgComplex As AForge.Fourier.ComplexImage
         Dim rad As Integer = CInt(FDim / 2)
 
         Dim ImgTMP As New CCDCatImgLib.RGBRegiStak(FDim, FDim, img.ColorPlanes)
         ImgTMP.DrawImage(img, New Point(-xIni, -yIni))
-        ImgStk = New AForge.Fourier.ComplexImage(FI)
+        ImgComplex = New AForge.Fourier.ComplexImage(FI)
 
         Dim x, y As Integer
-        ImgStk.Correlation(ImgTMP, x, y)
+        ImgComplex.Correlation(ImgTMP, x, y)
         ImgTMP.Dispose()
 
         ' The correlation peak comes back as a position inside the FDim by FDim window, and
