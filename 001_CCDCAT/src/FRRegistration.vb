@@ -1165,12 +1165,11 @@ Public Class FRRegistration
                 f = CType(RotateInfo(i), frameInfo)
 
                 ' Stars are ordered so Star1 is the leftmost one, which keeps the slope direction
-                ' the same in every frame. f and the list entry are the same object, so f sees the
-                ' swap.
+                ' the same in every frame.
                 If f.Star1.X > f.Star2.X Then
                     Temp = New CCDCatImgLib.FloatPoint(f.Star2.X, f.Star2.Y)
-                    CType(RotateInfo(i), frameInfo).Star2 = f.Star1
-                    CType(RotateInfo(i), frameInfo).Star1 = Temp
+                    f.Star2 = f.Star1
+                    f.Star1 = Temp
                 End If
                 ' Slope between the ordered stars. Frame rotation is taken from the difference
                 ' between these slopes.
@@ -1215,8 +1214,8 @@ Public Class FRRegistration
                     Pendiente = (f.Star2.Y - f.Star1.Y) / (f.Star2.X - f.Star1.X)
                     If f.Star1.X > f.Star2.X Then
                         Temp = New CCDCatImgLib.FloatPoint(f.Star2.X, f.Star2.Y)
-                        CType(RotateInfo(b), frameInfo).Star2 = f.Star1
-                        CType(RotateInfo(b), frameInfo).Star1 = Temp
+                        f.Star2 = f.Star1
+                        f.Star1 = Temp
                     End If
                     f.Pendiente = Pendiente
 
@@ -1297,8 +1296,8 @@ Public Class FRRegistration
                     For gx = 0 To RotateInfo.Count - 1
                         f = CType(RotateInfo(gx), frameInfo)
 
-                        If CType(RotateInfo(gx), frameInfo).iDFrame = lstImage.SelectedIndices(0) Then
-                            CType(RotateInfo(gx), frameInfo).Star2 = New CCDCatImgLib.FloatPoint(CSng(.Item(0).Item("LocalX")), CSng(.Item(0).Item("LocalY")))
+                        If f.iDFrame = lstImage.SelectedIndices(0) Then
+                            f.Star2 = New CCDCatImgLib.FloatPoint(CSng(.Item(0).Item("LocalX")), CSng(.Item(0).Item("LocalY")))
                             Exit For
                         End If
 
