@@ -279,7 +279,7 @@ Public Class ImgContainer
     Private Sub mnEDF_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnEDF.Click
         Me.Cursor = Cursors.WaitCursor
         Try
-            Dim minf As New NetImgLib.Filters.MinMax(1.0F, 19, CType(0, NetImgLib.Filters.MinMax.type))
+            Dim minf As New NetImgLib.Filters.MinMax(1.0F, 19, NetImgLib.Filters.MinMax.type.Minimum)
             ' Works on the unmarked original, so drawn circles do not enter the background.
             Dim imnew As Bitmap = minf.Apply(imgClone)
             Dim blurf As New NetImgLib.Filters.GaussianBlur(30.0F, NetImgLib.Filters.ChannelFlag.ALL_CHANNELS, True, New Rectangle(0, 0, imnew.Width, imnew.Height))
