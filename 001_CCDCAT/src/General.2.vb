@@ -7,21 +7,16 @@ Module General
     ''' 10).
     ''' </summary>
     Public Function FindCircleRect(ByVal x As Single, ByVal y As Single, ByVal Rad As Single) As System.Drawing.RectangleF
-        Dim r As New System.Drawing.RectangleF(x - Rad, y - Rad, Rad * 2, Rad * 2)
-        Return r
+        Return New System.Drawing.RectangleF(x - Rad, y - Rad, Rad * 2, Rad * 2)
     End Function
     ''' <summary>
     ''' With no backslash, LastIndexOf gives -1, so ExtractName returns the whole string and
     ''' ExtractPath returns an empty string.
     ''' </summary>
     Public Function ExtractName(ByVal strPath As String) As String
-        Dim strName As String
-        strName = strPath.Substring(strPath.LastIndexOf("\") + 1)
-        Return strName
+        Return strPath.Substring(strPath.LastIndexOf("\") + 1)
     End Function
     Public Function ExtractPath(ByVal strPath As String) As String
-        Dim strName As String
-        strName = strPath.Substring(0, strPath.LastIndexOf("\") + 1)
-        Return strName
+        Return strPath.Substring(0, strPath.LastIndexOf("\") + 1)
     End Function
 End Module
