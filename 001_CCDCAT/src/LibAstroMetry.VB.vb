@@ -149,23 +149,22 @@ Public Class VbAstroMetry
         '
         ' set mat size threshold
         Dim mat(img.Width, img.Height) As Boolean
-        pBR = New Point(xFin, yFin)
-        pUL = New Point(xIni, yIni)
-        ' The corners are passed in swapped order. Inside the fill, this pBR grows as the maximum
-        ' and pUL shrinks as the minimum. Each starts on the far side of the seed, so only filled
-        ' pixels set the box. Afterwards pBR holds the upper-left corner and pUL the bottom-right.
-        If floodFill4(img, mat, px, py, th, pBR, pUL, MaxObjLenght) = True Then
+        pUL = New Point(xFin, yFin)
+        pBR = New Point(xIni, yIni)
+        ' Inside the fill, pUL shrinks as the minimum and pBR grows as the maximum. Each starts on
+        ' the far side of the scan area, so only filled pixels set the box.
+        If floodFill4(img, mat, px, py, th, pUL, pBR, MaxObjLenght) = True Then
             ' Midpoint of the filled box. It is used only for the id; the stored centre comes from
             ' MassCenter.
-            px = pBR.X + ((pUL.X - pBR.X) / 2)
-            py = pBR.Y + ((pUL.Y - pBR.Y) / 2)
+            px = pUL.X + ((pBR.X - pUL.X) / 2)
+            py = pUL.Y + ((pBR.Y - pUL.Y) / 2)
             p.X = px
             p.Y = py
             xyID = p.X.ToString & "," & p.Y.ToString
             'comprueba si la estrella ya esta en el catalogo
             If FoundStars.Select("xyID='" & xyID & "'").Length = 0 Then
                 ' centra el centro de masa exactamente
-                MassCenter(px, py, img, pBR, pUL)
+                MassCenter(px, py, img, pUL, pBR)
                 ' comprueba con el quickfind a ver si existe en un cuadrado de NxN
                 ' del objeto ya inventariado.
                 Dim rRow As DataRow
@@ -184,18 +183,16 @@ Public Class VbAstroMetry
                 If IsInList = False Then
                     Dim rRow2 As DataRow = FoundStars.NewRow
                     ' busca el MaxRad o MinRad del rectangulo y lo establece como radio inventariado.
-                    Dim rt As New Point(pUL.X - pBR.X, pUL.Y - pBR.Y)
+                    Dim rt As New Point(pBR.X - pUL.X, pBR.Y - pUL.Y)
                     ' Half the larger box side. For example, x 10..16 gives 6 and a radius of 3.
                     Dim objRad As Integer = Math.Max(rt.X, rt.Y) / 2 ' radio del objeto formado por el rectangulo final obtenido radio
                     rRow2.Item("xyID") = xyID
                     rRow2.Item("LocalX") = px
                     rRow2.Item("LocalY") = py
-                    ' Upper-left columns come from pBR and bottom-right columns from pUL, because
-                    ' of the swap in the fill call.
-                    rRow2.Item("pULX") = pBR.X
-                    rRow2.Item("pULY") = pBR.Y
-                    rRow2.Item("pBRX") = pUL.X
-                    rRow2.Item("pBRY") = pUL.Y
+                    rRow2.Item("pULX") = pUL.X
+                    rRow2.Item("pULY") = pUL.Y
+                    rRow2.Item("pBRX") = pBR.X
+                    rRow2.Item("pBRY") = pBR.Y
                     rRow2.Item("Assigned") = False
                     rRow2.Item("AR") = 0.0
                     rRow2.Item("DC") = 0.0
