@@ -401,7 +401,7 @@ Partial Public Class Filtros
     End Sub
 
     Private Sub Preview()
-        Dim minType As NetImgLib.Filters.Median.type
+        Dim minMaxType As NetImgLib.Filters.Median.type
         Dim OperationType As NetImgLib.Filters.ImgMathOp
 
         If m_ImageFrm Is Nothing Then Return
@@ -483,11 +483,11 @@ Partial Public Class Filtros
                 ' Any state other than optMinimum checked selects Maximun. The enum member names
                 ' are used as spelled.
                 If optMinimum.Checked Then
-                    minType = NetImgLib.Filters.Median.type.Minium
+                    minMaxType = NetImgLib.Filters.Median.type.Minium
                 Else
-                    minType = NetImgLib.Filters.Median.type.Maximun
+                    minMaxType = NetImgLib.Filters.Median.type.Maximun
                 End If
-                CType(Filter.Item(IdFilters("MinMax")), NetImgLib.Filters.MinMax).FilterType = minType
+                CType(Filter.Item(IdFilters("MinMax")), NetImgLib.Filters.MinMax).FilterType = minMaxType
             Case "tabMedian"
                 CType(Filter.Item(IdFilters("Median")), AForge.Imaging.Filters.Median).Size = BarMedianSize.Value
                 CType(Filter.Item(IdFilters("Median")), AForge.Imaging.Filters.Median).Factor = BarMEdianPorcent.Value / 100
