@@ -167,7 +167,7 @@ Public Class MainForm
     ''' Comprueba el formato de la imagen que se va a cargar en el sistema
     Private Sub FormatImage(ByRef img As Bitmap)
         '' Las imágenes que no son de 24bpp ni monocromas se convierten a formato de pixel Format24bppRgb
-        If CBool(Not img.PixelFormat = PixelFormat.Format24bppRgb) And CBool(Not Me.IsGrayscale(img)) Then
+        If Not img.PixelFormat = PixelFormat.Format24bppRgb And Not Me.IsGrayscale(img) Then
             Dim org As Bitmap
 
             org = img
@@ -241,7 +241,7 @@ Public Class MainForm
         Dim pallete As ColorPalette
         Dim b As Boolean = False
 
-        If CBool(img.PixelFormat = PixelFormat.Format8bppIndexed) Then
+        If img.PixelFormat = PixelFormat.Format8bppIndexed Then
             b = True
             pallete = img.Palette
             ' An image counts as grey only if every palette entry i equals (i, i, i), for example
@@ -249,7 +249,7 @@ Public Class MainForm
             ' looks grey.
             For count As Integer = 0 To 255
                 pixColor = pallete.Entries(count)
-                If Not CBool(pixColor.R = count) Or Not CBool(pixColor.G = count) Or Not CBool(pixColor.B = count) Then
+                If Not pixColor.R = count Or Not pixColor.G = count Or Not pixColor.B = count Then
                     b = False
                     Exit For
                 End If
@@ -316,7 +316,7 @@ Public Class MainForm
     End Sub
 
     Private Sub SaveFile()
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             Dim nf As String
             Dim imgDocument As ImgContainer
 
@@ -341,7 +341,7 @@ Public Class MainForm
                 img = imgDocument.img.Image
                 ' FilterIndex is one-based and follows the order of the filter string built above:
                 ' 1 jpg, 2 gif, 3 bmp.
-                Select Case CInt(Me.SaveFileDialog1.FilterIndex)
+                Select Case Me.SaveFileDialog1.FilterIndex
                     Case 1
                         img.Save(nf, ImageFormat.Jpeg)
                     Case 2
@@ -357,7 +357,7 @@ Public Class MainForm
     End Sub
 
     Private Sub CopyFile()
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
 
             Dim frmImg As ImgContainer
 
@@ -384,7 +384,7 @@ Public Class MainForm
     End Sub
 
     Private Sub CloseFile()
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             Dim imgDocument As ImgContainer
             imgDocument = Me.ActiveMdiChild
             ' The bitmap is disposed before the form closes, so its memory is freed even if the
@@ -457,7 +457,7 @@ Public Class MainForm
     End Sub
 
     Private Sub Clean()
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             Dim frmFilter As Filtros
             frmFilter = New Filtros
             frmFilter.ImageFrm = Me.ActiveMdiChild
@@ -475,7 +475,7 @@ Public Class MainForm
     End Sub
 
     Private Sub UnsharpMask()
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             Dim frmFilter As Filtros
             frmFilter = New Filtros
             frmFilter.ImageFrm = Me.ActiveMdiChild
@@ -487,7 +487,7 @@ Public Class MainForm
     End Sub
 
     Private Sub mnAutocorrelation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnAutocorrelation.Click
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             Dim img As Bitmap
             Dim xs, ys As Integer
             Dim autocorr As NetImgLib.Imaging.ComplexRGBImage
@@ -503,7 +503,7 @@ Public Class MainForm
     End Sub
 
     Private Sub mnAutoFlat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnAutoFlat.Click
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             Dim frmFilter As Filtros
             frmFilter = New Filtros
             frmFilter.ImageFrm = Me.ActiveMdiChild
@@ -519,7 +519,7 @@ Public Class MainForm
     End Sub
 
     Private Sub Blur()
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             Dim frmFilter As Filtros
             frmFilter = New Filtros
             frmFilter.ImageFrm = Me.ActiveMdiChild
@@ -535,7 +535,7 @@ Public Class MainForm
     End Sub
 
     Private Sub Convolution()
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             Dim frmFilter As Filtros
             frmFilter = New Filtros
             frmFilter.ImageFrm = Me.ActiveMdiChild
@@ -551,7 +551,7 @@ Public Class MainForm
     End Sub
 
     Private Sub MinMaxFilter()
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             Dim frmFilter As Filtros
             frmFilter = New Filtros
             frmFilter.ImageFrm = Me.ActiveMdiChild
@@ -567,7 +567,7 @@ Public Class MainForm
     End Sub
 
     Private Sub MedianFilter()
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             Dim frmFilter As Filtros
             frmFilter = New Filtros
             frmFilter.ImageFrm = Me.ActiveMdiChild
@@ -583,7 +583,7 @@ Public Class MainForm
     End Sub
 
     Private Sub SigmaClipping()
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             Dim frmFilter As Filtros
             frmFilter = New Filtros
             frmFilter.ImageFrm = Me.ActiveMdiChild
@@ -628,7 +628,7 @@ Public Class MainForm
     End Sub
 
     Private Sub FFT()
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             Dim frmFFT As ImgFFTContainer
             frmFFT = New ImgFFTContainer
             frmFFT.ImageFrm = Me.ActiveMdiChild
@@ -650,7 +650,7 @@ Public Class MainForm
     End Sub
 
     Private Sub HFlip()
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             Dim img As Bitmap
 
             img = DirectCast(Me.ActiveMdiChild, ImgContainer).Image
@@ -666,7 +666,7 @@ Public Class MainForm
     End Sub
 
     Private Sub VFlip()
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             Dim img As Bitmap
 
             img = DirectCast(Me.ActiveMdiChild, ImgContainer).Image
@@ -680,7 +680,7 @@ Public Class MainForm
     End Sub
 
     Private Sub Rezise()
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             Dim frmResize As Resize
 
 
@@ -750,7 +750,7 @@ Public Class MainForm
     End Sub
 
     Private Sub Crop()
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             DirectCast(Me.ActiveMdiChild, ImgContainer).Crop = True
         End If
     End Sub
@@ -760,7 +760,7 @@ Public Class MainForm
     End Sub
 
     Private Sub Rot90Right()
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             Dim img As Bitmap
 
             img = DirectCast(Me.ActiveMdiChild, ImgContainer).Image
@@ -774,7 +774,7 @@ Public Class MainForm
     End Sub
 
     Private Sub Rot90Left()
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             Dim img As Bitmap
 
             img = DirectCast(Me.ActiveMdiChild, ImgContainer).Image
@@ -790,7 +790,7 @@ Public Class MainForm
     End Sub
 
     Private Sub Rot180()
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             Dim img As Bitmap
 
             img = DirectCast(Me.ActiveMdiChild, ImgContainer).Image
@@ -804,7 +804,7 @@ Public Class MainForm
     End Sub
 
     Private Sub CustomRotate()
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             Dim frmRotate As Rotate
             Dim img As Image
             Dim ang As Double
@@ -845,7 +845,7 @@ Public Class MainForm
 #End Region
 
     Private Sub Zoom_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Zoom.ValueChanged
-        If CBool(Me.ActiveMdiChild IsNot Nothing) Then
+        If Me.ActiveMdiChild IsNot Nothing Then
             If CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
                 ' The NumericUpDown runs from 10 to 1000 in steps of 10. Its Decimal value is
                 ' converted to Integer for the container.
@@ -1089,7 +1089,7 @@ Public Class MainForm
     End Sub
 
     Private Sub HistoStretch()
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             Dim img As Bitmap
             Dim kpimg As Bitmap
             kpimg = DirectCast(Me.ActiveMdiChild, ImgContainer).Image
@@ -1110,7 +1110,7 @@ Public Class MainForm
     End Sub
 
     Private Sub Invert()
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             Dim img As Bitmap
             Dim filter As AForge.Imaging.Filters.Invert
 
@@ -1122,7 +1122,7 @@ Public Class MainForm
     End Sub
 
     Private Sub Gamma()
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             Dim frmFilter As Filtros
             frmFilter = New Filtros
             frmFilter.ImageFrm = Me.ActiveMdiChild
@@ -1134,7 +1134,7 @@ Public Class MainForm
     End Sub
 
     Private Sub ColorProp()
-        If CBool(Me.ActiveMdiChild IsNot Nothing) AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
+        If Me.ActiveMdiChild IsNot Nothing AndAlso CBool(Me.ActiveMdiChild.Tag = "IMAGE" Or Me.ActiveMdiChild.Tag = "SIMAGE") Then
             Dim frmFilter As Filtros
             frmFilter = New Filtros
             frmFilter.ImageFrm = Me.ActiveMdiChild
