@@ -531,7 +531,7 @@ lblFinish:
         Dim blue As Single, green As Single, red As Single
         Dim SigmaBlue As Single, SigmaGreen As Single, SigmaRed As Single
         Dim avrgBlue As Single, avrgGreen As Single, avrgRed As Single
-        Dim Col3Bytes As Boolean
+        Dim Col1Byte As Boolean
         Dim i, j, ImgHeight, ImgWidth As Integer
         Dim Ksigma As Single = 3.0F
         Dim dif As Single
@@ -554,10 +554,10 @@ lblFinish:
             Dim auxBmp As New Bitmap(tmpLocalPath + "OUT" + c.ToString + ".bmp")
             ' True for 8-bit indexed files: one byte per pixel goes to the red plane only.
             ' Otherwise three bytes per pixel are read in B, G, R order.
-            Col3Bytes = (auxBmp.PixelFormat = PixelFormat.Format8bppIndexed)
+            Col1Byte = (auxBmp.PixelFormat = PixelFormat.Format8bppIndexed)
 
             Dim bmpData As BitmapData = auxBmp.LockBits(New Rectangle(0, 0, ImgWidth, ImgHeight), ImageLockMode.ReadOnly, auxBmp.PixelFormat)
-            If Col3Bytes Then
+            If Col1Byte Then
                 For j = 0 To ImgHeight - 1
                     ' Each row starts at Stride times the row index because GDI+ pads rows.
                     redStrd = bmpData.Stride * j
@@ -616,7 +616,7 @@ lblFinish:
             Dim auxBmp As New Bitmap(tmpLocalPath + "OUT" + c.ToString + ".bmp")
             Dim bmpData As BitmapData = auxBmp.LockBits(New Rectangle(0, 0, ImgWidth, ImgHeight), ImageLockMode.ReadOnly, auxBmp.PixelFormat)
 
-            If Col3Bytes Then
+            If Col1Byte Then
                 For j = 0 To ImgHeight - 1
                     redStrd = bmpData.Stride * j
                     For i = 0 To ImgWidth - 1
