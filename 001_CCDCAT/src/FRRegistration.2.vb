@@ -515,7 +515,7 @@ lblFinish:
         ' Divides by the slider value, not the frame count. Example: 10 frames with slider 10 give
         ' the mean; slider 5 gives twice the mean.
         CStack.Divide(shrp, shrp, shrp)
-        If chkHistoStretch.Checked Then CType(CStack, RealRGBImage).HistoStretch()
+        If chkHistoStretch.Checked Then CStack.HistoStretch()
         Dim ImgRes As Bitmap = CStack.ToBitmap
         If Not m_ImageFrm.img.Image Is Nothing Then m_ImageFrm.img.Image.Dispose()
         m_ImageFrm.Image = ImgRes
@@ -1494,7 +1494,7 @@ lblFinish:
             t = CType(imgStack.Clone(), RealRGBImage)
             Dim d As New NetImgLib.RealImgFilters.Math.Divide(t)
             t = d.Apply(BarStack.Value)
-            If chkHistoStretch.Checked Then CType(t, RealRGBImage).HistoStretch()
+            If chkHistoStretch.Checked Then t.HistoStretch()
             m_ImageFrm.Image = t.ToBitmap()
             Call SetCursor(Cursors.Default)
         End If
