@@ -43,27 +43,26 @@ using System;
 			float a,b,c,d;
 			int index; 
 			index = 0;
-			// x walks rows and y walks columns.
-			for (int x = 0; x < wy; x++)
+			for (int y = 0; y < wy; y++)
 			{
-				for (int y = 0; y < wx; y++)
+				for (int x = 0; x < wx; x++)
 				{
 					// for each pixel color plane
 					for (int p = 0; p < tmp.ColorPlanes; p++)
 					{
 
-						int row = x - shiftup; int col = y;
+						int row = y - shiftup; int col = x;
 						// Samples outside the image count as 1, which only affects the minimum
 						// when real values exceed 1.
 						if ((row >= 0) && (row < wy)) c = img.Data[row * tmpstride + col*tmp.ColorPlanes + p];
 						else c = 1;
-						row = x - shiftdown; col = y;
+						row = y - shiftdown; col = x;
 						if ((row >= 0) && (row < wy)) d = img.Data[row * tmpstride + col*tmp.ColorPlanes + p];
 						else d =1;
-						row = x; col = y-shiftleft;
+						row = y; col = x-shiftleft;
 						if ((col >= 0) && (col < wx)) a = img.Data[row * tmpstride + col*tmp.ColorPlanes + p];
 						else a = 1;
-						row = x; col = y-shiftright;
+						row = y; col = x-shiftright;
 						if ((col >= 0) && (col < wx)) b = img.Data[row * tmpstride + col*tmp.ColorPlanes + p];
 						else b = 1;
 
