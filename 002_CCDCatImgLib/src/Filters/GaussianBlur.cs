@@ -94,10 +94,10 @@ namespace CCDCatImgLib.Filters
 		}
 
         /// <summary>
-        /// One 1-D pass along lines of the image. Apply runs the horizontal pass first, then the
-        /// vertical one.
+        /// One 1-D pass along lines of the image. Apply runs the vertical pass first, then the
+        /// horizontal one.
         /// </summary>
-        private static RGBImage ConvoluteDimension(RGBImage srcImg, Rectangle rect, bool bHorizontal)
+        private static RGBImage ConvoluteDimension(RGBImage srcImg, Rectangle rect, bool bVertical)
         {
             Rectangle aRect;
             // Establish the rectangle
@@ -146,7 +146,7 @@ namespace CCDCatImgLib.Filters
 
             // p and q are the steps between successive taps in source and destination. rowBytes
             // and Bytes are the steps between successive lines.
-            if (bHorizontal)
+            if (bVertical)
             {
                 ydim = (uint)dstImg.Width;
                 xdim = (uint)dstImg.Height;
@@ -313,9 +313,9 @@ namespace CCDCatImgLib.Filters
 			}
 
 			// Convolution
-			RGBImage im1 = ConvoluteDimension( srcImg, rect, true ); // x axis
+			RGBImage im1 = ConvoluteDimension( srcImg, rect, true ); // y axis
 			// The second pass covers all of im1, since im1 already has rect's size.
-			RGBImage im2 = ConvoluteDimension( im1, new Rectangle( 0, 0, im1.Width, im1.Height ), false ); // y axis
+			RGBImage im2 = ConvoluteDimension( im1, new Rectangle( 0, 0, im1.Width, im1.Height ), false ); // x axis
             return im2;
 		}
 
