@@ -93,7 +93,7 @@ using System;
 
 				case InterpolationMethod.Bilinear :
 				{
-					float n1, n2, dx, dy, dx1;
+					float n1, n2, dx, dy, dy1;
 					float j0, j1;
 
 					int xlimit	= width - 1;
@@ -113,7 +113,7 @@ using System;
 						iy = (old_j == ylimit) ? old_j : old_j + 1;
 
 						dy = n2 - old_j;
-						dx1 = 1f - dy;
+						dy1 = 1f - dy;
 
 						index1 = old_j * stride;
 						index2 = iy * stride;
@@ -126,7 +126,7 @@ using System;
 
 							dx = n1 - old_i;
 							// dx becomes the left pixel's weight: n1 3.25 gives 0.75 left and 0.25
-							// right. dx1 is the upper row's weight.
+							// right. dy1 is the upper row's weight.
 							dx = 1f - dx;
 
 							pixel1 = index1 + old_i  * colorplanes;
@@ -137,7 +137,7 @@ using System;
 							for(int k=0;k<colorplanes;k++){
 								j0 = dx * srcImg.Data[pixel1++] + (1f - dx) * srcImg.Data[pixel2++];
 								j1 = dx * srcImg.Data[pixel3++] + (1f - dx) * srcImg.Data[pixel4++];
-								img.Data[cnt] = dx1 * j0 + dy * j1;
+								img.Data[cnt] = dy1 * j0 + dy * j1;
 								cnt++;
 							}
 						}
