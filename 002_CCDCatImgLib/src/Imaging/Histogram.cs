@@ -194,12 +194,11 @@ namespace CCDCatImgLib.Imaging
 			// Draw histogram
 			int	cant		=  Math.Max(1, depth/width);
 			float[,] histSamples = new float[width, colorplanes];
-			// This local shadows the stretch limits and holds each plane's peak column, which is
-			// used only to scale heights.
-			float[] maxV = new float[3];
-			maxV[0]=0;
-			maxV[1]=0;
-			maxV[2]=0;
+			// Each plane's peak column, used only to scale heights.
+			float[] peak = new float[3];
+			peak[0]=0;
+			peak[1]=0;
+			peak[2]=0;
 			int k = 0;
 			for (int i=0;i<depth-cant;i+=cant)
 			{
@@ -216,8 +215,8 @@ namespace CCDCatImgLib.Imaging
 							val+=stats[i+m,l]*depth;
 						}
 						histSamples[k,l] = val/cant;
-						if (maxV[l] < histSamples[k,l])
-							maxV[l]=histSamples[k,l];
+						if (peak[l] < histSamples[k,l])
+							peak[l]=histSamples[k,l];
 					}
 				}
 				k++;
@@ -229,7 +228,7 @@ namespace CCDCatImgLib.Imaging
 			for (int l=0; l< colorplanes; l++)
 			{
 				oldx[l] = 0;
-				oldy[l] = height - (int)(histSamples[0,l]*height/maxV[l]);
+				oldy[l] = height - (int)(histSamples[0,l]*height/peak[l]);
 			}
 			for (int x=0; x< width; x++)
 			{
@@ -241,7 +240,7 @@ namespace CCDCatImgLib.Imaging
 					{
 						// The peak column reaches the top. With height 100, a column at half the
 						// peak gives hV 50 and is drawn at y 50.
-						hV = (int)(histSamples[x,l]*height/maxV[l]);
+						hV = (int)(histSamples[x,l]*height/peak[l]);
 						g.DrawLine(pen[l], oldx[l], oldy[l],x,height-hV);
 						oldx[l]=x;
 						oldy[l]=height-hV;
