@@ -99,7 +99,7 @@ using System.Data;
                 // built from the box centre.
                 string sID = "";
                 // vars
-                int stride = img.ColorPlanes;
+                int planes = img.ColorPlanes;
                 float maxBr = 0;
                 // minBr starts at 5, so it only follows pixels darker than 5; otherwise the
                 // background level is taken as 5.
@@ -125,7 +125,7 @@ using System.Data;
                 // becomes the seed for the flood fill.
                 for (py = ay; py < by; py++)
                 {
-                    addr = py * img.Stride + ax * stride;
+                    addr = py * img.Stride + ax * planes;
                     for (px = ax; px < bx; px++)
                     {
                         // Creates luminance value from RGB
@@ -143,7 +143,7 @@ using System.Data;
                             mcX = px;
                             mcY = py;
                         }
-                        addr += stride;
+                        addr += planes;
                     }
                 }
                 // Establecemos el límite entre el fondo y las estrellas
@@ -254,14 +254,14 @@ using System.Data;
                 float tL = 0.0f;
                 float columnSum;
                 float rowSum;
-                int stride = img.ColorPlanes;
+                int planes = img.ColorPlanes;
                 // Hallamos las proyecciones X e Y de la celda
                 for (int px = pUL.X; px <= pBR.X; px++)
                 {
                     columnSum = 0.0f;
                     for (int py = pUL.Y; py <= pBR.Y; py++)
                     {
-                        int addr = py * img.Stride + px * stride;
+                        int addr = py * img.Stride + px * planes;
                         if (img.ColorPlanes == 3)
                             columnSum += 0.299f * img.Data[addr + 2] + 0.587f * img.Data[addr + 1] + 0.114f * img.Data[addr];
                         else
@@ -273,14 +273,14 @@ using System.Data;
                 for (int py = pUL.Y; py <= pBR.Y; py++)
                 {
                     rowSum = 0.0f;
-                    int addr = py * img.Stride + pUL.X * stride;
+                    int addr = py * img.Stride + pUL.X * planes;
                     for (int px = pUL.X; px <= pBR.X; px++)
                     {
                         if (img.ColorPlanes == 3)
                             rowSum += 0.299f * img.Data[addr + 2] + 0.587f * img.Data[addr + 1] + 0.114f * img.Data[addr];
                         else
                             rowSum += img.Data[addr];
-                        addr += stride;
+                        addr += planes;
                     }
                     yIL += (float)py * rowSum;
                 }
