@@ -28,9 +28,7 @@ namespace CCDCatImgLib.Filters
         public RGBImage Apply(RGBImage srcImg, Rectangle rect)
         {
             // This overload always returns a new cropped copy.
-            RGBImage cloneImg = (RGBImage)srcImg.Clone(rect);
-
-            return cloneImg;
+            return (RGBImage)srcImg.Clone(rect);
         }
         #endregion
     }

@@ -315,8 +315,7 @@ namespace CCDCatImgLib.Filters
 			// Convolution
 			RGBImage im1 = ConvoluteDimension( srcImg, rect, true ); // y axis
 			// The second pass covers all of im1, since im1 already has rect's size.
-			RGBImage im2 = ConvoluteDimension( im1, new Rectangle( 0, 0, im1.Width, im1.Height ), false ); // x axis
-            return im2;
+			return ConvoluteDimension( im1, new Rectangle( 0, 0, im1.Width, im1.Height ), false ); // x axis
 		}
 
 		/// <summary>

@@ -21,9 +21,7 @@ namespace CCDCatImgLib.Filters
 		public RGBImage Apply( RGBImage srcImg, Rectangle rect )
 		{
             // The rect is always cloned, even for the full image, so the output has rect's size.
-            RGBImage tempImg = (RGBImage)srcImg.Clone( rect );
-			
-			return this.Apply( tempImg );
+            return this.Apply( (RGBImage)srcImg.Clone( rect ) );
 		}
 
 		/// <summary>

@@ -356,8 +356,7 @@ using System;
 
 		public RGBImage Apply(RGBImage srcImg, System.Drawing.Rectangle rect)
 		{
-			RGBImage tmp = (RGBImage)srcImg.Clone(rect);
-			return Apply(tmp);
+			return Apply((RGBImage)srcImg.Clone(rect));
 		}
 	}
 }

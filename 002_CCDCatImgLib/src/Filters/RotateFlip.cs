@@ -258,9 +258,7 @@ namespace CCDCatImgLib.Filters
         /// </summary>
         public RGBImage Apply(RGBImage srcImg, Rectangle rect)
         {
-            RGBImage ImgAux = (RGBImage)srcImg.Clone(rect);
-
-            return Apply(ImgAux);
+            return Apply((RGBImage)srcImg.Clone(rect));
         }
         #endregion
 	}
