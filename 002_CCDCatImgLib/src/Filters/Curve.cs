@@ -79,8 +79,7 @@ namespace CCDCatImgLib.Filters
                             int index = (int)(Math.Min(quantumrange - 1.0, Math.Max(0.0, tempImg.Data[pos] * quantumrange)));
 							// Values must be set before Apply and must have at least ColorPlanes
 							// columns. The output is the table entry divided by 65536.
-							float tmp = values[index, n] / quantumrange;
-                            lastImg.Data[pos] = tmp;
+							lastImg.Data[pos] = values[index, n] / quantumrange;
 						}
 					}
 				}

@@ -91,8 +91,7 @@ namespace CCDCatImgLib.Filters
 					for ( int n = 0; n < colorplanes; n++, pos++ )
 					{
 						// gamma correction
-						float tmp = (float) Math.Min( 1.0, Math.Pow( (double) tempImg.Data[pos], exponent ) );
-                        lastImg.Data[pos] = tmp;
+						lastImg.Data[pos] = (float) Math.Min( 1.0, Math.Pow( (double) tempImg.Data[pos], exponent ) );
 					}
 				}
 			}

@@ -147,8 +147,7 @@ namespace CCDCatImgLib.Imaging
 			{
 				for (int j = 0; j < colorplanes; j++)
 				{
-					float val = (values[i,j]-minV[j])*(B[j]);
-					oImg[i,j]= val;
+					oImg[i,j]= (values[i,j]-minV[j])*(B[j]);
 				}
 			}
 			return oImg;
