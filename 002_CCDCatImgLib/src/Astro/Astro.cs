@@ -66,7 +66,6 @@ namespace CCDCatImgLib.Astro
 		public void Equatorial2Ecliptic(ref double longitude,ref double latitude,double RA,double DC, double  JD)
 		{
 			double T,Ae,lambda,beta;
-			double ra;
 			double temp1;
 			
 			//Date parameter
@@ -79,22 +78,20 @@ namespace CCDCatImgLib.Astro
 			Ae = Ae*C_rads/3600;
 
 			//Transform equatorial to eclipical:
-			ra = RA;
-
-			lambda = Math.Atan(Math.Tan(ra*C_rads)*Math.Cos(Ae) + Math.Tan(DC*C_rads)*
-				Math.Sin(Ae)/Math.Cos(ra*C_rads));
+			lambda = Math.Atan(Math.Tan(RA*C_rads)*Math.Cos(Ae) + Math.Tan(DC*C_rads)*
+				Math.Sin(Ae)/Math.Cos(RA*C_rads));
 			if (lambda < 0) lambda = lambda + C_2pi;
 
 			lambda = lambda*C_degs;
 
-			temp1 = Math.Abs(Angle(lambda,ra));
+			temp1 = Math.Abs(Angle(lambda,RA));
 			
 			if (temp1 < -90) lambda = lambda + 180;
 			if (temp1 > 90) lambda = lambda + 180;
 			if (lambda > 360) lambda = lambda - 360;
 
 			beta = Math.Asin(Math.Sin(DC*C_rads)*	Math.Cos(Ae) - Math.Cos(DC*C_rads)*
-				Math.Sin(Ae)*Math.Sin(ra*C_rads));
+				Math.Sin(Ae)*Math.Sin(RA*C_rads));
 
 			beta = beta*C_degs;
 
