@@ -11,9 +11,9 @@ using System;
 		/// <summary>
 		/// Plane 2 is red and plane 0 is blue, so planes are ordered blue, green, red.
 		/// </summary>
-		public float RedFactor { set { colorfactor[2] = value; } }
-		public float GreenFactor { set { colorfactor[1] = value; } }
-		public float BlueFactor { set { colorfactor[0] = value; } }
+		public float RedFactor { set { colorfactor[RGB.R] = value; } }
+		public float GreenFactor { set { colorfactor[RGB.G] = value; } }
+		public float BlueFactor { set { colorfactor[RGB.B] = value; } }
 
 		public ColorBalance()
 		{

@@ -172,13 +172,13 @@ namespace CCDCatImgLib.Filters
 								// index constants. The three blurred values are read before any is
 								// overwritten.
 								float mr = finalImage.Data[pos+crm], mg = finalImage.Data[pos+cgm], mb = finalImage.Data[pos+cbm];
-								double value= b+k*(tempImg.Data[pos+2]/(mr+a));
+								double value= b+k*(tempImg.Data[pos+RGB.R]/(mr+a));
 								// For example, with a = 1, b = 0, k = 1, I = 0.6 and M = 0.2, the
 								// result is 0.6 / 1.2 = 0.5.
-								finalImage.Data[pos+2]	=  (float) Math.Max( 0, Math.Min( 1, value ) );
+								finalImage.Data[pos+RGB.R]	=  (float) Math.Max( 0, Math.Min( 1, value ) );
 								
-								value= b+k*(tempImg.Data[pos+1]/(mg+a));
-								finalImage.Data[pos+1]	=  (float) Math.Max( 0, Math.Min( 1, value ) );
+								value= b+k*(tempImg.Data[pos+RGB.G]/(mg+a));
+								finalImage.Data[pos+RGB.G]	=  (float) Math.Max( 0, Math.Min( 1, value ) );
 
 								value= b+k*(tempImg.Data[pos]/(mb+a));
 								finalImage.Data[pos]	=  (float) Math.Max( 0, Math.Min( 1, value ) );
