@@ -382,14 +382,11 @@ namespace CCDCatImgLib.Astro
 		/// </summary>
 		public double JulianDay(int day,int month,int year,double hour)
 		{
-			int y,m,ga,d;
-			double h;
+			int y,m,ga;
 			double jd;
 			
 			y=year;
 			m=month;
-			d=day;
-			h=hour;
 	
 			// January and February count as months 13 and 14 of the previous year, so that the
 			// leap day falls at the end of the year.
@@ -404,7 +401,7 @@ namespace CCDCatImgLib.Astro
 			else
 				ga = 2 - (y)/100 + (y/100)/4;
 			
-			jd = ga + (int) (365.25*y) + (int) (30.6001*(m+1)) + d + 1720994.50 + h/24;
+			jd = ga + (int) (365.25*y) + (int) (30.6001*(m+1)) + day + 1720994.50 + hour/24;
 			return jd;
 		}
 		public double LocalHourAngle(int day, int month, int year, double hour,
