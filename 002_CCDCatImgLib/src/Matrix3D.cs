@@ -251,8 +251,7 @@ namespace CCDCatImgLib
             /// </summary>
             public Matrix3D Identity()
             {
-                Matrix3D mat = new Matrix3D(1, 0, 0, 0, 1, 0, 0, 0, 1);
-                return mat;
+                return new Matrix3D(1, 0, 0, 0, 1, 0, 0, 0, 1);
             }
 
             /// <summary>

@@ -383,7 +383,6 @@ namespace CCDCatImgLib.Astro
 		public double JulianDay(int day,int month,int year,double hour)
 		{
 			int y,m,ga;
-			double jd;
 			
 			y=year;
 			m=month;
@@ -401,8 +400,7 @@ namespace CCDCatImgLib.Astro
 			else
 				ga = 2 - (y)/100 + (y/100)/4;
 			
-			jd = ga + (int) (365.25*y) + (int) (30.6001*(m+1)) + day + 1720994.50 + hour/24;
-			return jd;
+			return ga + (int) (365.25*y) + (int) (30.6001*(m+1)) + day + 1720994.50 + hour/24;
 		}
 		public double LocalHourAngle(int day, int month, int year, double hour,
 			double longitude, double RA)
