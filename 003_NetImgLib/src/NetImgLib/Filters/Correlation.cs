@@ -90,7 +90,7 @@ namespace NetImgLib.Filters
 
 			// Full source stride, used to reach neighbour rows; dstOffset is only the row padding
 			// past the pixel bytes.
-			int srcOffset	= srcData.Stride;
+			int srcStride	= srcData.Stride;
 			int dstOffset	= dstData.Stride - ( ( pixfmt == PixelFormat.Format8bppIndexed ) ? width : ( width * 3 ) );
 
 			int x, y, k, l, m, t;
@@ -140,7 +140,7 @@ namespace NetImgLib.Filters
 									// renormalised: a 3x3 all-ones kernel at a corner averages 4
 									// pixels.
 									div += w;
-									g += w * src[l * srcOffset + m];
+									g += w * src[l * srcStride + m];
 								}
 							}
 						}
@@ -189,7 +189,7 @@ namespace NetImgLib.Filters
 								{
 									w = kernel[k, n];
 									// Three bytes per pixel in B, G, R order, so p[2] is red.
-									p = src + ( l * srcOffset + ( m * 3 ) );
+									p = src + ( l * srcStride + ( m * 3 ) );
 
 									div += w;
 

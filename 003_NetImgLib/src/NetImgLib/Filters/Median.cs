@@ -143,7 +143,7 @@ namespace NetImgLib.Filters
 
             // The source pointer never moves; neighbours are addressed by absolute row and column
             // from Scan0, so the full stride is needed.
-            int srcOffset = srcData.Stride;
+            int srcStride = srcData.Stride;
             // Padding past the pixel bytes in each destination row, skipped after every row.
             int dstOffset = dstData.Stride - ((pixfmt == PixelFormat.Format8bppIndexed) ? width : (width * 3));
 
@@ -195,7 +195,7 @@ namespace NetImgLib.Filters
                                 // Columns past the right edge are ignored without ending the loop.
                                 if (j < width)
                                 {
-                                    current = src[i * srcOffset + j];
+                                    current = src[i * srcStride + j];
 
                                     if (minG > current)
                                     {
@@ -250,7 +250,7 @@ namespace NetImgLib.Filters
                                     // Three bytes per pixel in B, G, R order; each channel's
                                     // extreme is found on its own, so the output colour may not
                                     // occur in the window.
-                                    temp = src + (i * srcOffset + j * 3);
+                                    temp = src + (i * srcStride + j * 3);
 
                                     current = temp[2];
 

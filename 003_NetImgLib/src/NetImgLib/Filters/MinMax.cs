@@ -166,7 +166,7 @@ namespace NetImgLib.Filters
 
             // Full source stride for absolute addressing from Scan0; dstOffset is only the
             // destination row padding.
-            int srcOffset = srcData.Stride;
+            int srcStride = srcData.Stride;
             int dstOffset = dstData.Stride - ((pixfmt == PixelFormat.Format8bppIndexed) ? width : (width * 3));
 
             int x, y, i, j;
@@ -240,7 +240,7 @@ namespace NetImgLib.Filters
                                 // without ending the loop.
                                 if (j < width && s <= fWindow)
                                 {
-                                    current = src[i * srcOffset + j];
+                                    current = src[i * srcStride + j];
 
                                     if (minG > current)
                                     {
@@ -257,7 +257,7 @@ namespace NetImgLib.Filters
 
                         // Linear blend of the original and filtered values: factor 0.5 with
                         // original 200 and minimum 101 gives 150.5, stored as 150.
-                        val = fMax * ((float)src[y * srcOffset + x]) + factor * ((filtertype == type.Minimum) ? (minG) : (maxG));
+                        val = fMax * ((float)src[y * srcStride + x]) + factor * ((filtertype == type.Minimum) ? (minG) : (maxG));
 
                         *dst = (byte)val;
 
@@ -310,7 +310,7 @@ namespace NetImgLib.Filters
 
                                 if (j < width && s <= fWindow)
                                 {
-                                    temp = src + (i * srcOffset + j * 3);
+                                    temp = src + (i * srcStride + j * 3);
 
                                     current = temp[2];
 
@@ -351,15 +351,15 @@ namespace NetImgLib.Filters
 
                         // The original pixel is read from the unmoved source pointer by absolute
                         // offset; byte 2 is red, 1 green, 0 blue.
-                        val = fMax * (src[y * srcOffset + x * 3 + 2]);
+                        val = fMax * (src[y * srcStride + x * 3 + 2]);
                         val += factor * ((filtertype == type.Minimum) ? (minR) : (maxR));
                         dst[2] = (byte)val;
 
-                        val = fMax * (src[y * srcOffset + x * 3 + 1]);
+                        val = fMax * (src[y * srcStride + x * 3 + 1]);
                         val += factor * ((filtertype == type.Minimum) ? (minG) : (maxG));
                         dst[1] = (byte)val;
 
-                        val = fMax * (src[y * srcOffset + x * 3]);
+                        val = fMax * (src[y * srcStride + x * 3]);
                         val += factor * ((filtertype == type.Minimum) ? (minB) : (maxB));
                         dst[0] = (byte)val;
 
