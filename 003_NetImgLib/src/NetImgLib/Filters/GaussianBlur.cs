@@ -261,7 +261,7 @@ namespace NetImgLib.Filters
 						for( ; till < (stop - dimHalf) ; ++till )
 						{
 							int tap = (int)dimOffset ; 
-							int val1 = 0;
+							int val2 = 0;
 
 							UInt32 startIndex = till - dimHalf;
 
@@ -269,12 +269,12 @@ namespace NetImgLib.Filters
 
 							for( UInt32 stepindex = startIndex ; stepindex <= till + dimHalf ; ++stepindex )
 							{
-								val1 += m_FilterVector[ tap ] * ( pTmp[0] );
+								val2 += m_FilterVector[ tap ] * ( pTmp[0] );
 								tap += 1;
 								pTmp += inc;
 							}
-							val1 /= midDenominator;
-							pDesT[0]  = (byte)( val1 );
+							val2 /= midDenominator;
+							pDesT[0]  = (byte)( val2 );
 							pDesT += inc2;
 						}
 
@@ -283,8 +283,8 @@ namespace NetImgLib.Filters
 						for( ; till < stop; ++till )
 						{
 							int tap = (int)dimOffset ;
+							int val1 = 0 ;
 							int val2 = 0 ;
-							int val3 = 0 ;
 
 							int startIndex = (int)( till - dimHalf );
 							if( startIndex < 0 )
@@ -296,19 +296,19 @@ namespace NetImgLib.Filters
 
 							for( int iy = startIndex ; iy < stop ; ++ iy  )
 							{
-								val2 += m_FilterVector[tap];
-								val3 += m_FilterVector[tap] * ( pTmp[0] );
+								val1 += m_FilterVector[tap];
+								val2 += m_FilterVector[tap] * ( pTmp[0] );
 								tap += 1;
 
 								pTmp += inc;
 							}
 
-							if( val2 != 0 )
+							if( val1 != 0 )
 							{
-								val3 /= val2;
+								val2 /= val1;
 							}
 
-							pDesT[0]  = (byte)( val3 );
+							pDesT[0]  = (byte)( val2 );
 							pDesT += inc2;
 						}
 
