@@ -408,7 +408,7 @@ namespace NetImgLib.RealImgFilters
 			int filter_s2 = (filterSize-1) / 2;
 			int i, j;
 			float d;
-			float fGradMag;
+			float NormalizeFactor;
 			float Gauss;
 			float Edge;
 
@@ -418,7 +418,7 @@ namespace NetImgLib.RealImgFilters
 				{
 					for(int n=0; n<3; n++)
 					{
-						fGradMag = 0.0f;
+						NormalizeFactor = 0.0f;
 						float px = 0.0f;
 						float py = 0.0f;
 						for(i=-filter_s2; i<=filter_s2; i++)
@@ -443,14 +443,14 @@ namespace NetImgLib.RealImgFilters
 									float pYprime = pY.get(w+i, h+j, n) * Gauss  * Edge;
 									py += pYprime;
 
-									fGradMag = fGradMag + Gauss * Edge;
+									NormalizeFactor = NormalizeFactor + Gauss * Edge;
 								}
 							}
 						}
 						// The centre tap always contributes with Gauss and Edge both equal to 1,
 						// so for nonzero sigmaR the weight sum is at least 1.
-						px /= fGradMag;
-						py /= fGradMag;
+						px /= NormalizeFactor;
+						py /= NormalizeFactor;
 
 						pSmoothX.put(w, h, n, px);
 						pSmoothY.put(w, h, n, py);
