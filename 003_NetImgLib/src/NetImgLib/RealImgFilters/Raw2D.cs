@@ -433,9 +433,9 @@ namespace NetImgLib.RealImgFilters
 									float p1 = (float) ((System.Math.Pow(pX.get(w+i, h+j, n), 2) + System.Math.Pow(pY.get(w+i, h+j, n), 2)));
 									float p2 = (float) ((System.Math.Pow(pX.get(w, h, n), 2) + System.Math.Pow(pY.get(w, h, n), 2)));
 
-									float pMagSquared = (float) (System.Math.Sqrt(p1) - System.Math.Sqrt(p2));
+									float pMagDiff = (float) (System.Math.Sqrt(p1) - System.Math.Sqrt(p2));
 
-									Edge = (float) System.Math.Pow(M_EXP, -(pMagSquared*pMagSquared)/(2.0f*sigmaR*sigmaR));
+									Edge = (float) System.Math.Pow(M_EXP, -(pMagDiff*pMagDiff)/(2.0f*sigmaR*sigmaR));
 									
 									float pXprime = pX.get(w+i, h+j, n) * Gauss * Edge;
 									px += pXprime;
