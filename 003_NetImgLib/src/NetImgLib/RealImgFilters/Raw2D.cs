@@ -225,7 +225,7 @@ namespace NetImgLib.RealImgFilters
 			Raw2D pSmoothX = new Raw2D();
 			Raw2D pSmoothY = new Raw2D();
 			Raw2D Theta = new Raw2D();
-			Raw2D pSmoothedFitler = new Raw2D();
+			Raw2D pSmoothedFilter = new Raw2D();
 
 
 			int sizex, sizey;
@@ -249,7 +249,7 @@ namespace NetImgLib.RealImgFilters
 			pSmoothX.sizer(ref pSrcImg);
 			pSmoothY.sizer(ref pSrcImg);
 			Theta.sizer(ref pSrcImg);
-			pSmoothedFitler.sizer(ref pSrcImg);
+			pSmoothedFilter.sizer(ref pSrcImg);
 
 			pX.sizer(ref pSrcImg);
 			pY.sizer(ref pSrcImg);
@@ -268,12 +268,12 @@ namespace NetImgLib.RealImgFilters
 
 			Theta.findAdaptiveRegion(ref pMinStack, ref pMaxStack, FTheta, levelMax);
 			
-			pSmoothedFitler.DetailBilateralFilter(ref pSrcImg, ref pSmoothX, ref pSmoothY, ref Theta, 
+			pSmoothedFilter.DetailBilateralFilter(ref pSrcImg, ref pSmoothX, ref pSmoothY, ref Theta, 
 				sigmaS, sigmaR);
 
 			// The result replaces this image's pixels, and this image is resized to the source if
 			// their sizes differ.
-			this.wipecopy(ref pSmoothedFitler);
+			this.wipecopy(ref pSmoothedFilter);
 		}	
 
 		/// <summary>
