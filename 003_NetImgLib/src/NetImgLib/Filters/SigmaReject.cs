@@ -109,7 +109,7 @@ namespace NetImgLib.Filters
             int w = size;
             // Blend weight for the original: the output is amount*filtered + (1-amount)*original.
             // With amount 0.5, original 200 and mean 100, the output is 150.
-            float commonv = 1 - amount;
+            float originalWeight = 1 - amount;
             byte* src = (byte*) srcData.Scan0.ToPointer();
             byte* dst = (byte*) dstData.Scan0.ToPointer();
             byte* srcbcolor;
@@ -192,7 +192,7 @@ namespace NetImgLib.Filters
                         if (!(sigmahi) && sigmalow && NewLevel - NewPixLevel > sigma) NewPixLevel = NewLevel;
                         if (sigmahi && !(sigmalow) && NewPixLevel - NewLevel > sigma) NewPixLevel = NewLevel;
                         if (sigmahi && sigmalow && Math.Abs(NewPixLevel - NewLevel) > sigma) NewPixLevel = NewLevel;
-                        NewPixLevel = amount * NewPixLevel + commonv * OldPixLevel;
+                        NewPixLevel = amount * NewPixLevel + originalWeight * OldPixLevel;
                         // The clamp matters when amount lies outside 0..1, where the blend can
                         // fall outside the byte range.
                         NewPixLevel = Math.Min(255, Math.Max(NewPixLevel, 0));
@@ -303,7 +303,7 @@ namespace NetImgLib.Filters
                         if (!(sigmahi) && sigmalow && meanR - NewPixLevel > sigmaR) NewPixLevel = meanR;
                         if (sigmahi && !(sigmalow) && NewPixLevel - meanR > sigmaR) NewPixLevel = meanR;
                         if (sigmahi && sigmalow && Math.Abs(NewPixLevel - meanR) > sigmaR) NewPixLevel = meanR;
-                        NewPixLevel = amount * NewPixLevel + commonv * OldPixLevel;
+                        NewPixLevel = amount * NewPixLevel + originalWeight * OldPixLevel;
                         NewPixLevel = Math.Min(255, Math.Max(NewPixLevel, 0));
                         *(dst + (2)) = (byte)NewPixLevel;
                         // Takes the next channel's value from the source; OldPixLevel is reused
@@ -313,7 +313,7 @@ namespace NetImgLib.Filters
                         if (!(sigmahi) && sigmalow && meanG - NewPixLevel > sigmaG) NewPixLevel = meanG;
                         if (sigmahi && !(sigmalow) && NewPixLevel - meanG > sigmaG) NewPixLevel = meanG;
                         if (sigmahi && sigmalow && Math.Abs(NewPixLevel - meanG) > sigmaG) NewPixLevel = meanG;
-                        NewPixLevel = amount * NewPixLevel + commonv * OldPixLevel;
+                        NewPixLevel = amount * NewPixLevel + originalWeight * OldPixLevel;
                         NewPixLevel = Math.Min(255, Math.Max(NewPixLevel, 0));
                         *(dst + (1)) = (byte)NewPixLevel;
                         OldPixLevel = (float)(*pB);
@@ -321,7 +321,7 @@ namespace NetImgLib.Filters
                         if (!(sigmahi) && sigmalow && meanB - NewPixLevel > sigmaB) NewPixLevel = meanB;
                         if (sigmahi && !(sigmalow) && NewPixLevel - meanB > sigmaB) NewPixLevel = meanB;
                         if (sigmahi && sigmalow && Math.Abs(NewPixLevel - meanB) > sigmaB) NewPixLevel = meanB;
-                        NewPixLevel = amount * NewPixLevel + commonv * OldPixLevel;
+                        NewPixLevel = amount * NewPixLevel + originalWeight * OldPixLevel;
                         NewPixLevel = Math.Min(255, Math.Max(NewPixLevel, 0));
                         *dst = (byte)NewPixLevel;
                         ++dst;
