@@ -195,13 +195,13 @@ namespace NetImgLib.Filters
                         // Mean of the window without the centre pixel: (mean - p/ss) * ss/(ss-1).
                         // With ss 9, mean 100 and p 190, this gives (100 - 21.1)*9/8 = 88.75. When
                         // ss is 1 (size 0) this divides by zero.
-                        float tempv = (NewLevel - InputIntensity / ss) * ss / (ss - 1);
+                        float neighbourMean = (NewLevel - InputIntensity / ss) * ss / (ss - 1);
                         // The logic is the opposite of the blur: pixels within sigma of the mean
                         // are sharpened, while outliers beyond sigma take the mean of their
                         // neighbours.
                         if (!(sigmahi) && sigmalow && NewLevel - InputIntensity < sigma || (sigmahi && !(sigmalow) && InputIntensity - NewLevel < sigma) || (sigmahi && sigmalow && Math.Abs(InputIntensity - NewLevel) < sigma))
                             InputIntensity = pixelWeight * InputIntensity - amount * NewLevel;
-                        else InputIntensity = tempv;
+                        else InputIntensity = neighbourMean;
                         // Sharpening can overshoot, so the result is clamped to 0..255 before it
                         // is cast to a byte.
                         InputIntensity = Math.Min(255, Math.Max(InputIntensity, 0));
