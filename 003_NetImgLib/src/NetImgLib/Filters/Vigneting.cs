@@ -153,17 +153,17 @@ namespace NetImgLib.Filters
             divider = divider.FromBitmap(pBlur);
             // Info fills the per-channel means that are read on the next lines.
             divider.Info();
-            float diff_red = divider.MeanR;
-            float diff_green = divider.MeanG;
-            float diff_blue = divider.MeanB;
+            float mean_red = divider.MeanR;
+            float mean_green = divider.MeanG;
+            float mean_blue = divider.MeanB;
             // Scaling the blur by its own mean turns it into a flat field near 1, so dividing by
             // it evens out brightness while keeping the overall level.
-            divider.Divide(diff_red, diff_green, diff_blue);
+            divider.Divide(mean_red, mean_green, mean_blue);
             RealRGBImage normal = new RealRGBImage();
             normal = normal.FromBitmap(img);
             normal.DivideRealRGBImage(divider);
             // Dividing by 1/mean multiplies by the mean of the blur.
-            normal.Divide(1.0f/diff_red, 1.0f/diff_green, 1.0f/diff_blue);
+            normal.Divide(1.0f/mean_red, 1.0f/mean_green, 1.0f/mean_blue);
             // Stretches the histogram after the division, before converting back to a bitmap.
             normal.HistoStretch();
             Bitmap fin = normal.ToBitmap();
