@@ -180,7 +180,7 @@ namespace NetImgLib.Filters
             byte* temp;
             // Weight of the original pixel; factor must stay within 0 to 1 for the blend to stay
             // within the byte range.
-            float fMax = 1.0f - factor;
+            float fOriginal = 1.0f - factor;
             // Squared radius, compared with the squared distance so no square root is needed: for
             // size 3, offset (2,2) gives 8 and is kept, while (3,1) gives 10 and is dropped.
             float fWindow = ((float)halfSize * (float)halfSize);
@@ -257,7 +257,7 @@ namespace NetImgLib.Filters
 
                         // Linear blend of the original and filtered values: factor 0.5 with
                         // original 200 and minimum 101 gives 150.5, stored as 150.
-                        val = fMax * ((float)src[y * srcStride + x]) + factor * ((filtertype == type.Minimum) ? (minG) : (maxG));
+                        val = fOriginal * ((float)src[y * srcStride + x]) + factor * ((filtertype == type.Minimum) ? (minG) : (maxG));
 
                         *dst = (byte)val;
 
@@ -351,15 +351,15 @@ namespace NetImgLib.Filters
 
                         // The original pixel is read from the unmoved source pointer by absolute
                         // offset; byte 2 is red, 1 green, 0 blue.
-                        val = fMax * (src[y * srcStride + x * 3 + 2]);
+                        val = fOriginal * (src[y * srcStride + x * 3 + 2]);
                         val += factor * ((filtertype == type.Minimum) ? (minR) : (maxR));
                         dst[2] = (byte)val;
 
-                        val = fMax * (src[y * srcStride + x * 3 + 1]);
+                        val = fOriginal * (src[y * srcStride + x * 3 + 1]);
                         val += factor * ((filtertype == type.Minimum) ? (minG) : (maxG));
                         dst[1] = (byte)val;
 
-                        val = fMax * (src[y * srcStride + x * 3]);
+                        val = fOriginal * (src[y * srcStride + x * 3]);
                         val += factor * ((filtertype == type.Minimum) ? (minB) : (maxB));
                         dst[0] = (byte)val;
 
