@@ -259,8 +259,7 @@ public class AstrometryData
 
         AR = aa / (rad * 15);
         // get the value of decl
-        double dd = Math.Atan((sind + (y1 * cosd)) / Rc);
-		DC = dd/rad;
+		DC = Math.Atan((sind + (y1 * cosd)) / Rc)/rad;
     }
 
     }

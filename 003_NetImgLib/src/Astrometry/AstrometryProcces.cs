@@ -349,8 +349,7 @@ public class AstrometryProcces
     //helpers
 	private RectangleF FindCircleRect(float x, float y, float Rad)
 	{
-		RectangleF RC = new RectangleF(x - Rad, y - Rad, Rad * 2, Rad * 2);
-		return RC;
+		return new RectangleF(x - Rad, y - Rad, Rad * 2, Rad * 2);
 	}
 }
 }

@@ -383,12 +383,9 @@ namespace NetImgLib.RealImgFilters
 				}
 			}
 
-			float Value;
 			// The return value is beta times the difference of the two running extremes, and the
 			// caller uses it as R.
-			Value = beta * (MaxValue - MinValue);
-
-			return Value;
+			return beta * (MaxValue - MinValue);
 		}
 
 		// Single pass bilateral filter
