@@ -170,8 +170,7 @@ namespace NetImgLib.Filters
             // A gamma of exactly 1 is skipped, since it would change nothing.
             if (applygamma && gammafactor != 1.0f)
             {
-                AForge.Imaging.Filters.GammaCorrection gm = new AForge.Imaging.Filters.GammaCorrection(gammafactor);
-                fin = gm.Apply(fin);
+                fin = new AForge.Imaging.Filters.GammaCorrection(gammafactor).Apply(fin);
             }
             return fin;
         }
