@@ -107,7 +107,6 @@ namespace NetImgLib.Filters
             int w = size;
             byte* src = (byte*)srcData.Scan0.ToPointer();
             byte* dst = (byte*)dstData.Scan0.ToPointer();
-            byte* srcbcolor;
             // circularwindow
             float wsize = w*w;
 
@@ -188,8 +187,7 @@ namespace NetImgLib.Filters
                         // than 40 to be replaced.
                         float sigma = (float)Math.Sqrt(stdev) * sigmafactor;
 
-                        srcbcolor = &src[i + j * srcStride];
-                        float NewBColor = (float)(*srcbcolor);
+                        float NewBColor = (float)src[i + j * srcStride];
                         // Low only: replace pixels darker than the mean by more than sigma. High
                         // only: replace brighter ones. Both: either side. With neither flag set
                         // the pixel is copied unchanged.

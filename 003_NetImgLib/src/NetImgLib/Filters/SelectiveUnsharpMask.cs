@@ -120,7 +120,6 @@ namespace NetImgLib.Filters
             float pixelWeight = amount + 1;
             byte* src = (byte*) srcData.Scan0.ToPointer();
             byte* dst = (byte*) dstData.Scan0.ToPointer();
-            byte* srcbcolor;
             // circularwindow
             float wsize = w * w;
 
@@ -190,8 +189,7 @@ namespace NetImgLib.Filters
                         stdev = stdev / ss;
                         float sigma = (float)Math.Sqrt(stdev) * sigmafactor; 
 
-                        srcbcolor = &src[i + j * srcStride];
-                        InputIntensity = (float)*srcbcolor;
+                        InputIntensity = (float)src[i + j * srcStride];
                         // Mean of the window without the centre pixel: (mean - p/ss) * ss/(ss-1).
                         // With ss 9, mean 100 and p 190, this gives (100 - 21.1)*9/8 = 88.75. When
                         // ss is 1 (size 0) this divides by zero.

@@ -112,7 +112,6 @@ namespace NetImgLib.Filters
             float originalWeight = 1 - amount;
             byte* src = (byte*) srcData.Scan0.ToPointer();
             byte* dst = (byte*) dstData.Scan0.ToPointer();
-            byte* srcbcolor;
 
             // circularwindow
             float wsize = w * w;
@@ -184,8 +183,7 @@ namespace NetImgLib.Filters
                         stdev = stdev / ss;
                         float sigma = (float)Math.Sqrt(stdev) * sigmafactor;
 
-                        srcbcolor = &src[i + j * srcStride];
-                        float OldPixLevel = (float)(*srcbcolor);
+                        float OldPixLevel = (float)src[i + j * srcStride];
                         float NewPixLevel = OldPixLevel;
                         // Outlier rejection follows the same flag rules as the selective blur,
                         // then the result is blended with the original by amount.
