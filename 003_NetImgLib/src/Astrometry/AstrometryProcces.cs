@@ -35,10 +35,8 @@ public class AstrometryProcces
         
         //calculate 'y'
         h = (int) (scale * img.Height);
-        Image TumbImg;
-        TumbImg = img.GetThumbnailImage(w, h, null, System.IntPtr.Zero);
         Bitmap bmp;
-        bmp = (Bitmap)TumbImg;
+        bmp = (Bitmap)img.GetThumbnailImage(w, h, null, System.IntPtr.Zero);
 		Rectangle rect = new Rectangle(0, 0, w, h);	
 
 		BitmapData bmpData = bmp.LockBits(rect, ImageLockMode.ReadOnly, PixelFormat.Format24bppRgb);
