@@ -99,8 +99,7 @@ namespace NetImgLib.RealImgFilters.Math
 				for(int i = 0; i < height;i++)
 					for(int j = 0; j < width;j++)
 					{
-						float a = (this.percentI * img.DataR[i,j]) + (this.percent * (img.DataR[i,j] + this.OverlayImage.DataR[i,j]));
-						img.DataR[i,j] = a;
+						img.DataR[i,j] = (this.percentI * img.DataR[i,j]) + (this.percent * (img.DataR[i,j] + this.OverlayImage.DataR[i,j]));
 					}
 			}
 			else
@@ -109,12 +108,9 @@ namespace NetImgLib.RealImgFilters.Math
 				{
 					for(int j = 0; j < width;j++)
 					{
-						float a = (this.percentI * img.DataR[i,j]) + (this.percent * (img.DataR[i,j] + this.OverlayImage.DataR[i,j]));
-						img.DataR[i,j] = a;
-						a = (this.percentI * img.DataG[i,j]) + (this.percent * (img.DataG[i,j] + this.OverlayImage.DataG[i,j]));
-						img.DataG[i,j] = a;
-						a = (this.percentI * img.DataB[i,j]) + (this.percent * (img.DataB[i,j] + this.OverlayImage.DataB[i,j]));
-						img.DataB[i,j] = a;
+						img.DataR[i,j] = (this.percentI * img.DataR[i,j]) + (this.percent * (img.DataR[i,j] + this.OverlayImage.DataR[i,j]));
+						img.DataG[i,j] = (this.percentI * img.DataG[i,j]) + (this.percent * (img.DataG[i,j] + this.OverlayImage.DataG[i,j]));
+						img.DataB[i,j] = (this.percentI * img.DataB[i,j]) + (this.percent * (img.DataB[i,j] + this.OverlayImage.DataB[i,j]));
 					}
 				}
 			}

@@ -98,8 +98,7 @@ namespace NetImgLib.RealImgFilters.Math
 					{
 						// Float division, so a zero overlay pixel gives Infinity or NaN rather
 						// than an exception.
-						float a = (this.percentI * img.DataR[i,j]) + this.percent * (img.DataR[i,j] / this.OverlayImage.DataR[i,j]);
-						img.DataR[i,j] = a;
+						img.DataR[i,j] = (this.percentI * img.DataR[i,j]) + this.percent * (img.DataR[i,j] / this.OverlayImage.DataR[i,j]);
 					}
 			}
 			else
@@ -108,12 +107,9 @@ namespace NetImgLib.RealImgFilters.Math
 				{
 					for(int j = 0; j < width;j++)
 					{
-						float a = (this.percentI * img.DataR[i,j]) + this.percent * (img.DataR[i,j] / this.OverlayImage.DataR[i,j]);
-						img.DataR[i,j] = a;
-						a = (this.percentI * img.DataG[i,j]) + this.percent * (img.DataG[i,j] / this.OverlayImage.DataG[i,j]);
-						img.DataG[i,j] = a;
-						a = (this.percentI * img.DataB[i,j]) + this.percent * (img.DataB[i,j] / this.OverlayImage.DataB[i,j]);
-						img.DataB[i,j] = a;
+						img.DataR[i,j] = (this.percentI * img.DataR[i,j]) + this.percent * (img.DataR[i,j] / this.OverlayImage.DataR[i,j]);
+						img.DataG[i,j] = (this.percentI * img.DataG[i,j]) + this.percent * (img.DataG[i,j] / this.OverlayImage.DataG[i,j]);
+						img.DataB[i,j] = (this.percentI * img.DataB[i,j]) + this.percent * (img.DataB[i,j] / this.OverlayImage.DataB[i,j]);
 					}
 				}
 			}
