@@ -240,7 +240,6 @@ Public Class Filtros
         Do While pnContainer.Controls.Count > 0
             pnContainer.Controls.Item(0).Dispose()
         Loop
-        pnContainer.Controls.Clear()
         pnContainer.Controls.Add(ctrl)
         ' Each new control's Apply event re-runs Preview, giving the live update as settings
         ' change.
