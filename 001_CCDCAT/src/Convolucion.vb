@@ -801,37 +801,25 @@ Public Class Convolucion
     ts9.MappingName = "9x9"
 
     For n As Integer = 1 To 3
-      Dim TextCs As DataGridColumnStyle = New DataGridTextBoxColumn
-      TextCs.MappingName = "C" & n.ToString
-      TextCs.Width = 40
-      ts3.GridColumnStyles.Add(TextCs)
+      ts3.GridColumnStyles.Add(NewKernelColumn(n))
       ts5.GridColumnStyles.Add(NewKernelColumn(n))
       ts7.GridColumnStyles.Add(NewKernelColumn(n))
       ts9.GridColumnStyles.Add(NewKernelColumn(n))
     Next
 
     For n As Integer = 4 To 5
-      Dim TextCs As DataGridColumnStyle = New DataGridTextBoxColumn
-      TextCs.MappingName = "C" & n.ToString
-      TextCs.Width = 40
-      ts5.GridColumnStyles.Add(TextCs)
+      ts5.GridColumnStyles.Add(NewKernelColumn(n))
       ts7.GridColumnStyles.Add(NewKernelColumn(n))
       ts9.GridColumnStyles.Add(NewKernelColumn(n))
     Next
 
     For n As Integer = 6 To 7
-      Dim TextCs As DataGridColumnStyle = New DataGridTextBoxColumn
-      TextCs.MappingName = "C" & n.ToString
-      TextCs.Width = 40
-      ts7.GridColumnStyles.Add(TextCs)
+      ts7.GridColumnStyles.Add(NewKernelColumn(n))
       ts9.GridColumnStyles.Add(NewKernelColumn(n))
     Next
 
     For n As Integer = 8 To 9
-      Dim TextCs As DataGridColumnStyle = New DataGridTextBoxColumn
-      TextCs.MappingName = "C" & n.ToString
-      TextCs.Width = 40
-      ts9.GridColumnStyles.Add(TextCs)
+      ts9.GridColumnStyles.Add(NewKernelColumn(n))
     Next
 
     grdConvolution.TableStyles.Clear()

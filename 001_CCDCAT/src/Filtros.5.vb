@@ -199,7 +199,6 @@ Partial Public Class Filtros
         Dim Style2 As DataGridTableStyle
         Dim Style3 As DataGridTableStyle
         Dim Style4 As DataGridTableStyle
-        Dim textcol As DataGridColumnStyle
         Dim Idx As Integer
 
         'Preparar columnas para la tabla 1
@@ -217,10 +216,7 @@ Partial Public Class Filtros
 
         'Estilos 1 a 3
         For Idx = 1 To 3
-            textcol = New DataGridTextBoxColumn
-            textcol.MappingName = "C" & Idx.ToString
-            textcol.Width = 40
-            Style1.GridColumnStyles.Add(textcol)
+            Style1.GridColumnStyles.Add(NewKernelColumn(Idx))
             Style2.GridColumnStyles.Add(NewKernelColumn(Idx))
             Style3.GridColumnStyles.Add(NewKernelColumn(Idx))
             Style4.GridColumnStyles.Add(NewKernelColumn(Idx))
@@ -228,29 +224,20 @@ Partial Public Class Filtros
 
         'Estilos 4 y 5
         For Idx = 4 To 5
-            textcol = New DataGridTextBoxColumn
-            textcol.MappingName = "C" & Idx.ToString
-            textcol.Width = 40
-            Style2.GridColumnStyles.Add(textcol)
+            Style2.GridColumnStyles.Add(NewKernelColumn(Idx))
             Style3.GridColumnStyles.Add(NewKernelColumn(Idx))
             Style4.GridColumnStyles.Add(NewKernelColumn(Idx))
         Next
 
         'Estilos 6 y 7
         For Idx = 6 To 7
-            textcol = New DataGridTextBoxColumn
-            textcol.MappingName = "C" & Idx.ToString
-            textcol.Width = 40
-            Style3.GridColumnStyles.Add(textcol)
+            Style3.GridColumnStyles.Add(NewKernelColumn(Idx))
             Style4.GridColumnStyles.Add(NewKernelColumn(Idx))
         Next
 
         'Estilos 8 y 9
         For Idx = 8 To 9
-            textcol = New DataGridTextBoxColumn
-            textcol.MappingName = "C" & Idx.ToString
-            textcol.Width = 40
-            Style4.GridColumnStyles.Add(textcol)
+            Style4.GridColumnStyles.Add(NewKernelColumn(Idx))
         Next
 
         grdConvolution.TableStyles.Clear()
