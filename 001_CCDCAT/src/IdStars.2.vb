@@ -163,10 +163,8 @@ Public Class IdStars
         ' Red circle at the star radius, yellow at twice it; for (100, 50) and radius 3 the boxes
         ' are (97, 47, 6, 6) and (94, 44, 12, 12).
         Dim Rad As Double = row("Radious")
-        Using pRed As New Pen(Color.Red), pYellow As New Pen(Color.Yellow)
-            gr.DrawEllipse(pRed, FindCircleRect(x, y, Rad))
-            gr.DrawEllipse(pYellow, FindCircleRect(x, y, Rad * 2))
-        End Using
+        gr.DrawEllipse(Pens.Red, FindCircleRect(x, y, Rad))
+        gr.DrawEllipse(Pens.Yellow, FindCircleRect(x, y, Rad * 2))
         ' The centre pixel must lie inside the bitmap or SetPixel throws.
         img.SetPixel(x, y, Color.Red)
         gr.Dispose()

@@ -182,10 +182,8 @@ Public Class ImgContainer
         For Each dr In aData.FoundStars.Rows
             starPoint = New Point(dr("LocalX"), dr("LocalY"))
             radious = dr("Radious")
-            Using redPen As New Pen(Color.Red), yellowPen As New Pen(Color.Yellow)
-                gra.DrawEllipse(redPen, FindCircleRect(starPoint.X, starPoint.Y, radious))
-                gra.DrawEllipse(yellowPen, FindCircleRect(starPoint.X, starPoint.Y, radious * 2))
-            End Using
+            gra.DrawEllipse(Pens.Red, FindCircleRect(starPoint.X, starPoint.Y, radious))
+            gra.DrawEllipse(Pens.Yellow, FindCircleRect(starPoint.X, starPoint.Y, radious * 2))
             ' Star coordinates must lie inside the bitmap or SetPixel throws.
             Img2.SetPixel(starPoint.X, starPoint.Y, Color.Red)
         Next

@@ -79,10 +79,8 @@ Public Class VbAstroMetry
                 Dim gP2 As New Point(FoundStars.Rows(i)("pBRX"), FoundStars.Rows(i)("pBRY"))
                 Dim rad As Integer = FoundStars.Rows(i)("Radious")
                 ' Red marks the object radius and yellow marks twice that radius.
-                Using redPen As New Pen(Color.Red), yellowPen As New Pen(Color.Yellow)
-                    gra.DrawEllipse(redPen, FindCircleRect(gp.X, gp.Y, rad))
-                    gra.DrawEllipse(yellowPen, FindCircleRect(gp.X, gp.Y, rad * 2))
-                End Using
+                gra.DrawEllipse(Pens.Red, FindCircleRect(gp.X, gp.Y, rad))
+                gra.DrawEllipse(Pens.Yellow, FindCircleRect(gp.X, gp.Y, rad * 2))
                 img.SetPixel(gp.X, gp.Y, Color.Red)
             Next
         End If
