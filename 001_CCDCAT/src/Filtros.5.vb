@@ -416,11 +416,11 @@ Partial Public Class Filtros
                 CType(Filter.Item(IdFilters("Unsharp")), NetImgLib.Filters.UnsharpMask).Depth = BarUnshSharpen.Value / 10                      'Profundidad
             Case "tabVigneting"
 
-                ' Option mapping: optDiferencia selects Add, optAbsDif selects AbsDifference,
+                ' Option mapping: optDiferencia selects Difference, optAbsDif selects AbsDifference,
                 ' optDivision selects Divide. If none is checked, OperationType keeps its default
                 ' enum value.
                 If optDiferencia.Checked Then
-                    OperationType = NetImgLib.Filters.ImgMathOp.Add
+                    OperationType = NetImgLib.Filters.ImgMathOp.Difference
                 Else
                     If optAbsDif.Checked Then
                         OperationType = NetImgLib.Filters.ImgMathOp.AbsDifference
