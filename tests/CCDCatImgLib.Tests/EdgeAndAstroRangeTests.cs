@@ -53,6 +53,8 @@ public class EdgeAndAstroRangeTests
         ddp.ColorEnhance = true;
         RGBImage d = ddp.Apply(rgb);
         Assert.Equal(new[] { 0.125f, 0.25f, 0.5f }, new[] { d.Data[21], d.Data[22], d.Data[23] }, new Near(1e-4f));
+        // Its defaults (A 10, B 0, K 1) give I / (M + 10), not a white image.
+        Assert.Equal(0.5f / 10.5f, new DDP().Apply(Flat(6, 6, 1, 0.5f)).Data[14], 4);
 
         // A sequence cuts to the rectangle once.
         var seq = new FiltersSequence();

@@ -45,7 +45,7 @@ namespace CCDCatImgLib.Filters
             set { a = value; }
         }
         /// <summary>
-        /// value of B Parameter of Gamma Correction. 20 by default.
+        /// value of B Parameter of Gamma Correction. 0 by default.
         /// </summary>
         public float B
         {
@@ -91,7 +91,7 @@ namespace CCDCatImgLib.Filters
 		{
             PixRadious = 1;
             a = 10.0f;
-            b = 20.0f;
+            b = 0.0f;
             k = 1.0f;
             colorenhance = false;
             crm = 0;
