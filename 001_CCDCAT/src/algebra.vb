@@ -617,10 +617,10 @@ Public Class LinealEquation
      Return res
   End Function
   Public Function Solution(ByVal m As Matrix3D, ByVal v As Point3D) As Point3D
-     ' Needs M and Values set beforehand, since this writes into the existing _m and _V; the
-     ' matrix is shared by reference, while the point's values are copied.
-     _m.Asign(m)
-     _V.Asign(v)
+     ' Set through M and Values, so a new equation needs nothing set beforehand; the matrix is
+     ' shared by reference, while the point's values are copied.
+     Me.M = m
+     Me.Values = v
      Return Solution()
   End Function
 End Class
