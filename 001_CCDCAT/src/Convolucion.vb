@@ -655,9 +655,10 @@ Public Class Convolucion
 
     Select Case MatrixSize
       Case 3
-        DSFilter.Tables("3x3").Rows.Add(New Object() {1, 2, 1})
-        DSFilter.Tables("3x3").Rows.Add(New Object() {0, 1, 0})
-        DSFilter.Tables("3x3").Rows.Add(New Object() {-1, -2, -1})
+        ' Positive centre and negative ring adding up to 0, as the 9x9 hat below.
+        DSFilter.Tables("3x3").Rows.Add(New Object() {-1, -1, -1})
+        DSFilter.Tables("3x3").Rows.Add(New Object() {-1, 8, -1})
+        DSFilter.Tables("3x3").Rows.Add(New Object() {-1, -1, -1})
 
       Case 5
         DSFilter.Tables("5x5").Rows.Add(New Object() {1, 1, 1, 1, 1})
