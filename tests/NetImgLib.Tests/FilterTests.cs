@@ -80,6 +80,8 @@ namespace NetImgLib.Tests
             Bitmap conv = new Convolution(k).Apply(src);
             Assert.Equal(200, Img.Px(conv, 5, 4));
             Assert.Equal(0, Img.Px(conv, 4, 4));
+            // A kernel set after the default constructor is flipped too.
+            Assert.Equal(200, Img.Px(new Convolution { Kernel = k }.Apply(src), 5, 4));
         }
 
         [Fact]

@@ -45,5 +45,14 @@ namespace NetImgLib.Filters
 				}
 			}
 		}
+
+		/// <summary>
+		/// Flipped as the constructor flips it, so a kernel set after the default constructor
+		/// convolves too.
+		/// </summary>
+		public override float[,] Kernel
+		{
+			set { base.Kernel = new Convolution( value ).kernel; }
+		}
 	}
 }

@@ -19,7 +19,7 @@ namespace NetImgLib.Filters
 		protected float[,] kernel;
 		protected int size;
 
-		public float[,] Kernel
+		public virtual float[,] Kernel
 		{
 			set
 			{
