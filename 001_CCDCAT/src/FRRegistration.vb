@@ -283,7 +283,7 @@ Public Class FRRegistration
             End If
         Next
 
-
+        N = k + 1
         EndStack(ImgStk)
 
         ImgBase.Dispose()
@@ -569,7 +569,7 @@ Public Class FRRegistration
 
     End Sub
     ''' <summary>
-    ''' Runs two passes over the saved files OUT0 to OUT(n-1), where n is the current list count.
+    ''' Runs two passes over the saved files OUT0 to OUT(N-1), N being the frames of the last stack.
     ''' The first pass accumulates statistics and the second clips each frame against the
     ''' TSigmaCutOff value. The files must exist under tmpLocalPath with that exact numbering, which
     ''' is why the stacking routines save them whenever sigma rejection is on.
@@ -577,11 +577,11 @@ Public Class FRRegistration
     Private Sub SigmaClipping(ByRef CStack As CCDCatImgLib.RGBRegiStak)
 
         m_ImageFrm.Text = "Calculando Sigma"
-        CStack.Frames = lstImage.Items.Count
+        CStack.Frames = N
         CStack.SigmaInit()
         Dim imgTmp As CCDCatImgLib.RGBImage
         Dim i As Integer
-        For i = 0 To lstImage.Items.Count - 1
+        For i = 0 To N - 1
             m_ImageFrm.Text = "Calculando Sigma " & i.ToString()
 
             imgTmp = New CCDCatImgLib.RGBImage
@@ -595,7 +595,7 @@ Public Class FRRegistration
 
         CStack.CalcSigma()
 
-        For i = 0 To lstImage.Items.Count - 1
+        For i = 0 To N - 1
             m_ImageFrm.Text = "Extrayendo Sigma " & i.ToString()
             imgTmp = New CCDCatImgLib.RGBImage
             imgTmp = imgTmp.FromFile(tmpLocalPath & "OUT" & i.ToString() & ".TIF")
@@ -1108,7 +1108,8 @@ Public Class FRRegistration
         Dim PasadaOriginal As Integer
         Dim f As frameInfo
 
-        ProcessPoint(PosX, PosY)
+        ' A click where the base frame has no star is ignored, as in manual mode.
+        If ProcessPoint(PosX, PosY) = False Then Return
 
         PasadaOriginal = Pasada
         FDim = FFTSize()
