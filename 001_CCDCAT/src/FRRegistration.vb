@@ -1161,6 +1161,10 @@ Public Class FRRegistration
                   & "Seleccione la segunda estrella de referencia.")
 
         Else
+            ' A frame whose second star was not found has no Star2 and is left out of the stack.
+            For i = RotateInfo.Count - 1 To 1 Step -1
+                If CType(RotateInfo(i), frameInfo).Star2 Is Nothing Then RotateInfo.RemoveAt(i)
+            Next
             For i = 0 To RotateInfo.Count - 1
 
                 f = CType(RotateInfo(i), frameInfo)

@@ -193,15 +193,15 @@ Public Class RegistrationTests
     ''' <summary>
     ''' Automatic two stars: one click on each reference star of the base frame; the other frame's
     ''' stars are found through the correlation shift and ordered left to right. Double size puts
-    ''' the frames in the middle of a canvas twice as wide and high. A click on a cloud of the base,
-    ''' too wide for a star, is ignored; c, whose first star is lost in a cloud, gets no entry and is
-    ''' left out of the stack and of the sigma clipping.
+    ''' the frames in the middle of a canvas twice as wide and high. A click on a trail of the base,
+    ''' too long for a star, is ignored; c, whose second star is smeared into a trail, is left out of
+    ''' the stack and of the sigma clipping. A 64-pixel correlation window keeps the base's trail out.
     ''' </summary>
     <Fact>
     Public Sub AutomaticTwoStarAlignmentPutsARotatedFrameOnTheReferenceOfADoubleSizeCanvas()
         Dim trail = Function(x As Integer, y As Integer, x0 As Integer, x1 As Integer, y0 As Single) If(x < x0 OrElse x > x1, 0, 0.8 * Math.Exp(-(y - y0) ^ 2 / 8.0))
         AddFiles("cmdAddImages", Frame("a.tif", 0, 0, cal:=Function(x, y, v) v + trail(x, y, 0, 40, 112)), Frame("b.tif", -2, 3, -6, seed:=2),
-                 Frame("c.tif", 0, 0, seed:=3, cal:=Function(x, y, v) v + trail(x, y, 80, 104, Stars(3).Y) - trail(x, y, 0, 127, Stars(3).Y) * Math.Exp(-(x - Stars(3).X) ^ 2 / 8.0)))
+                 Frame("c.tif", 0, 0, seed:=3, cal:=Function(x, y, v) v + trail(x, y, 28, 52, Stars(0).Y) - trail(x, y, 0, 127, Stars(0).Y) * Math.Exp(-(x - Stars(0).X) ^ 2 / 8.0)))
         M(Of ComboBox)(Reg, "slcMethod").SelectedIndex = 0
         M(Of CheckBox)(Reg, "optDoubleSize").Checked = True
         M(Of RadioButton)(Reg, "chkFFT64").Checked = True
