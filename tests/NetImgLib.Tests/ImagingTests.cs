@@ -98,6 +98,8 @@ namespace NetImgLib.Tests
                 }
             Assert.True(after < before / 2, after + " vs " + before);
             Assert.True(Img.Px(r, 20, 8) > 240 && Img.Px(r, 4, 8) < 130);
+            // A 32bpp source is read as the same pixels.
+            Assert.Equal(Img.Px(r, 4, 8), Img.Px(new Trilateral().Apply(Img.Make(24, 16, f, false, PixelFormat.Format32bppArgb), 3f), 4, 8));
         }
 
         [Fact]
