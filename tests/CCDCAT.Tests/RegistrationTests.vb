@@ -201,7 +201,8 @@ Public Class RegistrationTests
     Public Sub AutomaticTwoStarAlignmentPutsARotatedFrameOnTheReferenceOfADoubleSizeCanvas()
         Dim trail = Function(x As Integer, y As Integer, x0 As Integer, x1 As Integer, y0 As Single) If(x < x0 OrElse x > x1, 0, 0.8 * Math.Exp(-(y - y0) ^ 2 / 8.0))
         AddFiles("cmdAddImages", Frame("a.tif", 0, 0, cal:=Function(x, y, v) v + trail(x, y, 0, 40, 112)), Frame("b.tif", -2, 3, -6, seed:=2),
-                 Frame("c.tif", 0, 0, seed:=3, cal:=Function(x, y, v) v + trail(x, y, 28, 52, Stars(0).Y) - trail(x, y, 0, 127, Stars(0).Y) * Math.Exp(-(x - Stars(0).X) ^ 2 / 8.0)))
+                 Frame("c.tif", 0, 0, seed:=3, cal:=Function(x, y, v) v + trail(x, y, 28, 52, Stars(0).Y) -
+                                                         0.8 * Math.Exp(-((x - Stars(0).X) ^ 2 + (y - Stars(0).Y) ^ 2) / 8.0)))
         M(Of ComboBox)(Reg, "slcMethod").SelectedIndex = 0
         M(Of CheckBox)(Reg, "optDoubleSize").Checked = True
         M(Of RadioButton)(Reg, "chkFFT64").Checked = True
